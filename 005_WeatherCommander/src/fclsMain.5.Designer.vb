@@ -1,0 +1,67 @@
+Partial Class fclsMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblFogEnd35 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd25 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd15 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd5 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEndKm As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd0 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd10 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd10to15 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd60 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd20 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd15to20 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd50 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd30 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd20to25 As System.Windows.Forms.Label
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd25to30 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEndValue As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd35to40 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd50to55 As System.Windows.Forms.Label
+    Friend WithEvents trbFogEnd As System.Windows.Forms.TrackBar
+    Friend WithEvents lblFogEnd0to5 As System.Windows.Forms.Label
+    Friend WithEvents lblFogEnd5to10 As System.Windows.Forms.Label
+    Friend WithEvents lblCumDensityInfo As System.Windows.Forms.Label
+    Friend WithEvents lblDate As System.Windows.Forms.Label
+    Friend WithEvents numDay As System.Windows.Forms.NumericUpDown
+    Friend WithEvents numMonth As System.Windows.Forms.NumericUpDown
+    Friend WithEvents numYear As System.Windows.Forms.NumericUpDown
+    Friend WithEvents tabHasShower As System.Windows.Forms.TabPage
+    Friend WithEvents grpHasShower As System.Windows.Forms.GroupBox
+    Friend WithEvents lblHasShowerYes As System.Windows.Forms.Label
+    Friend WithEvents lblHasShower As System.Windows.Forms.Label
+    Friend WithEvents lblHasShowerNo As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRecent0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecent11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tabFogZ As System.Windows.Forms.TabPage
+    Friend WithEvents grpFogZ As System.Windows.Forms.GroupBox
+    Friend WithEvents lblFogZ7to8 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents lblFogZ4to5 As System.Windows.Forms.Label
+    Friend WithEvents lblFogZ6to7 As System.Windows.Forms.Label
+    Friend WithEvents lblFogZ9to10 As System.Windows.Forms.Label
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+
+End Class

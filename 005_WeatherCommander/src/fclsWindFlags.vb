@@ -1,0 +1,6 @@
+''' <summary>
+''' The chart is only the stretched background image from resources.
+''' </summary>
+Public Class fclsWindFlags
+
+End Class
