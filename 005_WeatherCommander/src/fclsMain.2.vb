@@ -13,6 +13,14 @@ Partial Public Class fclsMain
     Private CampaignLib As DorveTo.CampLib = New DorveTo.CampLib
 
     Public Sub New()
+        ' The slider and list handlers that InitializeComponent raises use Colors, and the Map
+        ' raises GridInitialiseEvent from Load on, so both are ready first.
+        Colors = New clsColors
+        ProgramPath = IO.Path.GetDirectoryName(GetType(fclsMain).Assembly.Location)
+        SetupFileName = ProgramPath & "\WeatherCommander.ini"
+        ReDim arrRecentList(11)
+        LatestFileVersion = 8
+        ClearValues()
         InitializeComponent()
     End Sub
 

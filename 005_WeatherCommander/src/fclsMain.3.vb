@@ -413,13 +413,13 @@ Partial Public Class fclsMain
         ' was.
         Select Case tabMain.SelectedIndex
             Case 0
-                Map1.Layer = DisplayLayer.Land
+                Map1.Layer = DisplayLayer.TYPE
             Case 1
-                Map1.Layer = DisplayLayer.Temp
+                Map1.Layer = DisplayLayer.PRESSURE
             Case 2
-                Map1.Layer = DisplayLayer.Wind
+                Map1.Layer = DisplayLayer.TEMPERATURE
             Case 3
-                Map1.Layer = DisplayLayer.Pressure
+                Map1.Layer = DisplayLayer.WIND
         End Select
         pnlSettings.AutoScrollPosition = New Point(0, 0)
         ' The background is reapplied after the layer change whenever an image is loaded.
@@ -517,27 +517,27 @@ Partial Public Class fclsMain
         ' move with it.
         Select Case tabMain.SelectedIndex
             Case 0
-                Map1.Layer = DisplayLayer.Land
+                Map1.Layer = DisplayLayer.TYPE
             Case 1
-                Map1.Layer = DisplayLayer.Temp
+                Map1.Layer = DisplayLayer.PRESSURE
             Case 2
-                Map1.Layer = DisplayLayer.Wind
+                Map1.Layer = DisplayLayer.TEMPERATURE
             Case 3
-                Map1.Layer = DisplayLayer.Pressure
+                Map1.Layer = DisplayLayer.WIND
             Case 4
-                Map1.Layer = DisplayLayer.Stratus
+                Map1.Layer = DisplayLayer.CUMBASE
             Case 5
-                Map1.Layer = DisplayLayer.Turbulence
+                Map1.Layer = DisplayLayer.CUMDENSITY
             Case 6
-                Map1.Layer = DisplayLayer.Contrails
+                Map1.Layer = DisplayLayer.CUMSIZE
             Case 7
-                Map1.Layer = DisplayLayer.Cumulus
+                Map1.Layer = DisplayLayer.HASTOWERC
             Case 8
-                Map1.Layer = DisplayLayer.Fog
+                Map1.Layer = DisplayLayer.HASSHOWER
             Case 9
-                Map1.Layer = DisplayLayer.Visibility
+                Map1.Layer = DisplayLayer.FOGEND
             Case 10
-                Map1.Layer = DisplayLayer.Thunderstorms
+                Map1.Layer = DisplayLayer.FOGZ
         End Select
 
         pnlSettings.AutoScrollPosition = New Point(0, 0)

@@ -172,6 +172,63 @@ Partial Public Class fclsMain
   End Sub
 
 
+  ''' <summary>
+  ''' One theatre of theater.lst: its name and folders, each folder a full path ending in "\".
+  ''' </summary>
+  Private Structure Theaters
+    Public Name As String
+    Public campaigndir As String
+    Public terraindir As String
+    Public artdir As String
+    Public objectdir As String
+  End Structure
+
+  ''' <summary>
+  ''' theater.lst names one .tdf file a line, relative to Data\Terrdata. A .tdf holds keyword and
+  ''' value lines: name, then campaigndir, terraindir, artdir and objectdir relative to Data. Without
+  ''' theater.lst the list is empty.
+  ''' </summary>
+  Private Sub ReadTdf(ByVal tdf As String)
+    arrTdf = New String() {}
+    If File.Exists(tdf) Then arrTdf = File.ReadAllLines(tdf)
+    ReDim arrTheaters(arrTdf.Length - 1)
+    For i As Integer = 0 To arrTdf.Length - 1
+      For Each Line As String In File.ReadAllLines(strFalconDir & "\Data\Terrdata\" & Trim(arrTdf(i)))
+        Dim Dir As String = strFalconDir & "\Data\" & CutFirstWord(Line) & "\"
+        Select Case LCase(FirstWord(Line))
+          Case "name"
+            arrTheaters(i).Name = CutFirstWord(Line)
+          Case "campaigndir"
+            arrTheaters(i).campaigndir = Dir
+          Case "terraindir"
+            arrTheaters(i).terraindir = Dir
+          Case "artdir"
+            arrTheaters(i).artdir = Dir
+          Case "objectdir"
+            arrTheaters(i).objectdir = Dir
+        End Select
+      Next
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' The theatre's size in km, as the campaign header read by ReadTac gives it.
+  ''' </summary>
+  Private Sub ReadThr()
+    TheaterSizeX = theCampaign.TheaterSizeX
+    TheaterSizeY = theCampaign.TheaterSizeY
+  End Sub
+
+  ''' <summary>
+  ''' Weather cells of about 57000 ft (9.4 nm) a side, so a 1024 km theatre (3,358,700 ft) gets 59 x
+  ''' 59 cells. CELLSIZE is then the edge in feet that spreads them exactly over the theatre.
+  ''' </summary>
+  Private Sub SetTheaterCells()
+    TheaterXCells = CInt(TheaterSizeX * CampaignLib.FEET_PER_KM / 57000)
+    TheaterYCells = CInt(TheaterSizeY * CampaignLib.FEET_PER_KM / 57000)
+    If TheaterXCells > 0 Then CELLSIZE = CInt(TheaterSizeX * CampaignLib.FEET_PER_KM / TheaterXCells)
+  End Sub
+
 #Region " Read Campaign"
 
   Private Sub ReadTac()
@@ -536,6 +593,29 @@ Partial Public Class fclsMain
 #End Region
 
 #End Region
+
+#End Region
+
+#Region " Background"
+
+  ''' <summary>
+  ''' Shows the picture as the map background. The bitmap it replaces is disposed only once Map1
+  ''' holds the new one.
+  ''' </summary>
+  Private Sub LoadOwnBackground(ByVal path As String)
+    Dim OldMap As Bitmap = bitThrMap
+    bitThrMap = New Bitmap(path)
+    Map1.InitalizeImage(bitThrMap)
+    If OldMap IsNot Nothing Then OldMap.Dispose()
+  End Sub
+
+  ''' <summary>
+  ''' The install's background is theater.png in the theatre's terrain folder. Where there is none,
+  ''' bitThrMap stays as it was.
+  ''' </summary>
+  Private Sub LoadBackground()
+    If File.Exists(terraindir & "theater.png") Then LoadOwnBackground(terraindir & "theater.png")
+  End Sub
 
 #End Region
 

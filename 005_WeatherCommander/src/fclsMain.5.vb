@@ -419,6 +419,32 @@ Partial Public Class fclsMain
 
 
     ''' <summary>
+    ''' Every grid the display, editor and writers read is made anew at the theatre's cell counts,
+    ''' all zero, with the four contrail layers and the map-wide values cleared.
+    ''' </summary>
+    Private Sub ClearValues()
+        ReDim WeatherType(TheaterXCells, TheaterYCells)
+        ReDim Pressure(TheaterXCells, TheaterYCells)
+        ReDim Temperature(TheaterXCells, TheaterYCells)
+        ReDim WindSpeedNew(TheaterXCells, TheaterYCells, 10)
+        ReDim WindHeadingNew(TheaterXCells, TheaterYCells, 10)
+        ReDim WindSpeed(TheaterXCells, TheaterYCells)
+        ReDim WindHeading(TheaterXCells, TheaterYCells)
+        ReDim CumulusBase(TheaterXCells, TheaterYCells)
+        ReDim CumulusDensity(TheaterXCells, TheaterYCells)
+        ReDim CumulusSize(TheaterXCells, TheaterYCells)
+        ReDim HasTowerCumulus(TheaterXCells, TheaterYCells)
+        ReDim HasShowerCumulus(TheaterXCells, TheaterYCells)
+        ReDim FogEndBelowLayerMapData(TheaterXCells, TheaterYCells)
+        ReDim FogLayerZ(TheaterXCells, TheaterYCells)
+        ReDim Map_ContrailLayer(3)
+        Map_Wind_Heading = 0
+        Map_Wind_Speed = 0
+        Map_StratusZ_Fair = 0
+        Map_StratusZ_Incl = 0
+    End Sub
+
+    ''' <summary>
     ''' Always returns -1. Builds a map sized to the theater with default weather and picks the file
     ''' version from the running build. It uses version 3 when the build is below every listed
     ''' threshold.

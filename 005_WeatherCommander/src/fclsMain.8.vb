@@ -369,6 +369,8 @@ Partial Public Class fclsMain
     End Sub
 
 
+    Private Delegate Sub VoidCallback()
+
     ''' <summary>
     ''' Each pass advances campaign time by CampaignMinutes, shifts the original grid by the drift
     ''' for that step and redraws the map. The loop runs max + 1 times unless blnRun is cleared.
