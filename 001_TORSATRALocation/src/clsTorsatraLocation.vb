@@ -48,7 +48,7 @@ Public Class clsTorsatraLocation
                     'Grab the version number of each particular key
                     KeyName = FalconInt(a)
                     'Strip out any letters
-                    KeyName = KeyName.Replace(App, "")
+                    KeyName = Replace(KeyName, App, "", Compare:=CompareMethod.Text)
 
                     ' KeyName is now the subkey name with App removed: App & "4.37" gives "4.37".
                     ' GetValue appends the key name directly to App, so the trailing space in App
@@ -102,7 +102,7 @@ Public Class clsTorsatraLocation
                     'Grab the version number of each particular key
                     KeyVer = FalconInt(a)
                     'Strip out any letters
-                    KeyVer = KeyVer.Replace(App, "")
+                    KeyVer = Replace(KeyVer, App, "", Compare:=CompareMethod.Text)
 
                     Try
                         Using objRegHelper As New clsRegistryHelper
@@ -357,15 +357,14 @@ Public Class clsTorsatraLocation
     End Function
     ''' <summary>
     ''' Like FalconKey, but returns the matching baseDir and hands the version back through KeyName.
-    ''' "basedir" finds "baseDir" because registry value names are case-insensitive. An empty or
-    ''' missing list returns "".
+    ''' An empty or missing list returns "".
     ''' </summary>
     Public Function FalconDirectory(ByVal Directory As String, ByRef KeyName As String) As String
 
         Dim FalconInt() As String
 
         Dim KeyVal As String = ""
-        Dim sKeyVal As String = "basedir"
+        Dim sKeyVal As String = "baseDir"
         Dim CompanyName As String = "Benchmark Sims"
         Dim App As String = "Falcon TORSATRA "
 
@@ -381,7 +380,7 @@ Public Class clsTorsatraLocation
             'Grab the version number of each particular key
             KeyName = FalconInt(a)
             'Strip out any letters
-            KeyName = KeyName.Replace(App, "")
+            KeyName = Replace(KeyName, App, "", Compare:=CompareMethod.Text)
 
             Try
                 Using objRegHelper As New clsRegistryHelper
