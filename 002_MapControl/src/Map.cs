@@ -502,6 +502,7 @@ namespace MapControl
                     {
                         pl.Clear();
                         plType.Clear();
+                        selPointList.Clear();
                         Invalidate();
                     }
                     break;
@@ -546,7 +547,7 @@ namespace MapControl
                     if (cellIdx < 0)
                         break;
                     CellSelectedArgs cs = new CellSelectedArgs(CellIdxToArray(this.MouseOverCell));
-                    cs.cell = highlightedCellList.ToArray();
+                    cs.cell = new[] { cellList[cellIdx] };
                     cs.cellRowCol = new Point(cellList[cellIdx].X, cellList[cellIdx].Y);
                     cs.button = e.Button;
                     CellSelectedEvent(this, cs);
@@ -569,6 +570,7 @@ namespace MapControl
                      
                         pl.Clear();
                         plType.Clear();
+                        selPointList.Clear();
 
                         gp.Reset();
                         this.Invalidate();
@@ -762,6 +764,12 @@ namespace MapControl
                     c.Highlight(g);
 
             g.EndContainer(gc);
+
+            if (rt == RenderType.ONPAINT)
+            {
+                g.Transform = new Matrix(1, 0, 0, 1, -ox, -oy);
+                DrawSelection(g);
+            }
         }
 
         #endregion
