@@ -599,12 +599,12 @@ Partial Public Class fclsMain
 #Region " Background"
 
   ''' <summary>
-  ''' Shows the picture as the map background. The bitmap it replaces is disposed only once Map1
-  ''' holds the new one.
+  ''' Shows the picture as the map background. It is read through a stream, so the file is not
+  ''' held open. The bitmap it replaces is disposed only once Map1 holds the new one.
   ''' </summary>
   Private Sub LoadOwnBackground(ByVal path As String)
     Dim OldMap As Bitmap = bitThrMap
-    bitThrMap = New Bitmap(path)
+    bitThrMap = New Bitmap(New MemoryStream(File.ReadAllBytes(path)))
     Map1.InitalizeImage(bitThrMap)
     If OldMap IsNot Nothing Then OldMap.Dispose()
   End Sub

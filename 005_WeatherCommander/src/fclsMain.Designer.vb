@@ -906,7 +906,6 @@ Partial Class fclsMain
         Me.tabMain.Controls.Add(Me.tabFogEnd)
         Me.tabMain.Controls.Add(Me.tabFogZ)
         Me.tabMain.Location = New System.Drawing.Point(6, 286)
-        Me.tabMain.Multiline = True
         Me.tabMain.Name = "tabMain"
         Me.tabMain.SelectedIndex = 0
         Me.tabMain.Size = New System.Drawing.Size(410, 640)
@@ -942,7 +941,7 @@ Partial Class fclsMain
         Me.tabTemperature.Padding = New System.Windows.Forms.Padding(3)
         Me.tabTemperature.Size = New System.Drawing.Size(402, 596)
         Me.tabTemperature.TabIndex = 2
-        Me.tabTemperature.Text = "Temperature"
+        Me.tabTemperature.Text = "Temp."
         Me.tabTemperature.UseVisualStyleBackColor = True
         '
         'tabWind
@@ -965,7 +964,7 @@ Partial Class fclsMain
         Me.tabCBase.Padding = New System.Windows.Forms.Padding(3)
         Me.tabCBase.Size = New System.Drawing.Size(402, 596)
         Me.tabCBase.TabIndex = 4
-        Me.tabCBase.Text = "Cloud base"
+        Me.tabCBase.Text = "Base"
         Me.tabCBase.UseVisualStyleBackColor = True
         '
         'tabCDensity
@@ -976,7 +975,7 @@ Partial Class fclsMain
         Me.tabCDensity.Padding = New System.Windows.Forms.Padding(3)
         Me.tabCDensity.Size = New System.Drawing.Size(402, 596)
         Me.tabCDensity.TabIndex = 5
-        Me.tabCDensity.Text = "Cloud density"
+        Me.tabCDensity.Text = "Density"
         Me.tabCDensity.UseVisualStyleBackColor = True
         '
         'tabCSize
@@ -987,7 +986,7 @@ Partial Class fclsMain
         Me.tabCSize.Padding = New System.Windows.Forms.Padding(3)
         Me.tabCSize.Size = New System.Drawing.Size(402, 596)
         Me.tabCSize.TabIndex = 6
-        Me.tabCSize.Text = "Cloud size"
+        Me.tabCSize.Text = "Size"
         Me.tabCSize.UseVisualStyleBackColor = True
         '
         'tabHasTower
@@ -998,7 +997,7 @@ Partial Class fclsMain
         Me.tabHasTower.Padding = New System.Windows.Forms.Padding(3)
         Me.tabHasTower.Size = New System.Drawing.Size(402, 596)
         Me.tabHasTower.TabIndex = 7
-        Me.tabHasTower.Text = "Towering cumulus"
+        Me.tabHasTower.Text = "Towers"
         Me.tabHasTower.UseVisualStyleBackColor = True
         '
         'tabHasShower
@@ -1058,7 +1057,7 @@ Partial Class fclsMain
         Me.tabFogZ.Padding = New System.Windows.Forms.Padding(3)
         Me.tabFogZ.Size = New System.Drawing.Size(402, 596)
         Me.tabFogZ.TabIndex = 10
-        Me.tabFogZ.Text = "Fog altitude"
+        Me.tabFogZ.Text = "Fog alt."
         Me.tabFogZ.UseVisualStyleBackColor = True
         '
         'grpWeatherTypes
