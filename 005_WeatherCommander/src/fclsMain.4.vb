@@ -221,12 +221,14 @@ Partial Public Class fclsMain
 
   ''' <summary>
   ''' Weather cells of about 57000 ft (9.4 nm) a side, so a 1024 km theatre (3,358,700 ft) gets 59 x
-  ''' 59 cells. CELLSIZE is then the edge in feet that spreads them exactly over the theatre.
+  ''' 59 cells. CELLSIZE is then the edge in feet that spreads them exactly over the theatre. With no
+  ''' theatre size read (no install), the 1024 km of the form's 59 x 59 start grid stand in.
   ''' </summary>
   Private Sub SetTheaterCells()
+    If TheaterSizeX = 0 Or TheaterSizeY = 0 Then TheaterSizeX = 1024 : TheaterSizeY = 1024
     TheaterXCells = CInt(TheaterSizeX * CampaignLib.FEET_PER_KM / 57000)
     TheaterYCells = CInt(TheaterSizeY * CampaignLib.FEET_PER_KM / 57000)
-    If TheaterXCells > 0 Then CELLSIZE = CInt(TheaterSizeX * CampaignLib.FEET_PER_KM / TheaterXCells)
+    CELLSIZE = CInt(TheaterSizeX * CampaignLib.FEET_PER_KM / TheaterXCells)
   End Sub
 
 #Region " Read Campaign"
