@@ -3640,9 +3640,6 @@ Partial Class fclsMain
         Me.Label61.TabIndex = 33
         Me.Label61.Text = "ft"
         '
-        'bgwAnim
-        '
-        '
         'trayicon
         '
         Me.trayicon.Icon = CType(resources.GetObject("trayicon.Icon"), System.Drawing.Icon)
