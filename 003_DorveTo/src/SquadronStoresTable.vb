@@ -244,7 +244,7 @@ Public Class SquadronStoresTable
             ws = 0 : wf = 0
             For v As Integer = 0 To nNode.ChildNodes.Count - 1
                 If InStr(nNode.ChildNodes(v).Name, "WpnStores_") > 0 Then
-                    For i = ws To WeaponCount
+                    For i = ws To WeaponCount - 1
                         If nNode.ChildNodes(v).Name = "WpnStores_" & i Then
                             s = nNode.ChildNodes.Item(v).InnerText
                             ' Non-numeric text leaves the field at 0. CByte throws on numbers
@@ -258,7 +258,7 @@ Public Class SquadronStoresTable
                     Next
                 End If
                 If InStr(nNode.ChildNodes(v).Name, "WpnFlags_") > 0 Then
-                    For i = wf To WeaponCount
+                    For i = wf To WeaponCount - 1
                         If nNode.ChildNodes(v).Name = "WpnFlags_" & i Then
                             s = nNode.ChildNodes.Item(v).InnerText
                             If IsNumeric(s) Then
@@ -337,7 +337,7 @@ Public Class SquadronStoresTable
             ws = 0 : wf = 0
             For v As Integer = 0 To nNode.ChildNodes.Count - 1
                 If InStr(nNode.ChildNodes(v).Name, "WpnStores_") > 0 Then
-                    For i = ws To WeaponCount
+                    For i = ws To WeaponCount - 1
                         If nNode.ChildNodes(v).Name = "WpnStores_" & i Then
                             s = nNode.ChildNodes.Item(v).InnerText
                             If IsNumeric(s) Then
@@ -349,7 +349,7 @@ Public Class SquadronStoresTable
                     Next
                 End If
                 If InStr(nNode.ChildNodes(v).Name, "WpnFlags_") > 0 Then
-                    For i = wf To WeaponCount
+                    For i = wf To WeaponCount - 1
                         If nNode.ChildNodes(v).Name = "WpnFlags_" & i Then
                             s = nNode.ChildNodes.Item(v).InnerText
                             If IsNumeric(s) Then
