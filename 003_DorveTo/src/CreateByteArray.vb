@@ -314,7 +314,7 @@ Public Class CreateByteArray
             Array.Resize(CmpArray, CmpArray.Length + 2)
             Array.Copy(TmpArr, 0, CmpArray, Position, 2)
             Position = Position + 2
-            Dim TmpArray22(CampaignTable(0).RecentEventEntries(x).eventTextSize) As Byte
+            Dim TmpArray22(CampaignTable(0).PriorityEventEntries(x).eventTextSize) As Byte
             TmpArray22 = Encoding.Default.GetBytes(CampaignTable(0).PriorityEventEntries(x).eventText)
             Array.Resize(CmpArray, CmpArray.Length + CampaignTable(0).PriorityEventEntries(x).eventTextSize)
             Array.Copy(TmpArray22, 0, CmpArray, Position, CampaignTable(0).PriorityEventEntries(x).eventTextSize)
@@ -672,6 +672,7 @@ Public Class CreateByteArray
                 End If
             End If
         End If
+        Array.Resize(Buffer, Position)
 
         Array.Resize(Buffer, Buffer.Length + 1)
         Buffer(Position) = thisObj.numStatuses
@@ -1024,6 +1025,7 @@ Public Class CreateByteArray
 
             If Version < 100 Then
                 If Version >= 86 Then
+                    Array.Resize(Buffer, Buffer.Length + 4)
                     Position = Position + 4
                 End If
             End If
@@ -1917,6 +1919,7 @@ Public Class CreateByteArray
         Position = Position + 2
         If Version < 100 Then
             If Version >= 83 Then
+                Array.Resize(Buffer, Buffer.Length + 6)
                 Position = Position + 6
             End If
         End If
@@ -2341,6 +2344,7 @@ Public Class CreateByteArray
                 RetBuffer(Position) = TeamTable(x).navalExperience
                 Position = Position + 1
             Else
+                Array.Resize(RetBuffer, RetBuffer.Length + 4)
                 Position = Position + 4
             End If
             Buffer = System.BitConverter.GetBytes(TeamTable(x).initiative)

@@ -538,7 +538,7 @@ End Class
 ''' Task force record read from campaign data. The Unit fields come first, then orders and supply.
 ''' </summary>
 Public Class TaskForce
-    Inherits DorveTo.Unit
+    Inherits Unit
     Public orders As Byte
     Public supply As Byte
 
