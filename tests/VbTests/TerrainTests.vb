@@ -1,0 +1,82 @@
+Imports System.Drawing
+Imports System.IO
+Imports DorveTo.DorveTo.Terrain
+Imports Xunit
+
+Public Class TerrainTests
+
+    ' Header, 256 palette entries (entry 5 set), two LODs (4x3 and 2x1 blocks), flags, base lon/lat.
+    Private Shared Function MapBytes() As Byte()
+        Using ms As New MemoryStream, w As New BinaryWriter(ms)
+            w.Write(80.0F) : w.Write(64UI) : w.Write(32UI) : w.Write(0.5F) : w.Write(2UI) : w.Write(1UI) : w.Write(2UI)
+            For c As Integer = 0 To 255
+                w.Write(If(c = 5, &H802864C8UI, 0UI))
+            Next
+            w.Write(4UI) : w.Write(3UI) : w.Write(2UI) : w.Write(1UI)
+            w.Write(7UI) : w.Write(127.5F) : w.Write(37.25F)
+            Return ms.ToArray()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ReadTheaterDotMapFileReadsHeaderPalettesLodSizesAndOptionalFields()
+        Dim path As String = IO.Path.GetTempFileName()
+        File.WriteAllBytes(path, MapBytes())
+        Dim map = New TheaterDotMapFileReader().ReadTheaterDotMapFile(path)
+        Assert.Equal(New Object() {80.0F, 64UI, 32UI, 0.5F, 2UI, 1UI, 2UI}, New Object() {map.FeetBetweenL0Posts, map.MEAMapWidth, map.MEAMapHeight, map.FeetToMeaCellConversionFactor, map.NumLODs, map.LastNearTiledLOD, map.LastFarTiledLOD})
+        Assert.Equal(Color.FromArgb(128, 200, 100, 40), map.Pallete(5))
+        Assert.Equal(Color.FromArgb(128, 0, 110, 0), map.GreenPallete(5))
+        Assert.Equal({4UI, 2UI}, map.LODMapWidths.Take(2))
+        Assert.Equal({3UI, 1UI}, map.LODMapHeights.Take(2))
+        Assert.Equal(New Object() {7UI, 127.5F, 37.25F}, New Object() {map.flags, map.baseLong, map.baseLat})
+        File.Delete(path)
+    End Sub
+
+    <Fact>
+    Public Sub ReadTheaterDotMapFileShortFileKeepsDefaultsMissingFileGivesDefaultPalettes()
+        Dim path As String = IO.Path.GetTempFileName()
+        File.WriteAllBytes(path, MapBytes().Take(&H42C).ToArray())
+        Dim map = New TheaterDotMapFileReader().ReadTheaterDotMapFile(path)
+        Assert.Equal(1UI, map.LODMapHeights(1))
+        Assert.Equal(New Object() {0UI, 119.114876F, 33.775917F}, New Object() {map.flags, map.baseLong, map.baseLat})
+        File.Delete(path)
+        map = New TheaterDotMapFileReader().ReadTheaterDotMapFile(path)
+        Assert.Equal(256, map.Pallete.Length)
+        Assert.Equal(256, map.GreenPallete.Length)
+        Assert.Null(map.LODMapWidths)
+    End Sub
+
+    ' LOD 2 of a 2x2-block map, 100 ft between L0 posts (400 ft at LOD 2). The O records list the
+    ' blocks in reverse order, so each post is found only through its block's offset.
+    ' Post (col, row) has elevation 10 * col + 100 * row.
+    <Fact>
+    Public Sub CalculateTerrainHeightInterpolatesFourPostsAndClampsAtTheMapEdge()
+        Dim db As New TerrainDB
+        Dim calc As New TerrainHeightCalculator
+        Assert.Equal(0.0F, calc.CalculateTerrainHeight(1000, 1000, db))
+
+        db.TheaterDotMap.FeetBetweenL0Posts = 100
+        db.TheaterDotMap.LODMapWidths = {0UI, 0UI, 2UI}
+        db.TheaterDotMap.LODMapHeights = {0UI, 0UI, 2UI}
+        ReDim db.TheaterDotLxFiles(2)
+        With db.TheaterDotLxFiles(2)
+            .LoDLevel = 2
+            .LRecordSizeBytes = 10
+            ReDim .O(3), .L(1023)
+            For block As Integer = 0 To 3
+                .O(block).LRecordStartingOffset = CUInt((3 - block) * 2560)
+            Next
+            For col As Integer = 0 To 31
+                For row As Integer = 0 To 31
+                    .L((3 - ((row \ 16) * 2 + col \ 16)) * 256 + (row Mod 16) * 16 + col Mod 16).Elevation = CShort(10 * col + 100 * row)
+                Next
+            Next
+        End With
+
+        ' Between posts 15/16 east and 15/16 north, one in each of the four blocks.
+        Assert.Equal(1730.0, calc.CalculateTerrainHeight(15.75F * 400, 15.5F * 400, db), 2)
+        ' Past the east edge: the posts east of column 31 are clamped back to it.
+        Assert.Equal(560.0, calc.CalculateTerrainHeight(2.5F * 400, 50 * 400, db), 2)
+    End Sub
+
+End Class
