@@ -1,6 +1,7 @@
 Imports System.Drawing
 Imports System.IO
 Imports DorveTo.DorveTo.Terrain
+Imports DorveTo.DorveTo.Terrain.Structs.FlatteningData
 Imports Xunit
 
 Public Class TerrainTests
@@ -77,6 +78,30 @@ Public Class TerrainTests
         Assert.Equal(1730.0, calc.CalculateTerrainHeight(15.75F * 400, 15.5F * 400, db), 2)
         ' Past the east edge: the posts east of column 31 are clamped back to it.
         Assert.Equal(560.0, calc.CalculateTerrainHeight(2.5F * 400, 50 * 400, db), 2)
+    End Sub
+
+    <Fact>
+    Public Sub ElevationFlatWrittenIsReadBack()
+        Dim path As String = IO.Path.GetTempFileName()
+        Dim flats(1) As Flattening
+        flats(0) = New Flattening With {.CampID = 12, .Name = "Kunsan", .Elevation = 30, .numLoc = 2, .Locations = {New Point(1, 2), New Point(3, 4)},
+            .numSoft1 = 1, .LocSoft1 = {New Point(5, 6)}, .LocSoft2 = {}, .numSoft3 = 1, .LocSoft3 = {New Point(7, 8)}}
+        flats(1) = New Flattening With {.CampID = 13, .Name = "Osan", .Elevation = -2, .Locations = {}, .LocSoft1 = {}, .LocSoft2 = {}, .LocSoft3 = {}}
+        Dim tf As New TerrainFlattening
+        Assert.True(tf.WriteElevationFlat(path, flats, 4))
+
+        Dim ver As Short
+        Dim back = tf.ReadElevationFlat(path, ver)
+        Assert.Equal(4S, ver)
+        Assert.Equal(2, back.Length)
+        For f As Integer = 0 To 1
+            Assert.Equal(New Object() {flats(f).CampID, New String(flats(f).Name), flats(f).Elevation, flats(f).numSoft2}, New Object() {back(f).CampID, New String(back(f).Name), back(f).Elevation, back(f).numSoft2})
+            Assert.Equal(flats(f).Locations, back(f).Locations)
+            Assert.Equal(flats(f).LocSoft1, back(f).LocSoft1)
+            Assert.Equal(flats(f).LocSoft3, back(f).LocSoft3)
+        Next
+        File.Delete(path)
+        Assert.Null(tf.ReadElevationFlat(path, ver))
     End Sub
 
 End Class
