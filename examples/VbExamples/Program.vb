@@ -1,13 +1,16 @@
 ' Examples of the VB libraries, the mode chosen by the first argument:
 '   location   TORSATRALocation: the simulator installs in the registry, the version key, folder, build and theatre.
+'   table      DorveTo: loads a weapon table (falcon4.wcd or falcon4_wcd.xml), prints its records, saves it as XML.
 Module Program
 
     Sub Main(ByVal args() As String)
         Select Case If(args.Length > 0, args(0), "")
             Case "location"
                 Location()
+            Case "table"
+                Table(args.Skip(1).ToArray)
             Case Else
-                Console.WriteLine("Usage: VbExamples.exe location")
+                Console.WriteLine("Usage: VbExamples.exe location | table <falcon4.wcd | falcon4_wcd.xml> [out.xml]")
         End Select
     End Sub
 
