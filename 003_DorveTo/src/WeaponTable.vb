@@ -196,10 +196,10 @@ Public Class WeaponTable
             TempWCD.Collective = Buffer.GetByte(Data, idx) : idx += 1
             TempWCD.BulletBits = Buffer.GetByte(Data, idx) : idx += 1
 
-            ' BulletBits packs two 4-bit values. Example: 45 gives BulletTTL 45 And 15 = 13 and
-            ' BulletVelocity 45 >> 4 = 2; WriteWCD rebuilds 2 << 4 Or 13 = 45.
-            TempWCD.BulletTTL = CByte(TempWCD.BulletBits And 15)
-            TempWCD.BulletVelocity = TempWCD.BulletBits >> 4
+            ' BulletBits packs two values, TTL in bits 0 to 2 and velocity above. Example: 45 gives
+            ' BulletTTL 45 And 7 = 5 and BulletVelocity 45 >> 3 = 5; WriteWCD rebuilds 5 << 3 Or 5 = 45.
+            TempWCD.BulletTTL = CByte(TempWCD.BulletBits And 7)
+            TempWCD.BulletVelocity = TempWCD.BulletBits >> 3
 
             TempWCD.Rackgroup = BitConverter.ToInt16(Data, idx) : idx += 2
             TempWCD.Weight = BitConverter.ToUInt16(Data, idx) : idx += 2
@@ -318,9 +318,9 @@ Public Class WeaponTable
         Array.Resize(byteArray, byteArray.Length + 1)
         byteArray(idx) = Convert.ToByte(WCD.Collective) : idx += 1
 
-        ' The packed result must stay within 0 to 255 for Convert.ToByte below: velocity 15 with
-        ' TTL 15 gives 255, while velocity 16 gives 256 and throws.
-        WCD.BulletBits = CShort(WCD.BulletVelocity << 4)
+        ' The packed result must stay within 0 to 255 for Convert.ToByte below: velocity 31 with
+        ' TTL 7 gives 255, while velocity 32 gives 256 and throws.
+        WCD.BulletBits = CShort(WCD.BulletVelocity << 3)
         WCD.BulletBits = WCD.BulletBits Or WCD.BulletTTL
 
         Array.Resize(byteArray, byteArray.Length + 1)
@@ -517,9 +517,9 @@ Public Class WeaponTable
                     End If
                     ' BulletBits is rebuilt after every element from the current BulletVelocity
                     ' and BulletTTL, so it holds the final packing once the record ends. For
-                    ' example, velocity 2 and TTL 13 give 2 << 4 Or 13 = 45.
+                    ' example, velocity 5 and TTL 5 give 5 << 3 Or 5 = 45.
                     If c > 0 Then
-                        WCD(c - 1).BulletBits = CShort(WCD(c - 1).BulletVelocity << 4)
+                        WCD(c - 1).BulletBits = CShort(WCD(c - 1).BulletVelocity << 3)
                         WCD(c - 1).BulletBits = WCD(c - 1).BulletBits Or WCD(c - 1).BulletTTL
                     End If
                 End If
@@ -662,7 +662,7 @@ Public Class WeaponTable
                         End If
                     End If
                     If c > 0 Then
-                        WCD.BulletBits = CShort(WCD.BulletVelocity << 4)
+                        WCD.BulletBits = CShort(WCD.BulletVelocity << 3)
                         WCD.BulletBits = WCD.BulletBits Or WCD.BulletTTL
                     End If
                 End If

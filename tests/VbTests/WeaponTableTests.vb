@@ -64,7 +64,7 @@ Public Class WeaponTableTests
     Private Shared Function Weapon(ByVal index As Short, ByVal name As String, ByVal ttl As Byte, ByVal velocity As Short) As F4Structs.WeaponClassDataType
         Return New F4Structs.WeaponClassDataType With {.Index = index, .Strength = 900, .DamageType = 2, .Range = 12, .Flags = &H101,
             .Name = name.ToCharArray, .HitChance = {0, 10, 20, 30, 40, 50, 60, 70}, .FireRate = 1, .Rariety = 90, .GuidanceFlags = 3,
-            .Collective = 1, .BulletTTL = ttl, .BulletVelocity = velocity, .BulletBits = CShort((velocity << 4) Or ttl),
+            .Collective = 1, .BulletTTL = ttl, .BulletVelocity = velocity, .BulletBits = CShort((velocity << 3) Or ttl),
             .BulletRoundsPerSec = 100, .BulletDispersion = 4, .SimDataIdx = 7, .Weight = 190, .DragIndex = 5, .BlastRadius = 30,
             .RadarType = 2, .Rackgroup = 3, .MaxAlt = 50, .MinAlt = 0, .FuelCapacity = 900, .NumChaffs = 900, .EcmStrength = 900, .numFlares = 30}
     End Function
@@ -72,9 +72,9 @@ Public Class WeaponTableTests
     <Fact>
     Public Sub WeaponTableSavesAndLoads()
         Dim t As New WeaponTable
-        ' TTL 8 and 13 use bit 3 of the packed bullet byte, which velocity must not share.
+        ' Velocity starts at bit 3 of the packed bullet byte, above the TTL's three bits.
         RoundTrip("falcon4_wcd.xml", "falcon4.wcd", AddressOf t.LoadWCD, Function(w As F4Structs.WeaponClassDataType(), f As String, ByRef x As Boolean) t.SaveWCD(w, f, x, 36, 21419),
-                  {Weapon(1, "AIM-9M", 8, 0), Weapon(2, "M61 Vulcan 20mm", 13, 15)}, {},
+                  {Weapon(1, "AIM-9M", 7, 1), Weapon(2, "M61 Vulcan 20mm", 5, 31)}, {},
                   "FuelCapacity", "NumChaffs", "EcmStrength", "numFlares")
     End Sub
 End Class
