@@ -7,19 +7,19 @@ Imports Xunit
 ' settings file, so the program folder's one is left alone.
 Public Class WeatherCommanderTests
 
-    Private Shared Function Member(ByVal f As fclsMain, ByVal name As String) As Object
+    Friend Shared Function Member(ByVal f As fclsMain, ByVal name As String) As Object
         Return GetType(fclsMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
     End Function
 
-    Private Shared Sub SetMember(ByVal f As fclsMain, ByVal name As String, ByVal value As Object)
+    Friend Shared Sub SetMember(ByVal f As fclsMain, ByVal name As String, ByVal value As Object)
         GetType(fclsMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, value)
     End Sub
 
-    Private Shared Sub Run(ByVal f As fclsMain, ByVal method As String)
+    Friend Shared Sub Run(ByVal f As fclsMain, ByVal method As String)
         GetType(fclsMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
     End Sub
 
-    Private Shared Function Status(ByVal f As fclsMain, ByVal item As String) As String
+    Friend Shared Function Status(ByVal f As fclsMain, ByVal item As String) As String
         Return CType(f.Controls("StatusStrip1"), StatusStrip).Items(item).Text
     End Function
 
