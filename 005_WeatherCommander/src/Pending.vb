@@ -15,11 +15,3 @@ Partial Public Class fclsMain
     End Sub
 
 End Class
-
-Public Class fclsMovement
-    Inherits System.Windows.Forms.Form
-
-    Public m_MoveDir As Integer
-    Public m_MoveSpd As Integer
-
-End Class

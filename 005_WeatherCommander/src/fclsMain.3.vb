@@ -230,7 +230,7 @@ Partial Public Class fclsMain
 
     End Sub
 
-    Private Sub mnuFalconLoc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFalconLoc.Click
+    Private Sub mnuFalconLoc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFalconLoc.Click, btnFalconLoc.Click
         SelFalconLoc()
         Exit Sub
     End Sub
@@ -339,7 +339,7 @@ Partial Public Class fclsMain
         basics.Map_Wind_Speed = Map_Wind_Speed
         basics.Map_StratusZ_Fair = Map_StratusZ_Fair
         basics.Map_StratusZ_Incl = Map_StratusZ_Incl
-        basics.Map_ContrailLayer = Map_ContrailLayer
+        basics.Map_ContrailLayer = Map_ContrailLayer.Clone()
 
         ' The values were copied into the dialog above. They are copied back only on OK, so Cancel
         ' leaves the map values untouched.
@@ -763,9 +763,9 @@ Partial Public Class fclsMain
             If System.IO.File.Exists(FalconLocation) Then
 
                 ' LastIndexOf is 0-based while Mid is 1-based, so taking pos characters stops just
-                ' before the last backslash. Example: "C:\Falcon TORSATRA\Launcher.exe" gives pos 13
+                ' before the last separator. Example: "C:\Falcon TORSATRA\Launcher.exe" gives pos 13
                 ' and the folder "C:\Falcon TORSATRA", with no trailing backslash.
-                Dim pos As Integer = FalconLocation.LastIndexOf("\")
+                Dim pos As Integer = FalconLocation.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
                 Try
                     strFalconDir = Mid(FalconLocation, 1, pos)

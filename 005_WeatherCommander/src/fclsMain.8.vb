@@ -431,13 +431,13 @@ Partial Public Class fclsMain
 
     Private Sub GetShift(ByVal min As UInteger, ByVal MoveDir As Integer, ByVal MoveSpd As Integer,
                               ByRef X As Integer, ByRef Y As Integer)
-        ' Wind speed / 60 gives a per-minute distance, and NM_TO_FT turns it into feet. CInt
+        ' Speed / 60 gives a per-minute distance, and NM_TO_FT turns it into feet. CInt
         ' rounds that per-minute figure before it is multiplied by min, so the rounding error
         ' grows with min.
-        Dim Dist As Integer = CType(CInt(Map_Wind_Speed / 60 * CampaignLib.NM_TO_FT) * min, Integer)
-        X = CInt(Cos(Map_Wind_Heading * CampaignLib.DTR) * Dist)
+        Dim Dist As Integer = CType(CInt(MoveSpd / 60 * CampaignLib.NM_TO_FT) * min, Integer)
+        X = CInt(Cos(MoveDir * CampaignLib.DTR) * Dist)
         ' Y is negated, so a positive sine gives a negative Y shift.
-        Y = CInt(Sin(Map_Wind_Heading * CampaignLib.DTR) * Dist * -1)
+        Y = CInt(Sin(MoveDir * CampaignLib.DTR) * Dist * -1)
     End Sub
 
     ''' <summary>

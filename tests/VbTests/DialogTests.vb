@@ -1,0 +1,191 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports WeatherCommander
+Imports Xunit
+Imports W = VbTests.WeatherCommanderTests
+
+' The main window's dialogs, animation and closing. A modal dialog blocks the test, so OnDialog answers it from a
+' timer that ticks in the dialog's own message loop.
+Public Class DialogTests
+
+    Private Shared Sub OnDialog(ByVal answer As Action(Of Form))
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal)
+                               If d Is Nothing Then Return
+                               t.Dispose()
+                               answer(d)
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Function Invoke(ByVal f As fclsMain, ByVal method As String, ByVal ParamArray args() As Object) As Object()
+        GetType(fclsMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+        Return args
+    End Function
+
+    Private Shared Function Find(ByVal f As Form, ByVal name As String) As Object
+        Return f.Controls.Find(name, True)(0)
+    End Function
+
+    ''' <summary>Shows the main window on the stand-in install and waits until Shown has set the theatre's cells.</summary>
+    Private Shared Function Started(ByVal ini As String) As fclsMain
+        Dim f As New fclsMain
+        W.SetMember(f, "SetupFileName", ini)
+        f.Show()
+        Dim until As Date = Now.AddSeconds(30)
+        Do While W.Member(f, "CELLSIZE") = 0 And Now < until
+            Application.DoEvents()
+        Loop
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' A new 6 x 6 map (CreateNewMapData) with the Org grids OpenFile keeps for the animation, here a known
+    ''' weather type grid 10 * (row + 1) + column.
+    ''' </summary>
+    Private Shared Function SmallMap(ByVal f As fclsMain) As Integer(,)
+        W.SetMember(f, "TheaterXCells", 6)
+        W.SetMember(f, "TheaterYCells", 6)
+        W.Run(f, "CreateNewMapData")
+        Dim org(6, 6) As Integer
+        For a As Integer = 0 To 5
+            For b As Integer = 0 To 5
+                org(a, b) = 10 * (a + 1) + b
+            Next
+        Next
+        W.SetMember(f, "WeatherTypeOrg", org)
+        W.SetMember(f, "PressureOrg", New Integer(6, 6) {})
+        W.SetMember(f, "TemperatureOrg", New Single(6, 6) {})
+        W.SetMember(f, "WindSpeedOrg", New Single(6, 6) {})
+        W.SetMember(f, "WindHeadingOrg", New Single(6, 6) {})
+        W.SetMember(f, "WindSpeedOrgNew", New Single(6, 6, 9) {})
+        W.SetMember(f, "WindHeadingOrgNew", New Single(6, 6, 9) {})
+        Return org
+    End Function
+
+    <Fact>
+    Public Sub MovementDialogOkSetsTheMovementAndCancelKeepsIt()
+        Dim f As New fclsMain
+        OnDialog(Sub(d)
+                     CType(Find(d, "trbMoveSpd"), TrackBar).Value = 25
+                     Find(d, "dlcMoveDir").Level = 90
+                     CType(d.AcceptButton, Button).PerformClick()
+                 End Sub)
+        Invoke(f, "btnSetMove_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Dir: 90 Spd: 25", CType(Find(f, "lblMovement"), Label).Text)
+
+        Dim shownSpd, shownDir As Integer
+        OnDialog(Sub(d)
+                     shownSpd = CType(Find(d, "trbMoveSpd"), TrackBar).Value
+                     shownDir = Find(d, "dlcMoveDir").Level
+                     CType(Find(d, "trbMoveSpd"), TrackBar).Value = 40
+                     CType(d.CancelButton, Button).PerformClick()
+                 End Sub)
+        Invoke(f, "btnSetMove_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({25, 90}, {shownSpd, shownDir})
+        Assert.Equal({90, 25}, {CInt(W.Member(f, "MoveDir")), CInt(W.Member(f, "MoveSpd"))})
+        Assert.Equal("Dir: 90 Spd: 25", CType(Find(f, "lblMovement"), Label).Text)
+    End Sub
+
+    <Fact>
+    Public Sub ShiftMovesTheGridBySetDirectionAndSpeedNotByTheMapWind()
+        Dim f As New fclsMain
+        W.Run(f, "SetTheaterCells")
+        Dim org = SmallMap(f)
+        W.SetMember(f, "Map_Wind_Heading", 90)
+        W.SetMember(f, "Map_Wind_Speed", 20.0F)
+        ' 60 kt for 19 minutes heading 0: 19 NM = 115444 ft along X, about 2 cells of 56927 ft.
+        Dim shift = Invoke(f, "GetShift", 19UI, 0, 60, 0, 0)
+        Assert.Equal({115444, 0}, {CInt(shift(3)), CInt(shift(4))})
+        Invoke(f, "ShiftAllCells", CInt(shift(3) / W.Member(f, "CELLSIZE")), 0)
+        Dim grid(,) As Integer = W.Member(f, "WeatherType")
+        Assert.Equal({22, 23, 24, 25, 20, 21}, Enumerable.Range(0, 6).Select(Function(b) grid(1, b)))
+        Assert.Equal(org(5, 2), grid(5, 0))
+    End Sub
+
+    <Fact>
+    Public Sub AnimationDriftsTheWeatherUntilStopped()
+        Dim ini As String = IO.Path.GetTempFileName()
+        Dim f As fclsMain = Started(ini)
+        Dim org = SmallMap(f)
+        W.SetMember(f, "MoveDir", 0)
+        W.SetMember(f, "MoveSpd", 50)
+        Dim btn As Button = Find(f, "btnAnimation")
+        btn.Enabled = True
+        btn.PerformClick()
+        Dim grid(,) As Integer = W.Member(f, "WeatherType")
+        Dim until As Date = Now.AddSeconds(60)
+        Do While grid(0, 0) <= org(0, 0) And Now < until
+            Application.DoEvents()
+        Loop
+        btn.PerformClick()
+        Dim worker As System.ComponentModel.BackgroundWorker = W.Member(f, "_bgwAnim")
+        Do While worker.IsBusy And Now < until
+            Application.DoEvents()
+        Loop
+        Assert.False(worker.IsBusy)
+        Assert.Equal("Run Animation", btn.Text)
+        ' Heading 0 moves along the second index only: every row is the original shifted by the same k cells.
+        Dim k As Integer = grid(0, 0) - org(0, 0)
+        Assert.InRange(k, 1, 5)
+        For a As Integer = 0 To 5
+            For b As Integer = 0 To 5
+                Assert.Equal(org(a, (b + k) Mod 6), grid(a, b))
+            Next
+        Next
+        f.Close()
+        IO.File.Delete(ini)
+    End Sub
+
+    <Fact>
+    Public Sub WindFlagsAndBasicsOpenAndCloseAndOnlyBasicsOkCopiesBack()
+        Dim f As New fclsMain
+        Dim chart As Drawing.Image = Nothing
+        OnDialog(Sub(d)
+                     chart = d.BackgroundImage
+                     d.Close()
+                 End Sub)
+        Invoke(f, "picWindSpeed_Click", Nothing, EventArgs.Empty)
+        Assert.NotNull(chart)
+
+        W.SetMember(f, "Map_ContrailLayer", New Integer() {30000, 30000, 30000, 30000})
+        OnDialog(Sub(d)
+                     CType(Find(d, "trbMoveSpd"), TrackBar).Value = 30
+                     CType(Find(d, "btnClayerDefault"), Button).PerformClick()
+                     CType(Find(d, "btnCancel"), Button).PerformClick()
+                 End Sub)
+        Invoke(f, "btnBasicData_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(0.0F, CSng(W.Member(f, "Map_Wind_Speed")))
+        Assert.Equal({30000, 30000, 30000, 30000}, CType(W.Member(f, "Map_ContrailLayer"), Integer()))
+
+        OnDialog(Sub(d)
+                     CType(Find(d, "trbMoveSpd"), TrackBar).Value = 30
+                     CType(Find(d, "btnClayerDefault"), Button).PerformClick()
+                     CType(Find(d, "btnOK"), Button).PerformClick()
+                 End Sub)
+        Invoke(f, "btnBasicData_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(30.0F, CSng(W.Member(f, "Map_Wind_Speed")))
+        Assert.Equal({34000, 28000, 25000, 20000}, CType(W.Member(f, "Map_ContrailLayer"), Integer()))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithAChangeSavesTheMapWhenToldYes()
+        Dim ini As String = IO.Path.GetTempFileName()
+        Dim map As String = ini & ".fmap"
+        Dim f As fclsMain = Started(ini)
+        SmallMap(f)
+        W.SetMember(f, "MapFileName", map)
+        W.SetMember(f, "FileExtension", ".fmap")
+        W.SetMember(f, "blnNeedSave", True)
+        IO.File.Delete(ini)
+        OnDialog(Sub(d) d.DialogResult = DialogResult.Yes)
+        f.Close()
+        ' Version 8 on the stand-in's build: 44 header bytes and 120 per cell.
+        Assert.Equal(44 + 120 * 36, New IO.FileInfo(map).Length)
+        Assert.True(IO.File.Exists(ini))
+        IO.File.Delete(map)
+        IO.File.Delete(ini)
+    End Sub
+
+End Class
