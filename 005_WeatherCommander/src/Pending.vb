@@ -10,10 +10,6 @@ Partial Public Class fclsMain
         Throw New NotImplementedException("Reading .map files (issue 10)")
     End Function
 
-    Private Sub SaveWx()
-        Throw New NotImplementedException("File > Save WX map (issue 11)")
-    End Sub
-
 End Class
 
 Public Class fclsMovement

@@ -717,7 +717,7 @@ Partial Public Class fclsMain
         lblFogEndValue.BackColor = Colors.GetFogEndColor(trbFogEnd.Value / 10, TransP)
     End Sub
 
-    Private Sub trbFogZ_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub trbFogZ_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles trbFogZ.ValueChanged
         lblFogZ.Text = trbFogZ.Value * 100
     End Sub
 

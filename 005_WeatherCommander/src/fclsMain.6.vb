@@ -564,6 +564,28 @@ Partial Public Class fclsMain
 
     End Sub
 
+    ''' <summary>
+    ''' Saves the picture of the map with the current layer, at the background's own size, as a PNG
+    ''' file under the name the user picks. The map's own name with .png is offered first.
+    ''' </summary>
+    Private Sub SaveWx()
+        Dim dlgSaveWx As SaveFileDialog = New System.Windows.Forms.SaveFileDialog
+
+        With dlgSaveWx
+            .InitialDirectory = MissionPath
+            .FileName = Path.ChangeExtension(MapFileName, ".png")
+            .DefaultExt = ".png"
+            .Filter = "png|*.png"
+        End With
+
+        If dlgSaveWx.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            Using bmpWx As Bitmap = Map1.GetImage()
+                bmpWx.Save(dlgSaveWx.FileName, Imaging.ImageFormat.Png)
+            End Using
+        End If
+
+    End Sub
+
 #End Region
 
 #Region "Form and Control Events"
