@@ -44,3 +44,6 @@ mkdir -p $T install/Data/Campaign
 printf '%s\n' 'theaterdefinition\korea.tdf' > $T/theater.lst
 printf '%s\n' 'name Korea KTO' 'campaigndir Campaign' 'terraindir Terrdata\korea' 'artdir Art' 'objectdir Objects' > $T/korea.tdf
 write_tac install/Data/Campaign/te_new.tac
+# The campaign save folder as the program spells it (data\campaign\SAVE; names match in case here), where new maps
+# go until a map is opened.
+mkdir -p install/data/campaign/SAVE

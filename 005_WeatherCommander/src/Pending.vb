@@ -2,14 +2,6 @@
 ' They are here only so that fclsMain compiles and starts; each is removed when its issue writes it.
 Partial Public Class fclsMain
 
-    Private Sub NewMap()
-        Throw New NotImplementedException("File > New fMap (issue 10)")
-    End Sub
-
-    Private Function ReadMMapData(ByVal fileName As String) As Integer
-        Throw New NotImplementedException("Reading .map files (issue 10)")
-    End Function
-
     Private Sub SaveWx()
         Throw New NotImplementedException("File > Save WX map (issue 11)")
     End Sub

@@ -482,7 +482,7 @@ Partial Public Class fclsMain
     End Sub
     ''' <summary>
     ''' Rebuilds the recent list with the last file on top. Nothing changes if it is already in slot
-    ''' 0; SetRecentFile still runs to refresh the menu.
+    ''' 0 or is no .fmap; SetRecentFile still runs to refresh the menu.
     ''' </summary>
     Private Sub UpdateRecent()
         ' VB array bounds are upper indexes, so these hold 13 slots, one more than the twelve
@@ -492,12 +492,12 @@ Partial Public Class fclsMain
         Array.Clear(arrExt, 0, arrExt.Length)
         Array.Clear(arrTmpRecent, 0, arrTmpRecent.Length)
 
-        If strLastFile <> arrRecentList(0) Then
-            ' Only recent entries that end in ".fmap" (any case) and still exist are kept. The old
-            ' slot 0 is included, so it moves down rather than being lost.
+        If strLastFile <> arrRecentList(0) And LCase(IO.Path.GetExtension(strLastFile)) = ".fmap" Then
+            ' Only recent entries that end in ".fmap" (any case), still exist and are not the last
+            ' file are kept. The old slot 0 is included, so it moves down rather than being lost.
             For i As Integer = 0 To arrRecentList.Length - 1
                 If LCase(IO.Path.GetExtension(arrRecentList(i))) = ".fmap" Then
-                    If IO.File.Exists(arrRecentList(i)) = True Then
+                    If IO.File.Exists(arrRecentList(i)) = True And arrRecentList(i) <> strLastFile Then
                         arrExt(i) = arrRecentList(i)
                     Else
                         arrExt(i) = ""

@@ -149,7 +149,7 @@ Partial Public Class fclsMain
             .InitialDirectory = MissionPath
             .FileName = strLastFile
             .DefaultExt = FileExtension
-            .Filter = "fmap|*.fmap"
+            .Filter = "fmap|*.fmap|map|*.map"
             If FileExtension = ".fmap" Then
                 .FilterIndex = 1
             Else
@@ -196,7 +196,7 @@ Partial Public Class fclsMain
             .InitialDirectory = MissionPath
             .FileName = MapFileName
             .DefaultExt = FileExtension
-            .Filter = "fmap|*.fmap"
+            .Filter = "map|*.map|fmap|*.fmap"
             If FileExtension = ".map" Then
                 .FilterIndex = 1
             ElseIf FileExtension = ".fmap" Then

@@ -689,52 +689,7 @@ Partial Public Class fclsMain
     ElseIf retval = 5 Then
       MessageBox.Show("File does not exists or might be blocked by a different program.", "Map Load error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     ElseIf retval <> 1 And retval <> 2 Then
-      If Not IsNothing(bitThrMap) Then
-        Map1.InitalizeImage(bitThrMap)
-      Else
-        MessageBox.Show("No background map loaded. Use load own background to load a map")
-      End If
-
-      blnMapLoaded = True
-      mnuSave.Enabled = True
-      mnuSaveAs.Enabled = True
-      mnuSaveWXMap.Enabled = True
-      blnNeedSave = False
-      btnAnimation.Enabled = True
-      btnSetMove.Enabled = True
-
-
-      ' Original values are kept for editing and animation. The bounds are inclusive upper
-      ' indices, so each dimension gets one more element than XCELLS or YCELLS; the third
-      ' dimension holds 10 wind layers (0 to 9).
-      WeatherTypeOrg = New Integer(XCELLS, YCELLS) {}
-      PressureOrg = New Integer(XCELLS, YCELLS) {}
-      TemperatureOrg = New Single(XCELLS, YCELLS) {}
-      WindSpeedOrgNew = New Single(XCELLS, YCELLS, 9) {}
-      WindHeadingOrgNew = New Single(XCELLS, YCELLS, 9) {}
-      WindSpeedOrg = New Single(XCELLS, YCELLS) {}
-      WindHeadingOrg = New Single(XCELLS, YCELLS) {}
-
-      For y As Integer = 0 To (XCELLS - 1)
-        For x As Integer = 0 To (YCELLS - 1)
-          WeatherTypeOrg(x, y) = WeatherType(x, y)
-          PressureOrg(x, y) = Pressure(x, y)
-          TemperatureOrg(x, y) = Temperature(x, y)
-          ' Only one wind format is copied: ten layered values per cell when MinorPart is at least
-          ' 34 and Build is above 17665, otherwise a single value. The other pair of arrays stays
-          ' all zero.
-          If (MinorPart >= 34 And Build > 17665) Then
-            For i As Integer = 0 To 9
-              WindHeadingOrgNew(x, y, i) = WindHeadingNew(x, y, i)
-              WindSpeedOrgNew(x, y, i) = WindSpeedNew(x, y, i)
-            Next
-          Else
-            WindHeadingOrg(x, y) = WindHeading(x, y)
-            WindSpeedOrg(x, y) = WindSpeed(x, y)
-          End If
-        Next
-      Next
-
+      ShowMap()
     End If
     Text = strProgramName & " - " & MapFileName
 #End Region
@@ -742,6 +697,58 @@ Partial Public Class fclsMain
     Me.Cursor = Cursors.Arrow
     UpdateRecent()
     SaveSetup()
+  End Sub
+
+  ''' <summary>
+  ''' What follows a good read, and a new map: the grids go to the cells, the save menus and the
+  ''' animation are enabled and the original values are kept.
+  ''' </summary>
+  Private Sub ShowMap()
+    If Not IsNothing(bitThrMap) Then
+      Map1.InitalizeImage(bitThrMap)
+    Else
+      MessageBox.Show("No background map loaded. Use load own background to load a map")
+    End If
+
+    blnMapLoaded = True
+    mnuSave.Enabled = True
+    mnuSaveAs.Enabled = True
+    mnuSaveWXMap.Enabled = True
+    blnNeedSave = False
+    btnAnimation.Enabled = True
+    btnSetMove.Enabled = True
+
+
+    ' Original values are kept for editing and animation. The bounds are inclusive upper
+    ' indices, so each dimension gets one more element than XCELLS or YCELLS; the third
+    ' dimension holds 10 wind layers (0 to 9).
+    WeatherTypeOrg = New Integer(XCELLS, YCELLS) {}
+    PressureOrg = New Integer(XCELLS, YCELLS) {}
+    TemperatureOrg = New Single(XCELLS, YCELLS) {}
+    WindSpeedOrgNew = New Single(XCELLS, YCELLS, 9) {}
+    WindHeadingOrgNew = New Single(XCELLS, YCELLS, 9) {}
+    WindSpeedOrg = New Single(XCELLS, YCELLS) {}
+    WindHeadingOrg = New Single(XCELLS, YCELLS) {}
+
+    For y As Integer = 0 To (XCELLS - 1)
+      For x As Integer = 0 To (YCELLS - 1)
+        WeatherTypeOrg(x, y) = WeatherType(x, y)
+        PressureOrg(x, y) = Pressure(x, y)
+        TemperatureOrg(x, y) = Temperature(x, y)
+        ' Only one wind format is copied: ten layered values per cell when MinorPart is at least
+        ' 34 and Build is above 17665, otherwise a single value. The other pair of arrays stays
+        ' all zero.
+        If (MinorPart >= 34 And Build > 17665) Then
+          For i As Integer = 0 To 9
+            WindHeadingOrgNew(x, y, i) = WindHeadingNew(x, y, i)
+            WindSpeedOrgNew(x, y, i) = WindSpeedNew(x, y, i)
+          Next
+        Else
+          WindHeadingOrg(x, y) = WindHeading(x, y)
+          WindSpeedOrg(x, y) = WindSpeed(x, y)
+        End If
+      Next
+    Next
   End Sub
 
 #End Region

@@ -394,6 +394,17 @@ Partial Public Class fclsMain
         Next X
 
 
+        SetFileVersion()
+
+
+        ReadFMapData = -1
+    End Function
+
+
+    ''' <summary>
+    ''' Raises the version read to the one the running build writes.
+    ''' </summary>
+    Private Sub SetFileVersion()
         ' After loading, the version is raised to the one matching the running build. The label
         ' then shows both, for example "File Version: 7 (5)". Builds matching no branch keep the
         ' version read.
@@ -412,11 +423,7 @@ Partial Public Class fclsMain
         Else
             lblFileVersion.Text = "File Version: " + CStr(FileVersion) + " (" & oldFileVersion & ")" & ExtraSpace
         End If
-
-
-        ReadFMapData = -1
-    End Function
-
+    End Sub
 
     ''' <summary>
     ''' Every grid the display, editor and writers read is made anew at the theatre's cell counts,
@@ -442,6 +449,22 @@ Partial Public Class fclsMain
         Map_Wind_Speed = 0
         Map_StratusZ_Fair = 0
         Map_StratusZ_Incl = 0
+    End Sub
+
+    ''' <summary>
+    ''' File > New fMap: the name asked for becomes an .fmap in the mission folder, which is the
+    ''' install's campaign save folder until a map is opened, and the default map is shown as an
+    ''' opened one is.
+    ''' </summary>
+    Private Sub NewMap()
+        Dim frmNewMap As New fclsNewMap
+        If frmNewMap.ShowDialog() <> DialogResult.OK Then Exit Sub
+        If MissionPath = "" Then MissionPath = strFalconDir & "\data\campaign\SAVE\"
+        MapFileName = MissionPath & frmNewMap.fName & ".fmap"
+        FileExtension = ".fmap"
+        CreateNewMapData()
+        ShowMap()
+        Text = strProgramName & " - " & MapFileName
     End Sub
 
     ''' <summary>
@@ -584,7 +607,7 @@ Partial Public Class fclsMain
             Array.Clear(CumulusBase, 0, CumulusBase.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
-                    CumulusBase(Y, X) = -8000
+                    CumulusBase(Y, X) = 8000
                 Next Y
             Next X
 

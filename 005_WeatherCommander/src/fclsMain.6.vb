@@ -91,9 +91,10 @@ Partial Public Class fclsMain
         strNew = strNew & "#" & vbCrLf
         strNew = strNew & "# WINDSPEED" & vbCrLf
         strNew = strNew & "#" & vbCrLf
+        ' Builds with layered wind paint only the layered grids, so their ground level is written.
         For x As Integer = 0 To XCELLS - 1
             For y As Integer = 0 To YCELLS - 1
-                strNew = strNew & WindSpeed(y, x).ToString
+                strNew = strNew & If(MinorPart >= 34 And Build > 17665, WindSpeedNew(y, x, 0), WindSpeed(y, x)).ToString
                 If y <> YCELLS - 1 Then strNew = strNew & vbTab
             Next
             strNew = strNew & vbCrLf
@@ -104,7 +105,7 @@ Partial Public Class fclsMain
         strNew = strNew & "#" & vbCrLf
         For x As Integer = 0 To XCELLS - 1
             For y As Integer = 0 To YCELLS - 1
-                strNew = strNew & WindHeading(y, x).ToString
+                strNew = strNew & If(MinorPart >= 34 And Build > 17665, WindHeadingNew(y, x, 0), WindHeading(y, x)).ToString
                 If y <> YCELLS - 1 Then strNew = strNew & vbTab
             Next
             strNew = strNew & vbCrLf
@@ -579,14 +580,58 @@ Partial Public Class fclsMain
             Text = s
         End If
         blnNeedSave = False
-        ' Save and Save As are both disabled together with clearing the flag.
+        ' Save is disabled together with clearing the flag; Save As stays, as after an open.
         mnuSave.Enabled = False
-        mnuSaveAs.Enabled = False
     End Sub
 
 #End Region
 
 #Region "Read data from .m file"
+
+    ''' <summary>
+    ''' Reads a .map as SaveMFile writes it and returns ReadFMapData's codes. The text holds what a
+    ''' version 0 .fmap holds, so cloud and fog take the defaults ReadFMapData gives a file before
+    ''' version 5 (entry 0 for any other type), and the one wind level is fanned out as it does.
+    ''' </summary>
+    Private Function ReadMMapData(ByVal fileName As String) As Integer
+        If File.Exists(fileName) = False Then Return 5
+        ClearValues()
+        Try
+            arrLines = File.ReadAllLines(fileName)
+        Catch ex As Exception
+            Return 5
+        End Try
+        ' One Nothing line more at the end, where GetWindHeading stops.
+        ReDim Preserve arrLines(arrLines.Length)
+        Try
+            Dim yLine As Integer = GetYCells(arrLines, GetXCells(arrLines, 0) + 1)
+            If yLine < 0 Then Return 4
+            lblXcells.Text = "Cells X: " & XCELLS & ExtraSpace
+            lblYCells.Text = "Cells Y: " & YCELLS & ExtraSpace
+            If (XCELLS <> TheaterXCells) Or (YCELLS <> TheaterYCells) Then Return 2
+            GetWindHeading(arrLines, GetWindSpeed(arrLines, GetTemperature(arrLines, GetPressure(arrLines, GetWeatherType(arrLines, yLine + 1)))))
+        Catch ex As Exception
+            Return 4
+        End Try
+        For x As Integer = 0 To XCELLS - 1
+            For y As Integer = 0 To YCELLS - 1
+                Dim t As Integer = WeatherType(y, x)
+                If t < 1 Or t > 4 Then t = 0
+                CumulusBase(y, x) = {8000, 8000, 5000, 2500, 1000}(t)
+                CumulusDensity(y, x) = {5, 1, 5, 9, 13}(t)
+                CumulusSize(y, x) = {5, 5, 3, 2, 1}(t)
+                HasTowerCumulus(y, x) = If(t = 4, 1, 0)
+                FogEndBelowLayerMapData(y, x) = {30, 80, 30, 10, 5}(t)
+                For i As Integer = 0 To 9
+                    WindSpeedNew(y, x, i) = WindSpeed(y, x) + 2.5F * i
+                    WindHeadingNew(y, x, i) = WindHeading(y, x) + 4.0F * i
+                Next
+            Next
+        Next
+        FileVersion = 0
+        SetFileVersion()
+        Return -1
+    End Function
 
     ''' <summary>
     ''' Sets XCELLS from the first line at or after Start that has no leading "#" and whose first
