@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports WeatherCommander
 Imports Xunit
@@ -19,25 +18,8 @@ Public Class DialogTests
         t.Start()
     End Sub
 
-    Private Shared Function Invoke(ByVal f As fclsMain, ByVal method As String, ByVal ParamArray args() As Object) As Object()
-        GetType(fclsMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
-        Return args
-    End Function
-
     Private Shared Function Find(ByVal f As Form, ByVal name As String) As Object
         Return f.Controls.Find(name, True)(0)
-    End Function
-
-    ''' <summary>Shows the main window on the stand-in install and waits until Shown has set the theatre's cells.</summary>
-    Private Shared Function Started(ByVal ini As String) As fclsMain
-        Dim f As New fclsMain
-        W.SetMember(f, "SetupFileName", ini)
-        f.Show()
-        Dim until As Date = Now.AddSeconds(30)
-        Do While W.Member(f, "CELLSIZE") = 0 And Now < until
-            Application.DoEvents()
-        Loop
-        Return f
     End Function
 
     ''' <summary>
@@ -72,7 +54,7 @@ Public Class DialogTests
                      Find(d, "dlcMoveDir").Level = 90
                      CType(d.AcceptButton, Button).PerformClick()
                  End Sub)
-        Invoke(f, "btnSetMove_Click", Nothing, EventArgs.Empty)
+        W.Run(f, "btnSetMove_Click", Nothing, EventArgs.Empty)
         Assert.Equal("Dir: 90 Spd: 25", CType(Find(f, "lblMovement"), Label).Text)
 
         Dim shownSpd, shownDir As Integer
@@ -82,7 +64,7 @@ Public Class DialogTests
                      CType(Find(d, "trbMoveSpd"), TrackBar).Value = 40
                      CType(d.CancelButton, Button).PerformClick()
                  End Sub)
-        Invoke(f, "btnSetMove_Click", Nothing, EventArgs.Empty)
+        W.Run(f, "btnSetMove_Click", Nothing, EventArgs.Empty)
         Assert.Equal({25, 90}, {shownSpd, shownDir})
         Assert.Equal({90, 25}, {CInt(W.Member(f, "MoveDir")), CInt(W.Member(f, "MoveSpd"))})
         Assert.Equal("Dir: 90 Spd: 25", CType(Find(f, "lblMovement"), Label).Text)
@@ -96,9 +78,10 @@ Public Class DialogTests
         W.SetMember(f, "Map_Wind_Heading", 90)
         W.SetMember(f, "Map_Wind_Speed", 20.0F)
         ' 60 kt for 19 minutes heading 0: 19 NM = 115444 ft along X, about 2 cells of 56927 ft.
-        Dim shift = Invoke(f, "GetShift", 19UI, 0, 60, 0, 0)
+        Dim shift() As Object = {19UI, 0, 60, 0, 0}
+        W.Run(f, "GetShift", shift)
         Assert.Equal({115444, 0}, {CInt(shift(3)), CInt(shift(4))})
-        Invoke(f, "ShiftAllCells", CInt(shift(3) / W.Member(f, "CELLSIZE")), 0)
+        W.Run(f, "ShiftAllCells", CInt(shift(3) / W.Member(f, "CELLSIZE")), 0)
         Dim grid(,) As Integer = W.Member(f, "WeatherType")
         Assert.Equal({22, 23, 24, 25, 20, 21}, Enumerable.Range(0, 6).Select(Function(b) grid(1, b)))
         Assert.Equal(org(5, 2), grid(5, 0))
@@ -107,7 +90,7 @@ Public Class DialogTests
     <Fact>
     Public Sub AnimationDriftsTheWeatherUntilStopped()
         Dim ini As String = IO.Path.GetTempFileName()
-        Dim f As fclsMain = Started(ini)
+        Dim f As fclsMain = W.Started(ini)
         Dim org = SmallMap(f)
         W.SetMember(f, "MoveDir", 0)
         W.SetMember(f, "MoveSpd", 50)
@@ -146,7 +129,7 @@ Public Class DialogTests
                      chart = d.BackgroundImage
                      d.Close()
                  End Sub)
-        Invoke(f, "picWindSpeed_Click", Nothing, EventArgs.Empty)
+        W.Run(f, "picWindSpeed_Click", Nothing, EventArgs.Empty)
         Assert.NotNull(chart)
 
         W.SetMember(f, "Map_ContrailLayer", New Integer() {30000, 30000, 30000, 30000})
@@ -155,7 +138,7 @@ Public Class DialogTests
                      CType(Find(d, "btnClayerDefault"), Button).PerformClick()
                      CType(Find(d, "btnCancel"), Button).PerformClick()
                  End Sub)
-        Invoke(f, "btnBasicData_Click", Nothing, EventArgs.Empty)
+        W.Run(f, "btnBasicData_Click", Nothing, EventArgs.Empty)
         Assert.Equal(0.0F, CSng(W.Member(f, "Map_Wind_Speed")))
         Assert.Equal({30000, 30000, 30000, 30000}, CType(W.Member(f, "Map_ContrailLayer"), Integer()))
 
@@ -164,7 +147,7 @@ Public Class DialogTests
                      CType(Find(d, "btnClayerDefault"), Button).PerformClick()
                      CType(Find(d, "btnOK"), Button).PerformClick()
                  End Sub)
-        Invoke(f, "btnBasicData_Click", Nothing, EventArgs.Empty)
+        W.Run(f, "btnBasicData_Click", Nothing, EventArgs.Empty)
         Assert.Equal(30.0F, CSng(W.Member(f, "Map_Wind_Speed")))
         Assert.Equal({34000, 28000, 25000, 20000}, CType(W.Member(f, "Map_ContrailLayer"), Integer()))
     End Sub
@@ -173,7 +156,7 @@ Public Class DialogTests
     Public Sub ClosingWithAChangeSavesTheMapWhenToldYes()
         Dim ini As String = IO.Path.GetTempFileName()
         Dim map As String = ini & ".fmap"
-        Dim f As fclsMain = Started(ini)
+        Dim f As fclsMain = W.Started(ini)
         SmallMap(f)
         W.SetMember(f, "MapFileName", map)
         W.SetMember(f, "FileExtension", ".fmap")

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports VbTests.WeatherCommanderTests
 Imports WeatherCommander
@@ -10,10 +9,6 @@ Public Class FileJobTests
 
     Private Shared ReadOnly Grids() As String = {"WeatherType", "Pressure", "Temperature", "WindSpeedNew", "WindHeadingNew",
         "CumulusBase", "CumulusDensity", "CumulusSize", "HasTowerCumulus", "HasShowerCumulus", "FogEndBelowLayerMapData", "FogLayerZ"}
-
-    Private Shared Function Calls(ByVal f As fclsMain, ByVal method As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(fclsMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
-    End Function
 
     Private Shared Function Temp(ByVal extension As String) As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & extension)
@@ -28,13 +23,7 @@ Public Class FileJobTests
     Private Shared Function Started(Optional ByVal newMap As String = Nothing) As fclsMain
         Dim ini As String = IO.Path.GetTempFileName()
         IO.File.Delete(ini)
-        Dim f As New fclsMain
-        SetMember(f, "SetupFileName", ini)
-        f.Show()
-        Dim until As Date = Now.AddSeconds(30)
-        Do While Status(f, "lblXcells") <> "Cells X: 59" And Now < until
-            Application.DoEvents()
-        Loop
+        Dim f As fclsMain = WeatherCommanderTests.Started(ini)
         If newMap Is Nothing Then Return f
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
@@ -79,11 +68,11 @@ Public Class FileJobTests
         IO.File.WriteAllText(other, "")
         Dim recent() As String = Member(f, "arrRecentList")
         recent(0) = other
-        Calls(f, "mnuSave_Click", Nothing, Nothing)
+        Run(f, "mnuSave_Click", Nothing, Nothing)
         Assert.False(f.Text.EndsWith("*"))
         Assert.Equal({file, other, ""}, recent.Take(3))
         Run(f, "ClearValues")
-        Calls(f, "mnuRecent0_Click", Nothing, Nothing)
+        Run(f, "mnuRecent0_Click", Nothing, Nothing)
 
         Assert.Equal("File Version: 8", Status(f, "lblFileVersion"))
         Assert.Equal(New Object() {45, 20.0F, 35000, 30000}, New Object() {Member(f, "Map_Wind_Heading"), Member(f, "Map_Wind_Speed"), Member(f, "Map_StratusZ_Fair"), Member(f, "Map_StratusZ_Incl")})
@@ -123,7 +112,7 @@ Public Class FileJobTests
             For k As Integer = 0 To 34809 : w.Write(270.0F) : Next
         End Using
         Dim f As fclsMain = Started()
-        Calls(f, "OpenFile", file)
+        Run(f, "OpenFile", file)
 
         Assert.Equal("File Version: 8 (3)", Status(f, "lblFileVersion"))
         ' Cell (b, a) is entry a * 59 + b; entry k has type k Mod 5, where 0 is none of the four types.
@@ -159,9 +148,9 @@ Public Class FileJobTests
         IO.File.WriteAllText(other, "")
         Dim recent() As String = Member(f, "arrRecentList")
         recent(0) = other
-        Calls(f, "SaveMFile", file)
+        Run(f, "SaveMFile", file)
         Run(f, "ClearValues")
-        Calls(f, "OpenFile", file)
+        Run(f, "OpenFile", file)
         ' The recent list holds .fmap files only and stays as it was.
         Assert.Equal({other, ""}, recent.Take(2))
 
@@ -191,18 +180,18 @@ Public Class FileJobTests
         Using w As New IO.BinaryWriter(IO.File.Create(file))
             w.Write(8) : w.Write(10) : w.Write(10) : w.Write(New Byte(32 + 120 * 100 - 1) {})
         End Using
-        Assert.Equal(2, Calls(f, "ReadFMapData", file, False))
-        Assert.Equal(-1, Calls(f, "ReadFMapData", file, True))
+        Assert.Equal(2, Run(f, "ReadFMapData", file, False))
+        Assert.Equal(-1, Run(f, "ReadFMapData", file, True))
         Assert.Equal(10, Member(f, "XCELLS"))
         ' The theatre's size, but cut short after the map-wide values.
         Using w As New IO.BinaryWriter(IO.File.Create(file))
             w.Write(8) : w.Write(59) : w.Write(59) : w.Write(New Byte(32 + 100 - 1) {})
         End Using
-        Assert.Equal(4, Calls(f, "ReadFMapData", file, False))
+        Assert.Equal(4, Run(f, "ReadFMapData", file, False))
         IO.File.WriteAllLines(file, {"# NBR X CELLS", "10", "# NBR Y CELLS", "10"})
-        Assert.Equal(2, Calls(f, "ReadMMapData", file))
+        Assert.Equal(2, Run(f, "ReadMMapData", file))
         IO.File.Delete(file)
-        Assert.Equal(5, Calls(f, "ReadFMapData", file, False))
+        Assert.Equal(5, Run(f, "ReadFMapData", file, False))
         Close(f)
     End Sub
 

@@ -29,13 +29,7 @@ Public Class PaintTests
 
     ' The form started on the stand-in install, with a new map in place as OpenFile leaves it after a good read.
     Private Shared Function MapForm() As fclsMain
-        Dim f As New fclsMain
-        WeatherCommanderTests.SetMember(f, "SetupFileName", IO.Path.GetTempFileName())
-        f.Show()
-        Dim until As Date = Now.AddSeconds(30)
-        Do While WeatherCommanderTests.Status(f, "lblTheaterSize") <> "TheaterSize: 1024" And Now < until
-            Application.DoEvents()
-        Loop
+        Dim f As fclsMain = WeatherCommanderTests.Started(IO.Path.GetTempFileName())
         WeatherCommanderTests.Run(f, "CreateNewMapData")
         CType(Ctl(f, "Map1"), Map).InitalizeImage(CType(WeatherCommanderTests.Member(f, "bitThrMap"), Bitmap))
         WeatherCommanderTests.SetMember(f, "blnMapLoaded", True)

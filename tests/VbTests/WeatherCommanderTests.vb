@@ -15,18 +15,17 @@ Public Class WeatherCommanderTests
         GetType(fclsMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, value)
     End Sub
 
-    Friend Shared Sub Run(ByVal f As fclsMain, ByVal method As String)
-        GetType(fclsMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
-    End Sub
+    ' Calls a private method of the form; ByRef results come back in args.
+    Friend Shared Function Run(ByVal f As fclsMain, ByVal method As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(fclsMain).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+    End Function
 
     Friend Shared Function Status(ByVal f As fclsMain, ByVal item As String) As String
         Return CType(f.Controls("StatusStrip1"), StatusStrip).Items(item).Text
     End Function
 
-    <Fact>
-    Public Sub MainWindowStartsOnTheInstallWithItsTheatre()
-        Dim ini As String = IO.Path.GetTempFileName()
-        IO.File.Delete(ini)
+    ' Shows the main window with its own settings file and waits until Shown has set the theatre's cells.
+    Friend Shared Function Started(ByVal ini As String) As fclsMain
         Dim f As New fclsMain
         SetMember(f, "SetupFileName", ini)
         f.Show()
@@ -34,6 +33,14 @@ Public Class WeatherCommanderTests
         Do While Status(f, "lblXcells") <> "Cells X: 59" And Now < until
             Application.DoEvents()
         Loop
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub MainWindowStartsOnTheInstallWithItsTheatre()
+        Dim ini As String = IO.Path.GetTempFileName()
+        IO.File.Delete(ini)
+        Dim f As fclsMain = Started(ini)
         Assert.Equal(TorsatraLocationTests.Install, Status(f, "lblFalconLoc"))
         Assert.Equal("Theater selected in Falcon 4.37.0.123.43700123: korea ", Status(f, "lblCurTheater"))
         Assert.Equal("Korea KTO", Member(f, "thrName"))
