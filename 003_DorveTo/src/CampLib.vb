@@ -2247,8 +2247,8 @@ Public Class CampLib
             Return ""
         End If
         Dim rec As Double
-        ' The / operator gives a Double, so the fraction of the hour survives for the minute and
-        ' second steps below.
+        ' The / operator gives a Double; Fix below keeps the whole hours, and the minutes and
+        ' seconds come from the milliseconds left over.
         rec = intTime / CampaignHours
         Dim H As Integer
         H = CInt(Fix(rec))
@@ -2263,16 +2263,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim newFrac As Double = (frac - M) * 60
-        ' Working through hours in floating point can leave a whole-minute time a hair under 60
-        ' seconds. Anything above 59.9999 is carried into the minute, so it prints as :00 and not
-        ' :59.
-        If newFrac > 59.9999 Then
-            M = M + 1
-            newFrac = 0
-        End If
+        Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim sHour As String
         Dim sMin As String
@@ -2379,17 +2372,12 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim newFrac As Double = (frac - M) * 60
-        If newFrac > 59.9999 Then
-            M = M + 1
-            newFrac = 0
-        End If
+        Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         ' CInt rounds the leftover fraction to the nearest millisecond, which absorbs
-        ' floating-point error such as 499.9999 becoming 500. After the near-60 carry above,
-        ' newFrac is 0, so the milliseconds are 0.
+        ' floating-point error such as 499.9999 becoming 500.
         Dim MS As Integer = CInt((newFrac - S) * 1000)
         Dim sHour As String
         Dim sMin As String
@@ -2447,13 +2435,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim newFrac As Double = (frac - M) * 60
-        If newFrac > 59.9999 Then
-            M = M + 1
-            newFrac = 0
-        End If
+        Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim sHour As String
         Dim sMin As String
@@ -2503,13 +2487,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim newFrac As Double = (frac - M) * 60
-        If newFrac > 59.9999 Then
-            M = M + 1
-            newFrac = 0
-        End If
+        Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim sHour As String
         Dim sMin As String
@@ -2626,9 +2606,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((frac - M) * 60))
+        Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
         Dim sHour As String = Format(iHour, "00")
         Dim sMin As String = Format(M, "00")
         Dim sSec As String = Format(S, "00")
@@ -2658,9 +2638,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((frac - M) * 60))
+        Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
         Dim sHour As String = Format(iHour, "00")
         Dim sMin As String = Format(M, "00")
         Dim sSec As String = Format(S, "00")
@@ -2689,9 +2669,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
+        Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim newFrac As Double = (frac - M) * 60
+        Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim Msec As Integer = CInt(Math.Round((newFrac - S) * 1000, 0))
         Dim sHour As String = Format(iHour, "00")

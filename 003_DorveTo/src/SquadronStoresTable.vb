@@ -102,7 +102,8 @@ Public Class SquadronStoresTable
 
     ''' <summary>
     ''' Binary layout: a little-endian Int16 record count, then per record MAXIMUM_WEAPTYPES store
-    ''' bytes followed by the infiniteAG, infiniteAA and infiniteGun bytes. With count 2 the file is
+    ''' bytes (MAXIMUM_WEAPTYPES_NEW when MinorPart >= 34 and Build >= 17837, as in the XML readers)
+    ''' followed by the infiniteAG, infiniteAA and infiniteGun bytes. With count 2 the file is
     ''' 2 + 2 * (MAXIMUM_WEAPTYPES + 3) bytes. Flags are not part of this format.
     ''' </summary>
     Public Function ReadSquadStoresTable(ByVal SquadStoresTableFilePath As String) As F4Structs.SquadronStoresDataType()
@@ -126,10 +127,10 @@ Public Class SquadronStoresTable
         For j As Integer = 0 To SSDs - 1
             Dim SSD As F4Structs.SquadronStoresDataType
             SSD = New F4Structs.SquadronStoresDataType
-            ' The binary reader always uses the older weapon count, whatever MinorPart and Build
-            ' are.
-            ReDim Preserve SSD.Stores(L.MAXIMUM_WEAPTYPES - 1)
-            For i = 0 To L.MAXIMUM_WEAPTYPES - 1
+            Dim WeaponCount As Integer = L.MAXIMUM_WEAPTYPES
+            If m_MinorPart >= 34 And m_Build >= 17837 Then WeaponCount = L.MAXIMUM_WEAPTYPES_NEW
+            ReDim Preserve SSD.Stores(WeaponCount - 1)
+            For i = 0 To WeaponCount - 1
                 SSD.Stores(i) = bytearray(offset)
                 offset += 1
             Next
@@ -556,11 +557,11 @@ Public Class TaskForce
         MyBase.New(bytes, offset, version)
         Me.orders = bytes(offset) : offset += 1
         Me.supply = bytes(offset) : offset += 1
-        ' Versions 83 through 99 skip 9 padding bytes after supply; versions below 83 and 100 or
-        ' above skip none.
+        ' Versions 83 and 84 skip 8 padding bytes after supply and 85 through 99 skip 9, as the
+        ' writer pads; versions below 83 and 100 or above skip none.
         If version < 100 Then
             If version >= 83 And version < 85 Then
-                offset += 9 'jump 9 bytes forward padding unaligned
+                offset += 8 'jump 8 bytes forward padding unaligned
             ElseIf version >= 85 Then
                 offset += 9 'jump 9 bytes forward padding unaligned
             End If

@@ -32,5 +32,11 @@ Public Class CampLibTests
         Assert.Equal(11250000UI, L.TimeToInteger("03:07:30"))
         Assert.Equal(5UI, L.TimeToInteger("03-07", 5))
         Assert.Equal(t, L.TimesToInteger("2", "3", "7", "30", "250"))
+        ' Whole seconds and minutes are not cut short by floating-point error.
+        Assert.Equal({"1, 00:00:13:000", "00:13", "13", "000", "01"}, {L.GetTimeDaySolderaSec(13000UI), L.GetTimeNoHour(13000UI), L.GetSec(13000UI), L.GetSolderaSec(13000UI), L.GetMin(3660000UI)})
+        For s As UInteger = 0UI To 7200000UI Step 1000UI
+            Assert.Equal(s, L.TimeToInteger(L.GetTimeDay(s)))
+            Assert.Equal(s, L.TimeToInteger(L.GetTime(s)))
+        Next
     End Sub
 End Class

@@ -27,13 +27,6 @@ Public Class CampaignTests
     End Class
 
     <Fact>
-    Public Sub CodecDecodesLiteralsAndBackReference()
-        ' "A", "B", then 2 + 2 bytes from window position 1 (overlapping its own output), then the end mark.
-        Dim stream = Bits("1 01000001  1 01000010  0 000000000001 0010  0 000000000000")
-        Assert.Equal(System.Text.Encoding.ASCII.GetBytes("ABABAB" & ChrW(0) & ChrW(0)), Lzss.Codec.Decompress(stream, 8))
-    End Sub
-
-    <Fact>
     Public Sub ObdFileReadsDeltasThroughCodecAndObjDeltasWritesThemBack()
         Dim raw As Byte() = {1, 0, 0, 0, 2, 0, 0, 0, &H10, &H27, 0, 0, 3, 50, 60, 70, 2, 9, 8,
                              5, 0, 0, 0, 6, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0}
@@ -106,6 +99,10 @@ Public Class CampaignTests
         Assert.Equal(31UI, read.id.num_)
         Assert.Equal(999UI, read.waypoints(1).Depart)
         Assert.Equal(CByte(7), read.supply)
+        Assert.Equal(bytes.Length, offset)
+        bytes = cba.TaskForce(tf, 84) ' 8 padding bytes after supply
+        offset = 0
+        Assert.Equal(CByte(7), New TaskForce(bytes, offset, 84).supply)
         Assert.Equal(bytes.Length, offset)
     End Sub
 

@@ -47,7 +47,7 @@ Public Class TerrainTests
         Assert.Null(map.LODMapWidths)
     End Sub
 
-    ' LOD 2 of a 2x2-block map, 100 ft between L0 posts (400 ft at LOD 2). The O records list the
+    ' LOD 2 of a map 3 blocks wide and 2 high, 100 ft between L0 posts (400 ft at LOD 2). The O records list the
     ' blocks in reverse order, so each post is found only through its block's offset.
     ' Post (col, row) has elevation 10 * col + 100 * row.
     <Fact>
@@ -57,27 +57,27 @@ Public Class TerrainTests
         Assert.Equal(0.0F, calc.CalculateTerrainHeight(1000, 1000, db))
 
         db.TheaterDotMap.FeetBetweenL0Posts = 100
-        db.TheaterDotMap.LODMapWidths = {0UI, 0UI, 2UI}
+        db.TheaterDotMap.LODMapWidths = {0UI, 0UI, 3UI}
         db.TheaterDotMap.LODMapHeights = {0UI, 0UI, 2UI}
         ReDim db.TheaterDotLxFiles(2)
         With db.TheaterDotLxFiles(2)
             .LoDLevel = 2
             .LRecordSizeBytes = 10
-            ReDim .O(3), .L(1023)
-            For block As Integer = 0 To 3
-                .O(block).LRecordStartingOffset = CUInt((3 - block) * 2560)
+            ReDim .O(5), .L(1535)
+            For block As Integer = 0 To 5
+                .O(block).LRecordStartingOffset = CUInt((5 - block) * 2560)
             Next
-            For col As Integer = 0 To 31
+            For col As Integer = 0 To 47
                 For row As Integer = 0 To 31
-                    .L((3 - ((row \ 16) * 2 + col \ 16)) * 256 + (row Mod 16) * 16 + col Mod 16).Elevation = CShort(10 * col + 100 * row)
+                    .L((5 - ((row \ 16) * 3 + col \ 16)) * 256 + (row Mod 16) * 16 + col Mod 16).Elevation = CShort(10 * col + 100 * row)
                 Next
             Next
         End With
 
         ' Between posts 15/16 east and 15/16 north, one in each of the four blocks.
         Assert.Equal(1730.0, calc.CalculateTerrainHeight(15.75F * 400, 15.5F * 400, db), 2)
-        ' Past the east edge: the posts east of column 31 are clamped back to it.
-        Assert.Equal(560.0, calc.CalculateTerrainHeight(2.5F * 400, 50 * 400, db), 2)
+        ' Past the east edge: the posts east of column 47 are clamped back to it.
+        Assert.Equal(720.0, calc.CalculateTerrainHeight(2.5F * 400, 50 * 400, db), 2)
     End Sub
 
     <Fact>
@@ -100,6 +100,8 @@ Public Class TerrainTests
             Assert.Equal(flats(f).LocSoft1, back(f).LocSoft1)
             Assert.Equal(flats(f).LocSoft3, back(f).LocSoft3)
         Next
+        Assert.True(tf.WriteElevationFlat(path, flats, 3)) ' 40-byte names up to version 3
+        Assert.Equal("Osan", New String(tf.ReadElevationFlat(path, ver)(1).Name))
         File.Delete(path)
         Assert.Null(tf.ReadElevationFlat(path, ver))
     End Sub

@@ -23,10 +23,10 @@ Public Class WeaponTableTests
         RoundTrip("falcon4_swd.xml", "falcon4.swd", AddressOf t.LoadSWD, AddressOf t.SaveSWD, {a, b}, {})
     End Sub
 
-    Private Shared Function Stores(ByVal slot As Integer, ByVal count As Byte, ByVal flag As Byte, ByVal infinite As Byte) As F4Structs.SquadronStoresDataType
-        Dim s As New F4Structs.SquadronStoresDataType With {.Stores = New Byte(599) {}, .flags = New Byte(599) {},
+    Private Shared Function Stores(ByVal slot As Integer, ByVal count As Byte, ByVal flag As Byte, ByVal infinite As Byte, Optional ByVal slots As Integer = 600) As F4Structs.SquadronStoresDataType
+        Dim s As New F4Structs.SquadronStoresDataType With {.Stores = New Byte(slots - 1) {}, .flags = New Byte(slots - 1) {},
             .infiniteAG = infinite, .infiniteAA = 0, .infiniteGun = 1}
-        s.Stores(slot) = count : s.Stores(599) = 4 : s.flags(slot) = flag
+        s.Stores(slot) = count : s.Stores(slots - 1) = 4 : s.flags(slot) = flag
         Return s
     End Function
 
@@ -34,6 +34,8 @@ Public Class WeaponTableTests
     Public Sub SquadronStoresTableSavesAndLoads()
         Dim t As New SquadronStoresTable
         RoundTrip("falcon4_ssd.xml", "falcon4.ssd", AddressOf t.LoadSSD, AddressOf t.SaveSSD, {Stores(0, 12, 1, 1), Stores(250, 255, 0, 0)}, {"flags"})
+        Dim v As New SquadronStoresTable With {.MinorPart = 36, .Build = 21419} ' 1000 slots a record, in XML and binary
+        RoundTrip("falcon4_ssd.xml", "falcon4.ssd", AddressOf v.LoadSSD, AddressOf v.SaveSSD, {Stores(0, 12, 1, 1, 1000), Stores(999, 3, 0, 0, 1000)}, {"flags"})
     End Sub
 
     <Fact>

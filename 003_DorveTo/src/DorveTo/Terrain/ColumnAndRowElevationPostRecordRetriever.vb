@@ -32,8 +32,8 @@ Public Class ColumnAndRowElevationPostRecordRetriever
         Dim row As Integer = Math.Floor(postRow / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
         Dim col As Integer = Math.Floor(postColumn / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
 
-        ' Blocks are indexed row by row, with LODMapHeights blocks per row.
-        Dim terrainIndex As Integer = (row * mapData.LODMapHeights(lxFile.LoDLevel)) + col
+        ' Blocks are indexed row by row, with LODMapWidths blocks per row.
+        Dim terrainIndex As Integer = (row * mapData.LODMapWidths(lxFile.LoDLevel)) + col
         Dim oxFileRecord As Structs.TheaterDotOxFileRecord
         oxFileRecord = lxFile.O(terrainIndex)
 
@@ -84,7 +84,7 @@ Public Class ColumnAndRowElevationPostRecordRetriever
         Dim row As Integer = Math.Floor(postRow / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
         Dim col As Integer = Math.Floor(postColumn / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
 
-        Dim terrainIndex As Integer = (row * mapData.LODMapHeights(lxFile.LoDLevel)) + col
+        Dim terrainIndex As Integer = (row * mapData.LODMapWidths(lxFile.LoDLevel)) + col
         Dim oxFileRecord As Structs.TheaterDotOxFileRecord
         oxFileRecord = lxFile.O(terrainIndex)
 
@@ -120,7 +120,7 @@ Public Class ColumnAndRowElevationPostRecordRetriever
         Dim row As Integer = Math.Floor(postRow / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
         Dim col As Integer = Math.Floor(postColumn / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
 
-        Dim terrainIndex As Integer = (row * mapData.LODMapHeights(lxFile.LoDLevel)) + col
+        Dim terrainIndex As Integer = (row * mapData.LODMapWidths(lxFile.LoDLevel)) + col
 
         Dim postColumnInSingleBlock As Integer = postColumn Mod NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT
         Dim postRowInSingleBlock As Integer = postRow Mod NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT
@@ -154,7 +154,7 @@ Public Class ColumnAndRowElevationPostRecordRetriever
         blockRow = Math.Floor(postRow / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
         blockCol = Math.Floor(postColumn / NUM_ELEVATION_POSTS_ACROSS_SINGLE_LOD_SEGMENT)
 
-        Dim terrainIndex As Integer = (blockRow * mapData.LODMapHeights(lxFile.LoDLevel)) + blockCol
+        Dim terrainIndex As Integer = (blockRow * mapData.LODMapWidths(lxFile.LoDLevel)) + blockCol
 
         Dim oxFileRecord As Structs.TheaterDotOxFileRecord
         oxFileRecord = lxFile.O(terrainIndex)

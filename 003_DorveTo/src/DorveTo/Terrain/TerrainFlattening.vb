@@ -201,13 +201,15 @@ Public Class TerrainFlattening
         Array.Copy(TempCamp, 0, FlatBuffer, fOffset, 2) : fOffset += 2
 
         Name = System.Text.Encoding.Default.GetBytes(ThisFlat.Name)
-        ' The name is always stored as 80 bytes. Longer encodings are cut and shorter ones are
-        ' padded with zero bytes.
-        ReDim Preserve Name(79)
+        ' The name is stored as 80 bytes, 40 up to version 3 as ReadElevationFlat reads it. Longer
+        ' encodings are cut and shorter ones are padded with zero bytes.
+        Dim NameLen As Integer = 80
+        If FileVer <= 3 Then NameLen = 40
+        ReDim Preserve Name(NameLen - 1)
         ' Each "+ n" on Length adds n+1 elements, because ReDim takes an upper bound. For example,
         ' length 2 becomes upper bound 81, which is length 82, giving 80 new bytes.
-        ReDim Preserve FlatBuffer(FlatBuffer.Length + 79)
-        Array.Copy(Name, 0, FlatBuffer, fOffset, 80) : fOffset += 80
+        ReDim Preserve FlatBuffer(FlatBuffer.Length + NameLen - 1)
+        Array.Copy(Name, 0, FlatBuffer, fOffset, NameLen) : fOffset += NameLen
 
         TempElev = BitConverter.GetBytes(ThisFlat.Elevation)
         ReDim Preserve FlatBuffer(FlatBuffer.Length + 3)
