@@ -10,7 +10,7 @@ Public Class fclsBasics
     Private m_Map_StratusZ_Incl As Integer
     ''' <summary>
     ''' Altitudes in feet: 0 sunny, 1 fair, 2 poor, 3 inclement. It must hold at least four entries
-    ''' before Load, and edits write into the caller's own array.
+    ''' before Load. The caller hands in a copy and reads it back on OK, so Cancel keeps its own.
     ''' </summary>
     Private m_Map_ContrailLayer() As Integer
 

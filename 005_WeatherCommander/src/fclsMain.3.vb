@@ -12,12 +12,12 @@ Partial Public Class fclsMain
 
         winstate = CInt(Me.WindowState)
         ' A value of 0 is FormWindowState.Normal.
-        If winstate = 0 Then
-            'If the window state is normal then hiding it from visibility.
+        If winstate = 0 And Me.Visible Then
+            'If the window state is normal and it is shown then hiding it from visibility.
             Me.Hide()
             Me.WindowState = FormWindowState.Minimized
         Else
-            'If the window state is minimized or maximized then it will restore the window.
+            'If the window is hidden, minimized or maximized then it will restore the window.
             Me.Show()
             Me.WindowState = FormWindowState.Normal
             Me.BringToFront()
@@ -807,6 +807,10 @@ Partial Public Class fclsMain
 
             Dim RegForm As fclsRegistryKey = New fclsRegistryKey
             RegForm.RegKey = FoundKeyName
+            RegForm.ParentX = Me.Left
+            RegForm.ParentY = Me.Top
+            RegForm.ParentWidth = Me.Width
+            RegForm.ParentHeight = Me.Height
             ' The cursor is set back to the wait cursor because the dialog has just returned and
             ' the lookup below may be slow.
             If RegForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -836,6 +840,10 @@ Partial Public Class fclsMain
             Dim RegForm As fclsRegistryKey = New fclsRegistryKey
             RegForm.RegKey = FoundKeyName
             RegForm.FalconLoc = FalconDir
+            RegForm.ParentX = Me.Left
+            RegForm.ParentY = Me.Top
+            RegForm.ParentWidth = Me.Width
+            RegForm.ParentHeight = Me.Height
             If RegForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 KeyName = RegForm.RegKey
 

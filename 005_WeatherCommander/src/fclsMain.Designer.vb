@@ -2716,7 +2716,7 @@ Partial Class fclsMain
         'trbCumulusBase
         '
         Me.trbCumulusBase.Location = New System.Drawing.Point(170, 30)
-        Me.trbCumulusBase.Maximum = 100
+        Me.trbCumulusBase.Maximum = 99
         Me.trbCumulusBase.Minimum = 0
         Me.trbCumulusBase.Name = "trbCumulusBase"
         Me.trbCumulusBase.Orientation = System.Windows.Forms.Orientation.Vertical
@@ -3614,7 +3614,7 @@ Partial Class fclsMain
         'trbFogZ
         '
         Me.trbFogZ.Location = New System.Drawing.Point(170, 30)
-        Me.trbFogZ.Maximum = 100
+        Me.trbFogZ.Maximum = 99
         Me.trbFogZ.Minimum = 0
         Me.trbFogZ.Name = "trbFogZ"
         Me.trbFogZ.Orientation = System.Windows.Forms.Orientation.Vertical

@@ -80,7 +80,6 @@ Public Class fclsRegistryKey
 
         'center of parent (relative to screen)
         Dim centreParent As Point
-        ' Parent values left unset are zero, centring the dialog on the screen's top-left corner.
         centreParent.X = CInt(m_ParentX + (m_ParentWidth / 2))
         centreParent.Y = CInt(m_ParentY + (m_ParentHeight / 2))
 

@@ -153,6 +153,36 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub TrayDoubleClickHidesTheWindowAndShowsItAgain()
+        Dim ini As String = IO.Path.GetTempFileName()
+        Dim f As fclsMain = W.Started(ini)
+        W.Run(f, "trayIcon_DoubleClick", Nothing, EventArgs.Empty)
+        Assert.False(f.Visible)
+        W.Run(f, "trayIcon_DoubleClick", Nothing, EventArgs.Empty)
+        Assert.True(f.Visible)
+        f.Close()
+        IO.File.Delete(ini)
+    End Sub
+
+    <Fact>
+    Public Sub FalconLocationOnAFolderWithoutKeyAsksForItCentredOnTheMainWindow()
+        Dim f As New fclsMain With {.Location = New Drawing.Point(300, 200), .Size = New Drawing.Size(800, 600)}
+        W.SetMember(f, "strFalconDir", IO.Path.GetTempPath())
+        Dim centre As Drawing.Point
+        ' The file dialog cancelled, the folder held already is looked up.
+        OnDialog(Sub(d)
+                     OnDialog(Sub(k)
+                                  centre = New Drawing.Point(k.Left + k.Width \ 2, k.Top + k.Height \ 2)
+                                  k.DialogResult = DialogResult.Cancel
+                              End Sub)
+                     d.DialogResult = DialogResult.Cancel
+                 End Sub)
+        W.Run(f, "SelFalconLoc")
+        Assert.InRange(centre.X, 699, 701)
+        Assert.InRange(centre.Y, 499, 501)
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithAChangeSavesTheMapWhenToldYes()
         Dim ini As String = IO.Path.GetTempFileName()
         Dim map As String = ini & ".fmap"

@@ -85,6 +85,14 @@ Public Class PaintTests
         Mouse(m, 0, 0, MouseButtons.None)
         Mouse(m, 1, 1, MouseButtons.Left)
         Assert.Equal(9, CType(WeatherCommanderTests.Member(f, "CumulusDensity"), Integer(,))(1, 1))
+        ' Base and Fog alt. painted at the slider's top are kept by the cell.
+        For Each tab As Integer In {4, 10}
+            tabMain.SelectedIndex = tab
+            Dim top As TrackBar = CType(Ctl(f, TabJobs(tab)(0)), TrackBar)
+            top.Value = top.Maximum
+            Mouse(m, tab, 3, MouseButtons.Left)
+            Assert.Equal(9900.0, CDbl(CallByName(cells(0), TabJobs(tab)(6), CallType.Get)))
+        Next
         ' A brush of 5 paints the cells around the one under the mouse.
         tabMain.SelectedIndex = 1
         CType(Ctl(f, "trbBrushSize"), TrackBar).Value = 5
