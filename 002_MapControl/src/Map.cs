@@ -156,6 +156,9 @@ namespace MapControl
                     _zoom = value;
 
                 InitaliseScrollBars();
+                hScrollBar1_Scroll(this, new ScrollEventArgs(ScrollEventType.ThumbPosition, Math.Min(offsetX, Math.Max(0, (int)(img.Width * zoom) - destRect.Width))));
+                vScrollBar1_Scroll(this, new ScrollEventArgs(ScrollEventType.ThumbPosition, Math.Min(offsetY, Math.Max(0, (int)(img.Height * zoom) - destRect.Height))));
+                CreateScaledPoints();
                 Invalidate();
             }
         }
@@ -426,7 +429,7 @@ namespace MapControl
         // return point from grid which is closest to mouse position - precaclulate scaled grid points
         private PointF GetClosestPoint(Point pm)
         {
-            pm.Offset(new Point((int)(offsetX * zoom), (int)(offsetY * zoom)));
+            pm.Offset(new Point(offsetX, offsetY));
             PointF Pm = new PointF(pm.X, pm.Y);
 
             double minDistance = double.MaxValue;

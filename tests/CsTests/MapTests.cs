@@ -125,6 +125,14 @@ namespace CsTests
             Assert.Equal(50, map.Controls.OfType<HScrollBar>().Single().Value);
             map.Up(MouseButtons.Middle, 150, 170);
             Assert.Equal(selectMode.PAINT, map.mode);
+            var h = map.Controls.OfType<HScrollBar>().Single();
+            map.Down(MouseButtons.Middle, h.Maximum - 60, 200);
+            map.Move(0, 200, MouseButtons.Middle);   // to the picture's right edge
+            for (int i = 0; i < 3; i++) map.Wheel(-120);   // zoom 0.7: the edge stays at the view's
+            Assert.Equal((int)(2000 * map.zoom) - h.Width, map.offsetX);
+            Assert.Equal(map.offsetX, h.Value);
+            for (int i = 0; i < 6; i++) map.Wheel(-120);   // zoom 0.1: the whole picture fits
+            Assert.Equal(new Point(0, 0), new Point(map.offsetX, map.offsetY));
         }
 
         [Fact]
@@ -147,6 +155,12 @@ namespace CsTests
             foreach (var y in new[] { 33, 127 }) map.Move(127, y, MouseButtons.Left);
             map.Up(MouseButtons.Left, 127, 127);   // not back at the start: dropped
             Assert.NotEqual(green, map.Screen().GetPixel(128, 80).ToArgb());
+            map.zoom = 3;   // points 96 px apart
+            map.Down(MouseButtons.Middle, 200, 200);
+            map.Move(104, 104, MouseButtons.Middle);   // pan by 96: points drawn at 0, 96, 192...
+            map.Up(MouseButtons.Middle, 104, 104);
+            drag(132, 132, 324, 324);
+            Assert.Equal(green, map.Screen().GetPixel(150, 96).ToArgb());   // edge on the drawn points 96 and 288
         }
 
         [Fact]
