@@ -124,11 +124,11 @@ Public Class SquadronStoresTable
 
         ' A count of zero gives an empty array rather than Nothing.
         Dim SSDtable(SSDs - 1) As F4Structs.SquadronStoresDataType
+        Dim WeaponCount As Integer = L.MAXIMUM_WEAPTYPES
+        If m_MinorPart >= 34 And m_Build >= 17837 Then WeaponCount = L.MAXIMUM_WEAPTYPES_NEW
         For j As Integer = 0 To SSDs - 1
             Dim SSD As F4Structs.SquadronStoresDataType
             SSD = New F4Structs.SquadronStoresDataType
-            Dim WeaponCount As Integer = L.MAXIMUM_WEAPTYPES
-            If m_MinorPart >= 34 And m_Build >= 17837 Then WeaponCount = L.MAXIMUM_WEAPTYPES_NEW
             ReDim Preserve SSD.Stores(WeaponCount - 1)
             For i = 0 To WeaponCount - 1
                 SSD.Stores(i) = bytearray(offset)
