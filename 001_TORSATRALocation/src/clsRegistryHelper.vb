@@ -79,7 +79,9 @@ Public Class clsRegistryHelper
 
             End Select
 
-            Return objRKey.GetSubKeyNames()
+            Using objRKey
+                Return objRKey.GetSubKeyNames()
+            End Using
 
         Catch ex As Exception
 
@@ -151,6 +153,7 @@ Public Class clsRegistryHelper
             End If
 
             ' CreateSubKey will open the key if it exists, and create it if it doesn't.
+            If Not IsNothing(Me.objRegistryKey) Then Me.objRegistryKey.Close()
             Select Case hive
                 Case RegistryHive.CurrentUser
                     Me.objRegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & Me.strCompanyName & "\" _
@@ -199,7 +202,7 @@ Public Class clsRegistryHelper
             Dim tempKeyName As String
 
             ' Splits off the last segment: keyName "a\b\c" deletes "c" under the application's
-            ' "a\b". DeleteSubKey throws if that key still has subkeys.
+            ' "a\b", with the subkeys below it.
             If Me.strKeyName.LastIndexOf("\") <> -1 Then
                 tempKeyName = Me.strKeyName.Substring(Me.strKeyName.LastIndexOf("\") + 1)
                 Me.strKeyName = Me.strKeyName.Substring(0, Me.strKeyName.LastIndexOf("\"))
@@ -209,7 +212,7 @@ Public Class clsRegistryHelper
             End If
 
             Me.OpenRegistryKey(hive, True)
-            Me.objRegistryKey.DeleteSubKey(tempKeyName)
+            Me.objRegistryKey.DeleteSubKeyTree(tempKeyName)
 
             ' Cleanup runs only for a single-segment key name. The application key is removed once
             ' it has no subkeys left, then the company key once it has none. Values on those keys
@@ -501,6 +504,7 @@ Public Class clsRegistryHelper
         ' The path is Software\company\application followed by strKeyName with no separator added.
         ' For example, an application name ending in a space plus key "4.37" opens
         ' "...\<application> 4.37". Callers that want a deeper key must start keyName with "\".
+        If Not IsNothing(Me.objRegistryKey) Then Me.objRegistryKey.Close()
         Select Case hive
             Case clsRegistryHelper.RegistryHive.CurrentUser
                 Me.objRegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\" & Me.strCompanyName & "\" _
@@ -526,6 +530,7 @@ Public Class clsRegistryHelper
     ''' <remarks></remarks>
     Private Sub OpenRegistryKey(ByVal hive As clsRegistryHelper.RegistryHive, ByVal name As String)
         ' The name is a full path from the hive root and is always opened writable.
+        If Not IsNothing(Me.objRegistryKey) Then Me.objRegistryKey.Close()
         Select Case hive
             Case clsRegistryHelper.RegistryHive.CurrentUser
                 Me.objRegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(name, True)

@@ -126,6 +126,8 @@ Public Class clsTorsatraLocation
                         End If
                     End If
                 Next
+                ' A named version that is not installed has no baseDir.
+                If KeyVer <> KeyName Then KeyVal = ""
             Else
                 KeyVal = "FalconInt is empty"
             End If

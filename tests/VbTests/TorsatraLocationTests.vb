@@ -17,6 +17,8 @@ Public Class TorsatraLocationTests
         Dim key As String = Nothing
         Assert.Equal(Install, Loc.FalconLoc(key))
         Assert.Equal("4.37", key)
+        key = "9.99" ' not installed
+        Assert.Equal("", Loc.FalconLoc(key))
         key = ""
         Assert.Equal(Install, Loc.FalconDirectory(Install, key))
         Assert.Equal("4.37", key)
