@@ -67,7 +67,7 @@ Public Class DirtyDataTable
             Dim writer(0) As Byte 'initialize
             writer = WriteFalconDDP(DirtyDataEntries)
             Try
-                Using s As System.IO.FileStream = New System.IO.FileStream(fName, IO.FileMode.OpenOrCreate)
+                Using s As System.IO.FileStream = New System.IO.FileStream(fName, IO.FileMode.Create)
                     s.Write(writer, 0, writer.Length)
                     s.Close()
                     bOK = True
@@ -205,7 +205,8 @@ Public Class DirtyDataTable
     Public Function WriteXmlDDP(ByVal DirtyDataEntries() As F4Structs.DirtyDataClassType, ByVal fName As String) As Boolean
         If DirtyDataEntries Is Nothing = True Then Return False
 
-        Dim TempFileName As String = IO.Path.GetDirectoryName(fName) & "\" & IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        Dim TempFileName As String = IO.Path.Combine(IO.Path.GetDirectoryName(fName), IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
+        If System.IO.File.Exists(TempFileName) = True Then System.IO.File.Delete(TempFileName)
         If System.IO.File.Exists(TempFileName) = False Then
             'The Writer Settings
             Dim XMLSettings As New System.Xml.XmlWriterSettings

@@ -76,7 +76,7 @@ Public Class FeatureTable
             Dim FCDData As Byte() = New Byte() {0}
             FCDData = WriteFalconFCD(FeatureDataEntries)
             Try
-                Using FCDFS As New System.IO.FileStream(fName, IO.FileMode.OpenOrCreate)
+                Using FCDFS As New System.IO.FileStream(fName, IO.FileMode.Create)
                     FCDFS.Write(FCDData, 0, FCDData.Length)
                     FCDFS.Close()
                     ret = True
@@ -433,9 +433,10 @@ Public Class FeatureTable
 
         ' The XML is first written to "<name>_Temp.xml" beside the target, then copied over the
         ' target, then deleted.
-        Dim NewFile As String = IO.Path.GetDirectoryName(fName) & "\" & System.IO.Path.GetFileNameWithoutExtension(fName) & "_Temp" & ".xml"
+        Dim NewFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(fName), System.IO.Path.GetFileNameWithoutExtension(fName) & "_Temp" & ".xml")
 
 
+        If (System.IO.File.Exists(NewFile)) Then System.IO.File.Delete(NewFile)
         If Not System.IO.File.Exists(NewFile) Then
 
             Dim Name As String = ""

@@ -73,7 +73,7 @@ Public Class IRSTTable
             Dim myTable(0) As Byte
             myTable = WriteFalconICD(IRSTDataTable)
             Try
-                Using fs As New System.IO.FileStream(fName, FileMode.OpenOrCreate)
+                Using fs As New System.IO.FileStream(fName, FileMode.Create)
                     fs.Write(myTable, 0, myTable.Length)
                     fs.Close()
                     Written = True
@@ -261,9 +261,10 @@ Public Class IRSTTable
     Public Function WriteXmlICD(ByVal IRSTDataTable() As F4Structs.IRDataType, ByVal fName As String) As Boolean
         WriteXmlICD = False
         If IRSTDataTable Is Nothing Then Return False
-        Dim sFileName As String = Path.GetDirectoryName(fName) & "\" & Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        Dim sFileName As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
         Dim rad2deg As Single = 180.0F / CSng(Math.PI)
         Dim nm2ft As Single = 0.0001646F
+        If File.Exists(sFileName) Then File.Delete(sFileName)
         If Not File.Exists(sFileName) Then
             ' create an XmlWriterSettings object with the correct options
             Dim settings As XmlWriterSettings = New XmlWriterSettings()

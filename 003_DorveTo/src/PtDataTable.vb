@@ -81,7 +81,7 @@ Public Class PtDataTable
             ' Only the binary write is guarded, so exceptions from WriteXmlPD reach the
             ' caller.
             Try
-                Using fStream As New FileStream(fName, IO.FileMode.OpenOrCreate)
+                Using fStream As New FileStream(fName, IO.FileMode.Create)
                     fStream.Write(NewFileContent, 0, NewFileContent.Length)
                     fStream.Close()
                     Saved = True
@@ -389,7 +389,7 @@ Public Class PtDataTable
             ' Only the binary write is guarded, so exceptions from WriteXmlPDX reach the
             ' caller.
             Try
-                Using fStream As New FileStream(fName, IO.FileMode.OpenOrCreate)
+                Using fStream As New FileStream(fName, IO.FileMode.Create)
                     fStream.Write(NewFileContent, 0, NewFileContent.Length)
                     fStream.Close()
                     Saved = True
@@ -841,12 +841,13 @@ Public Class PtDataTable
         ' The document is built in a _Temp file beside the target, which then replaces the
         ' target and is removed. C:\Data\falcon4_pdx.xml is written by way of
         ' C:\Data\falcon4_pdx_Temp.xml.
-        Dim TempFile As String = Path.GetDirectoryName(fName) & "\" & Path.GetFileNameWithoutExtension(fName) & "_Temp" & ".xml"
+        Dim TempFile As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp" & ".xml")
 
         ' A culture created with useUserOverride False keeps the en-US decimal point whatever
         ' the user or thread settings are, so numbers formatted with nfi2 always use a point.
         Dim nfi2 As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
 
+        If File.Exists(TempFile) Then File.Delete(TempFile)
         If Not File.Exists(TempFile) Then
             Dim settings As New Xml.XmlWriterSettings()
             settings.Indent = True

@@ -80,7 +80,7 @@ Public Class RadarTable
             ' Write the new .rcd file
             Try
 
-                Using RCDstream As FileStream = New FileStream(fName, FileMode.OpenOrCreate)
+                Using RCDstream As FileStream = New FileStream(fName, FileMode.Create)
                     RCDstream.Write(RCDfile, 0, RCDfile.Length)
                     RCDstream.Close()
                     Written = True
@@ -488,7 +488,7 @@ Public Class RadarTable
         End If
 
         ' "C:\F4\falcon4_rcd.xml" gives "C:\F4\falcon4_rcd_Temp.xml".
-        Dim tempFileName = Path.GetDirectoryName(fName) & "\" & Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        Dim tempFileName = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
 
         Dim _rad2deg As Single = 57.29578F        ' degrees per radian
         ' This is 1/6076.211 rounded. 60762.11 ft x 0.0001646 is about 10.0014, which prints as
@@ -496,6 +496,7 @@ Public Class RadarTable
         Dim _feet2NM As Single = 0.0001646F       ' nautical miles per foot
         Dim _fps2kts As Single = 0.592474F
 
+        If IO.File.Exists(tempFileName) Then IO.File.Delete(tempFileName)
         If Not IO.File.Exists(tempFileName) Then
             Dim settings As XmlWriterSettings = New XmlWriterSettings
             settings.Indent = True

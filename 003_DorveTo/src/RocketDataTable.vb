@@ -86,7 +86,7 @@ Public Class RocketDataTable
             RKTData = WriteFalconRKT(RocketDataTable)
             ' Now write the file
             Try
-                Using outfile As New FileStream(fName, FileMode.OpenOrCreate)
+                Using outfile As New FileStream(fName, FileMode.Create)
                     outfile.Write(RKTData, 0, RKTData.Length)
                     outfile.Close()
                     ReturnValue = True
@@ -251,7 +251,8 @@ Public Class RocketDataTable
         If RocketDataTable Is Nothing Then Return False
         Dim tempFile As String
         ' The temporary file sits beside the target, named after it with "_Temp.xml".
-        tempFile = System.IO.Path.GetDirectoryName(fName) & "\" & Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        tempFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
+        If System.IO.File.Exists(tempFile) Then System.IO.File.Delete(tempFile)
         If Not (System.IO.File.Exists(tempFile)) Then
 
             '************************************************************

@@ -87,7 +87,7 @@ Public Class RwrTable
             RKTData = WriteFalconRWD(RwrDataTable)
             ' Now write the file
             Try
-                Using outfile As New FileStream(fName, FileMode.OpenOrCreate)
+                Using outfile As New FileStream(fName, FileMode.Create)
                     outfile.Write(RKTData, 0, RKTData.Length)
                     outfile.Close()
                     ReturnValue = True
@@ -293,8 +293,9 @@ Public Class RwrTable
         Dim tempFile As String
         ' The temporary file sits beside the target and is named after it, so falcon4_rwd.xml uses
         ' falcon4_rwd_Temp.xml in the same folder.
-        tempFile = System.IO.Path.GetDirectoryName(fName) & "\" & Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        tempFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
         Dim rad2deg As Single = (180 / System.Math.PI)
+        If System.IO.File.Exists(tempFile) Then System.IO.File.Delete(tempFile)
         If Not (System.IO.File.Exists(tempFile)) Then
             '************************************************************
             ' Create the settings for the writer object

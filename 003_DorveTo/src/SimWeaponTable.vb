@@ -91,7 +91,7 @@ Public Class SimWeaponTable
 
             ' Write errors are reported only through the False return.
             Try
-                Using fstr As New FileStream(fName, FileMode.OpenOrCreate)
+                Using fstr As New FileStream(fName, FileMode.Create)
                     fstr.Write(fData, 0, fData.Length)
                     fstr.Close()
 
@@ -444,9 +444,10 @@ Public Class SimWeaponTable
         End If
 
         ' The XML is written to "<name>_Temp.xml" next to the target and then copied over it.
-        Dim SWDFilePath As String = System.IO.Path.GetDirectoryName(fName) & "\" &
-                                      System.IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        Dim SWDFilePath As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(fName),
+                                      System.IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
 
+        If File.Exists(SWDFilePath) = True Then File.Delete(SWDFilePath)
         If Not System.IO.File.Exists(SWDFilePath) Then
             Dim sWpnMnemonic As String
             Dim xSettings As New XmlWriterSettings()

@@ -88,7 +88,7 @@ Public Class SquadronStoresTable
             Dim bytes() As Byte = New Byte(0) {}
             bytes = WriteFalconSSD(SquadronStoresDataTable)
             Try
-                Using x As New System.IO.FileStream(fName, IO.FileMode.OpenOrCreate)
+                Using x As New System.IO.FileStream(fName, IO.FileMode.Create)
                     x.Write(bytes, 0, bytes.Length)
                     x.Close()
                     blnSaved = True
@@ -470,15 +470,16 @@ Public Class SquadronStoresTable
         Return AllSSD
     End Function
     ''' <summary>
-    ''' Writes to &lt;name&gt;_Temp.xml beside fName, then replaces fName with it. If that temp file
-    ''' already exists it is copied over fName as it stands, without being regenerated. File errors
+    ''' Writes to &lt;name&gt;_Temp.xml beside fName, then replaces fName with it. A temp file left
+    ''' by an earlier save is deleted first, so the table is always written anew. File errors
     ''' propagate as exceptions; otherwise it returns True.
     ''' </summary>
     Public Function WriteXmlSSD(ByVal SquadronStoresDataTable As F4Structs.SquadronStoresDataType(), ByVal fName As String) As Boolean
         If SquadronStoresDataTable Is Nothing Then
             Return False
         End If
-        Dim fNameTemp As String = IO.Path.GetDirectoryName(fName) & "\" & IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        Dim fNameTemp As String = IO.Path.Combine(IO.Path.GetDirectoryName(fName), IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
+        If System.IO.File.Exists(fNameTemp) Then System.IO.File.Delete(fNameTemp)
         If Not IO.File.Exists(fNameTemp) Then
             ' Create the settings for XmlWriter.
             Dim xmlWriterSettings As New Xml.XmlWriterSettings()

@@ -72,7 +72,7 @@ Public Class VisualDataTable
                 Dim OutputData() As Byte = New Byte() {0}
                 OutputData = WriteFalconVSD(VisualDataTable)
                 Try
-                    Using fOut As New FileStream(fName, FileMode.OpenOrCreate)
+                    Using fOut As New FileStream(fName, FileMode.Create)
                         fOut.Write(OutputData, 0, OutputData.Length)
                         fOut.Close()
                         IsSaved = True

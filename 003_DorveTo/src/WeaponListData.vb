@@ -92,7 +92,7 @@ Public Class WeaponListData
             Dim DataTable(0) As Byte
             DataTable = WriteFalconWLD(WeaponListDataTable)
             Try
-                Using LData As New IO.FileStream(fName, IO.FileMode.OpenOrCreate)
+                Using LData As New IO.FileStream(fName, IO.FileMode.Create)
                     LData.Write(DataTable, 0, DataTable.Length)
                     LData.Close()
                     SaveWLD = True
@@ -399,9 +399,10 @@ Public Class WeaponListData
             Return (False)
         End If
         ' The table is written to a _Temp.xml file beside fName, then copied over fName. For a
-        ' bare file name, GetDirectoryName returns an empty string and the temp path starts at the
-        ' drive root.
-        Dim fpath As String = IO.Path.GetDirectoryName(fName) & "\" & IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        ' bare file name, GetDirectoryName returns an empty string and the temp file goes to the
+        ' current folder, beside fName.
+        Dim fpath As String = IO.Path.Combine(IO.Path.GetDirectoryName(fName), IO.Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
+        If IO.File.Exists(fpath) Then IO.File.Delete(fpath)
         If Not IO.File.Exists(fpath) Then
             Dim WLDRec As String
             Dim WLDwritter As New Xml.XmlWriterSettings()

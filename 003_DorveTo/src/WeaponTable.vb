@@ -681,11 +681,12 @@ Public Class WeaponTable
         If WeaponDataEntries Is Nothing Then
             Return False
         End If
-        Dim XmlTempFile As String = Path.GetDirectoryName(fName) + "\" + _
-                                    Path.GetFileNameWithoutExtension(fName) & "_Temp.xml"
+        Dim XmlTempFile As String = Path.Combine(Path.GetDirectoryName(fName), _
+                                    Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
         Dim F As New F4Structs
         Dim key, value As String
         Dim Range As Single
+        If File.Exists(XmlTempFile) = True Then File.Delete(XmlTempFile)
         If File.Exists(XmlTempFile) = False Then
             Dim xmlWriterSettings As XmlWriterSettings = New XmlWriterSettings With {
                 .Indent = True,

@@ -4,8 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Shared steps of the DorveTo table tests: each table goes through its own Load*/Save* as the
-''' editor calls them (missing file, XML save and load, binary save and load through the XML
-''' name's fall-back), and records are compared field by field.
+''' editor calls them (missing file, XML save over a stale temp file and load, binary save over a
+''' longer file and load through the XML name's fall-back), and records are compared field by field.
 ''' </summary>
 Public Module TableTestKit
     Public Delegate Function Loader(Of T)(ByVal DefaultDir As String, ByVal fName As String, ByRef ReadXml As Boolean) As T()
@@ -28,13 +28,21 @@ Public Module TableTestKit
         Dim xml As Boolean = True
         Assert.Null(load(dir, dir & xmlName, xml))
 
+        ' A temp file left by an interrupted save is replaced, not copied over the target.
+        File.WriteAllText(dir & Path.GetFileNameWithoutExtension(xmlName) & "_Temp.xml", "<?xml version=""1.0"" encoding=""utf-8""?>")
         Assert.True(save(table, dir & xmlName, xml))
         Dim got As T() = load(dir, dir & xmlName, xml)
         Assert.True(xml)
         AssertSame(table, got, xmlLacks)
 
         xml = False
+        ' Saved over an older, longer file, the binary file is the same as one saved fresh.
+        Assert.True(save(table.Concat(table).ToArray, dir & binName, xml))
         Assert.True(save(table, dir & binName, xml))
+        Dim saved As Byte() = File.ReadAllBytes(dir & binName)
+        File.Delete(dir & binName)
+        Assert.True(save(table, dir & binName, xml))
+        Assert.Equal(File.ReadAllBytes(dir & binName), saved)
         File.Delete(dir & xmlName)
         xml = True
         got = load(dir, dir & xmlName, xml)

@@ -162,7 +162,7 @@ Public Class TerrainFlattening
         Next f
 
         Try
-            Using fs As New IO.FileStream(fName, IO.FileMode.OpenOrCreate)
+            Using fs As New IO.FileStream(fName, IO.FileMode.Create)
                 fs.Write(TempBuffer, 0, TempBuffer.Length)
                 fs.Close()
             End Using
