@@ -183,6 +183,7 @@ namespace MapControl
 
         public void Draw(Graphics g, DisplayLayer layer)
         {
+            brush.Dispose();
             switch (layer)
             {
                 // Weather Type display
@@ -218,6 +219,8 @@ namespace MapControl
                     pen.Width = 2f;
                     g.FillPath(textBrush2, flag);
                     g.DrawPath(pen, flag);
+                    textBrush2.Dispose();
+                    m.Dispose();
                     break;
                 // CUMBASE Display
                 case DisplayLayer.CUMBASE:

@@ -344,7 +344,7 @@ namespace MapControl
         private Point CellIdxToArray(int idx)
         {
             Point p = new Point();
-            p.X = idx / (_x);
+            p.X = idx / (_y);
             p.Y = idx - (p.X * _y);
             return p;
         }
@@ -528,7 +528,7 @@ namespace MapControl
                             CellSelectedArgs cl = new CellSelectedArgs(CellIdxToArray(this.MouseOverCell));
                             cl.cell = highlightedCellList.ToArray();
                             cl.button = e.Button;
-                            CellSelectedEvent(this, cl);
+                            CellSelectedEvent?.Invoke(this, cl);
                             break;
                         case selectMode.MARQUEE:
                             if (e.Button != MouseButtons.Left)
@@ -553,7 +553,7 @@ namespace MapControl
                     cs.cell = new[] { cellList[cellIdx] };
                     cs.cellRowCol = new Point(cellList[cellIdx].X, cellList[cellIdx].Y);
                     cs.button = e.Button;
-                    CellSelectedEvent(this, cs);
+                    CellSelectedEvent?.Invoke(this, cs);
                     break;
             }
         }
@@ -661,10 +661,10 @@ namespace MapControl
 
                         lastPaintRegion = cr;
 
-                        CellSelectedArgs cs = new CellSelectedArgs(CellIdxToArray(this.MouseOverCell));
+                        CellSelectedArgs cs = new CellSelectedArgs(CellIdxToArray(idx));
                         cs.cell = highlightedCellList.ToArray();
                         cs.button = e.Button;
-                        CellSelectedEvent(this, cs);
+                        CellSelectedEvent?.Invoke(this, cs);
 
                         // redraw painted region plus old region to clear old highlights
                         this.Invalidate(pd);
@@ -742,6 +742,7 @@ namespace MapControl
             mx.Scale(z, z);
             mx.Translate(-ox, -oy, MatrixOrder.Append);
             g.SetClip(cr, CombineMode.Replace);
+            cr.Dispose();
             g.Transform = mx;
 
             Rectangle imgRectangle = new Rectangle(new Point(0, 0), img.Size);
@@ -770,7 +771,7 @@ namespace MapControl
 
             if (rt == RenderType.ONPAINT)
             {
-                g.Transform = new Matrix(1, 0, 0, 1, -ox, -oy);
+                using (Matrix t = new Matrix(1, 0, 0, 1, -ox, -oy)) g.Transform = t;
                 DrawSelection(g);
             }
         }
@@ -935,7 +936,7 @@ namespace MapControl
 
             if (Speed > 23)
             {
-                if (Speed < 27)
+                if (Speed <= 27)
                     gp.AddLine(shortTail23[0], shortTail23[1]);
                 else if(Speed> 53 &&  Speed<= 97)
                 {

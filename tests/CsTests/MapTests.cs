@@ -53,9 +53,14 @@ namespace CsTests
         public void PaintModeRaisesTheHighlightedCellsAndRightClickPicksOne()
         {
             var map = new TestMap(320, 320) { mode = selectMode.Border };   // the program's mode; 10 x 10 cells of 32 px
-            map.CellSelectedEvent += (s, e) => { map.Cells = e.cell; map.Button = e.button; };
+            map.Move(5, 5);   // no handler yet: nothing raised, nothing thrown
+            map.Down(MouseButtons.Left, 5, 5);
+            map.Down(MouseButtons.Right, 5, 5);
+            var rowCol = Point.Empty;
+            map.CellSelectedEvent += (s, e) => { map.Cells = e.cell; map.Button = e.button; rowCol = e.cellRowCol; };
             map.Move(3 * 32 + 5, 2 * 32 + 5, MouseButtons.Left);
             Assert.Equal("3,2", Cells(map.Cells));
+            Assert.Equal(new Point(3, 2), rowCol);   // the cell now under the mouse
             Assert.Equal(MouseButtons.Left, map.Button);
             map.Cells = null;
             map.Move(3 * 32 + 20, 2 * 32 + 20);   // same cell: no new event
@@ -69,6 +74,9 @@ namespace CsTests
             map.Cells = null;
             map.Down(MouseButtons.Right, 330, 10);   // right of the grid: nothing picked
             Assert.Null(map.Cells);
+            map.Columns = 5;   // 10 x 5 cells
+            map.Move(3 * 32 + 5, 2 * 32 + 5);
+            Assert.Equal(new Point(3, 2), rowCol);
         }
 
         [Fact]
@@ -171,6 +179,7 @@ namespace CsTests
             Assert.Equal(0.2f, flag(5).GetBounds().Right, 3);         // ...a short one
             Assert.Equal(0.4f, flag(10).GetBounds().Right, 3);        // one long barb
             Assert.Equal(8, flag(25).PointCount);                     // two long, one short
+            Assert.Equal(flag(25).PathPoints, flag(27).PathPoints);   // 27 still rounds to 25
             Assert.Equal(5, flag(50).PointCount);                     // shaft and a pennant
             Assert.Equal(9, flag(65).PointCount);                     // pennant, long and short barb
         }
