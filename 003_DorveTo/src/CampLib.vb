@@ -61,7 +61,7 @@ Public Class CampLib
     Public BIGGEST_RANDOM_NUMBER As Single = &H7FFF
     Public BOLTZ As Single = 0.0000000000000000000000138!
 
-    Public PI As Single = 3.1415727F
+    Public PI As Single = 3.1415927F
     Public HALF_PI As Single = 1.5707964F
     Public FOUR_PI_CUBED As Single = 1984.402F
     Public FT_TO_METERS As Single = 0.30488F
@@ -369,7 +369,7 @@ Public Class CampLib
                 Case 3 'Manager
                     Select Case Type
                         Case 1 'GTM
-                            valuetext = "Team"
+                            valuetext = "GTM"
                     End Select
                 Case 2 'Feature
                     Select Case Type
@@ -2142,7 +2142,7 @@ Public Class CampLib
 
     ''' <summary>
     ''' Reads the upper-case names WpActionString writes; unknown text gives -1. Code 8 is accepted
-    ''' only as "TIMING", and "LAND2" gives 27, which WpActionString has no name for.
+    ''' as "TIMING" or "HOLDING", and "LAND2" gives 27, which WpActionString has no name for.
     ''' </summary>
     Public Function WpActionInteger(ByVal Text As String) As Integer
         Dim iAction As Integer
@@ -2163,7 +2163,7 @@ Public Class CampLib
                 iAction = 6
             Case "LAND"
                 iAction = 7
-            Case "TIMING" 'wp_hold
+            Case "TIMING", "HOLDING" 'wp_hold
                 iAction = 8
             Case "CASCP"
                 iAction = 9

@@ -91,9 +91,8 @@ Public Class FeatureTable
     Public Function CopyFeatureClassDataType(ByRef src As F4Structs.FeatureClassDataType) As F4Structs.FeatureClassDataType
         Dim s As New F4Structs.FeatureClassDataType
         s.Angle = src.Angle
-        s.DamageMod = src.DamageMod
-        ' Detection and Name get new arrays, but DamageMod is assigned directly, so the copy and
-        ' src share that array.
+        s.DamageMod = New Byte(src.DamageMod.Count - 1) {}
+        Array.Copy(src.DamageMod, s.DamageMod, src.DamageMod.Length)
         s.Detection = New Byte(src.Detection.Count - 1) {}
         Array.Copy(src.Detection, s.Detection, src.Detection.Length)
         s.Flags = src.Flags
@@ -309,7 +308,9 @@ Public Class FeatureTable
         Dim rval As String
         Dim id As Integer
         Using reader = XmlReader.Create(FeatureDataFilePath)
-            While reader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While reader.NodeType = XmlNodeType.Element OrElse reader.Read()
                 If reader.IsStartElement() Then
                     'get element name
                     If (reader.Name = "FCDRecords") Then

@@ -231,7 +231,7 @@ Public Class HDRTable
         End If
         'Die Datei ist wie immer nicht richtig geschrieben, enthält mehr als benötigt.
 
-        Dim fs As New FileStream(ParentDatFile, FileMode.Open)
+        Dim fs As New FileStream(ParentDatFile, FileMode.Open, FileAccess.Read)
         Dim sr As New StreamReader(fs)
         Do Until sr.EndOfStream
             Dim line As String = sr.ReadLine()

@@ -204,7 +204,9 @@ Public Class PtDataTable
 
         reader2 = System.Xml.XmlReader.Create(PtTableFilePath)
         Using (reader2)
-            While reader2.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While reader2.NodeType = Xml.XmlNodeType.Element OrElse reader2.Read()
                 If reader2.IsStartElement Then
                     If reader2.Name <> "PDRecords" Then
                         If reader2.Name = "PD" Then
@@ -641,13 +643,14 @@ Public Class PtDataTable
                         PDxs(CInt(RecNumS)).heading = CSng(currBuff)
                     End If
                 End If
-                ' Flags bit value 2 resets the branch counter, and a nonzero rootIdx advances
-                ' it and stores it in branchNbr. The counter carries over from one PD element
-                ' to the next, so branchNbr depends on the order of records in the file.
-                If (PDxs(CInt(RecNumS)).flags And 2) <> 0 Then
+                ' Flags bit value 2 resets the branch counter at the Flags element, and a nonzero
+                ' rootIdx advances it once at the RootIdx element and stores it in branchNbr. The
+                ' counter carries over from one PD element to the next, so branchNbr depends on
+                ' the order of records in the file.
+                If element.ChildNodes(cpd).Name = "Flags" AndAlso (PDxs(CInt(RecNumS)).flags And 2) <> 0 Then
                     PDxCount = 0
                 End If
-                If PDxs(CInt(RecNumS)).rootIdx <> 0 Then
+                If element.ChildNodes(cpd).Name = "RootIdx" AndAlso PDxs(CInt(RecNumS)).rootIdx <> 0 Then
                     PDxCount += 1
                     PDxs(CInt(RecNumS)).branchNbr = PDxCount
                 End If
@@ -675,6 +678,16 @@ Public Class PtDataTable
                         PDxs(CInt(RecNumS)).parkingPointGroup = CInt(currBuff)
                     End If
                 End If
+                If element.ChildNodes(cpd).Name = "CrossingPoint" Then
+                    currBuff = element.ChildNodes.Item(cpd).InnerText
+                    If IsNumeric(currBuff) Then
+                        If CDbl(currBuff) > 0 Then
+                            PDxs(CInt(RecNumS)).isCrossingPoint = True
+                        End If
+                    ElseIf LCase(currBuff) = "true" Then
+                        PDxs(CInt(RecNumS)).isCrossingPoint = True
+                    End If
+                End If
             Next '(cpd)
 
 
@@ -700,7 +713,9 @@ Public Class PtDataTable
 
         reader2 = System.Xml.XmlReader.Create(fName)
         Using (reader2)
-            While reader2.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While reader2.NodeType = Xml.XmlNodeType.Element OrElse reader2.Read()
                 If reader2.IsStartElement Then
                     If reader2.Name <> "PDRecords" Then
                         If reader2.Name = "PD" Then
@@ -709,6 +724,11 @@ Public Class PtDataTable
                             ' readers, which place each record by Num.
                             PDxCount += 1
                             ReDim Preserve PDxs(PDxCount - 1)
+                            ' The values WriteXmlPDX leaves out, as the DOM readers restore them.
+                            PDxs(PDxCount - 1).maxheight = PT_DEFAULT_SIZE
+                            PDxs(PDxCount - 1).maxwidth = PT_DEFAULT_SIZE
+                            PDxs(PDxCount - 1).maxlength = PT_DEFAULT_SIZE
+                            PDxs(PDxCount - 1).heading = 360
                         End If
                     End If
                 End If
@@ -785,12 +805,12 @@ Public Class PtDataTable
                         End If
                     End If
                     If PDxCount > 0 Then
-                        ' The same branch counter rule applies here, and it is checked after
-                        ' every element once a PD has been started.
-                        If (PDxs(PDxCount - 1).flags And 2) <> 0 Then
+                        ' The same branch counter rule applies here, at the Flags and RootIdx
+                        ' elements once a PD has been started.
+                        If NodeCurrName = "Flags" AndAlso (PDxs(PDxCount - 1).flags And 2) <> 0 Then
                             BranchCount = 0
                         End If
-                        If PDxs(PDxCount - 1).rootIdx <> 0 Then
+                        If NodeCurrName = "RootIdx" AndAlso PDxs(PDxCount - 1).rootIdx <> 0 Then
                             BranchCount += 1
                             PDxs(PDxCount - 1).branchNbr = BranchCount
                         End If
@@ -1124,10 +1144,10 @@ Public Class PtDataTable
                         End If
                         ' The same branch counter rule applies here, and PDxCount is not reset
                         ' between objective files, so numbering continues across folders.
-                        If (PDxs(PDxIdx).flags And 2) <> 0 Then
+                        If element.ChildNodes(cpd).Name = "Flags" AndAlso (PDxs(PDxIdx).flags And 2) <> 0 Then
                             PDxCount = 0
                         End If
-                        If PDxs(PDxIdx).rootIdx <> 0 Then
+                        If element.ChildNodes(cpd).Name = "RootIdx" AndAlso PDxs(PDxIdx).rootIdx <> 0 Then
                             PDxCount += 1
                             PDxs(PDxIdx).branchNbr = PDxCount
                         End If

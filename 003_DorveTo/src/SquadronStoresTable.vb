@@ -400,7 +400,9 @@ Public Class SquadronStoresTable
 
         Dim timer As DateTime = DateTime.Now
         Using reader As System.Xml.XmlReader = System.Xml.XmlReader.Create(fName)
-            While reader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read()
                 If reader.IsStartElement() Then
                     ' Read all branches and process each as required
                     If reader.Name <> "SSDRecords" Then

@@ -203,7 +203,9 @@ Public Class VisualDataTable
         ' written as 10.0.
         Dim NauticalMileToM As Single = 6076.211F
         Using xmlReader As Xml.XmlReader = Xml.XmlReader.Create(VisualTableFilePath)
-            While xmlReader.Read
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While xmlReader.NodeType = Xml.XmlNodeType.Element OrElse xmlReader.Read
                 If xmlReader.IsStartElement Then
 
                     'Return only when you have START tag  
@@ -273,7 +275,9 @@ Public Class VisualDataTable
         tmpVSD.left = 0
         tmpVSD.right = 0
         Using xmlReader As Xml.XmlReader = Xml.XmlReader.Create(VisualFilePath)
-            While xmlReader.Read
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While xmlReader.NodeType = Xml.XmlNodeType.Element OrElse xmlReader.Read
                 If xmlReader.IsStartElement Then
 
                     'Return only when you have START tag  

@@ -269,7 +269,9 @@ Public Class WeaponListData
         Dim WLDTable(Cnt - 1) As F4Structs.WeaponListDataType
         Dim startTime As System.DateTime = Date.Now
         Using CampXmlDoc As Xml.XmlReader = Xml.XmlReader.Create(WLDTableFilePath)
-            While (CampXmlDoc.Read)
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While (CampXmlDoc.NodeType = Xml.XmlNodeType.Element OrElse CampXmlDoc.Read)
                 If CampXmlDoc.IsStartElement Then
                     If CampXmlDoc.Name <> "WLDRecords" Then
                         ' Records are appended in document order, and the Num attribute does not
@@ -341,7 +343,9 @@ Public Class WeaponListData
         WLDTable.Quantity = Nothing
 
         Using CampXmlDoc As Xml.XmlReader = Xml.XmlReader.Create(WLDFilePath)
-            While (CampXmlDoc.Read)
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While (CampXmlDoc.NodeType = Xml.XmlNodeType.Element OrElse CampXmlDoc.Read)
                 If CampXmlDoc.IsStartElement Then
                     If CampXmlDoc.Name <> "WLDRecords" Then
                         ' A second WLD element does not start a new record. Preserve keeps the

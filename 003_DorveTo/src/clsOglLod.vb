@@ -69,20 +69,21 @@ Public Class clsOglLod
 
             ' Older builds take the object folder from the registry. The viewer is not started if
             ' that registry step fails.
-            If Me.Build < 16826 Then
+            If Me.Build <= 16826 Then
 
                 If Not CheckOglLodReg(objsubdir) Then Exit Sub
 
             End If
-            If Not Mid(objsubdir, objsubdir.Length - 2, 2) = "\\" Then objsubdir = objsubdir & "\"
+            ' The folder ends in a doubled backslash, which a closing quote reads as one.
+            If Not Mid(objsubdir, objsubdir.Length - 1, 2) = "\\" Then objsubdir = objsubdir & "\"
             Dim param As String
-            If Me.Build < 16826 Then
-                param = Lod & " " & objsubdir
+            If Me.Build <= 16826 Then
+                param = """" & Lod & """ """ & objsubdir & """"
             Else
                 ' Newer builds take the folder through /basedir. Quoting keeps a path with spaces
                 ' as one argument.
                 objsubdir = """" & objsubdir & """" & " "
-                param = "/basedir " & objsubdir & Lod
+                param = "/basedir " & objsubdir & """" & Lod & """"
             End If
             Process.Start(New ProcessStartInfo With {.FileName = Cmdline, .Arguments = param, .UseShellExecute = True, .WindowStyle = ProcessWindowStyle.Normal})
         End If

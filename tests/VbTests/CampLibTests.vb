@@ -13,6 +13,8 @@ Public Class CampLibTests
         For i = -1 To 26 : Assert.Equal(i, L.ActionInteger(L.ActionString(i))) : Next
         For i = 0 To 14 : Assert.Equal(i, L.FormationInteger(L.FormationString(i))) : Next
         For i = 0 To 12 : Assert.Equal(i, L.OrdersInteger(L.OrdersString(i))) : Next
+        For i = 0 To 26 : Assert.Equal(i, L.WpActionInteger(L.WpActionString(i))) : Next
+        Assert.Equal(1, L.TypeToInteger(3, 3, L.TypeToString(3, 3, 1))) ' the land domain's manager
         ' Mission names come from MissionTypeEnum: 0 to 50 in newer versions (41 is AMIS_RELOCATE), 0 to 41 before.
         For i = 0 To 50 : Assert.Equal(i, L.AmisInteger(L.AmisString(i, 36, 21000), 36, 21000)) : Next
         For i = 0 To 41 : Assert.Equal(i, L.AmisInteger(L.AmisString(i, 30, 16000), 30, 16000)) : Next

@@ -54,7 +54,10 @@ Public Class HdrTableTests
                 "TextureSets = 2", "switches = 3", "dofs = " & n, "addslot = 1 2 3", "addslot = 4 5.5 6", "addlod = model_12.bml 1000",
                 "addlod = Model_" & (13 + n) & ".BML 5000.5"})
         Next
-        Dim h = New HDRTable().CreateHDRTableNewStyle(dir)
+        Dim h As F4Structs.HDR
+        Using held As New FileStream(dir & "0/parent.dat", FileMode.Open, FileAccess.Read, FileShare.Read) ' open elsewhere for reading only
+            h = New HDRTable().CreateHDRTableNewStyle(dir)
+        End Using
         Assert.Equal(2, h.Parents.Length)
         For n = 0 To 1
             Dim p = h.Parents(n)

@@ -38,17 +38,23 @@ Public Class ModelViewerTests
     Public Sub OglLodStartsOpenGLLODAboveBuild16826ElseOglLodBesideTheProgramAfterSettingItsRegistryPath()
         Dim exe As String = Path.Combine(Install, "Tools", "OpenGLLOD", "OpenGLLOD.exe")
         Dim viewer As New clsOglLod With {.Build = 17000, .FalconDir = Install, .objectdir = ""}
-        Assert.Equal({"/basedir", Install & "\data\terrdata\objects\", "5"}, StartedWith(exe, Sub() viewer.ViewModel("5")))
+        Assert.Equal({"/basedir", Install & "\data\terrdata\objects\", "my model.lod"}, StartedWith(exe, Sub() viewer.ViewModel("my model.lod")))
 
-        ' Older builds: oglLod.exe beside the program, the object folder (holding KoreaObj.hdr) also in the registry.
-        Dim dir As String = TempDir()
+        ' Older builds, up to 16826: oglLod.exe beside the program, the object folder (holding KoreaObj.hdr) also in
+        ' the registry. Paths with spaces stay whole.
+        Dim dir As String = Path.Combine(TempDir(), "Program Files")
+        Directory.CreateDirectory(dir)
         File.Copy(Path.Combine(Install, "Bin", "x64", "Editor.exe"), Path.Combine(dir, "oglLod.exe"))
         File.WriteAllBytes(Path.Combine(dir, "KoreaObj.hdr"), {})
         Registry.CurrentUser.DeleteSubKeyTree(LodKey, False)
         viewer = New clsOglLod With {.Build = 16000, .ProgramPath = dir, .objectdir = dir & "\"}
-        Assert.Equal({"5", dir & "\"}, StartedWith(Path.Combine(dir, "oglLod.exe"), Sub() viewer.ViewModel("5")))
+        Assert.Equal({"my model.lod", dir & "\"}, StartedWith(Path.Combine(dir, "oglLod.exe"), Sub() viewer.ViewModel("my model.lod")))
         Assert.Equal(dir & "\", Registry.CurrentUser.OpenSubKey(LodKey).GetValue("FalconObjects"))
-        Directory.Delete(dir, True)
+        Registry.CurrentUser.CreateSubKey(LodKey).SetValue("FalconObjects", "old")
+        viewer.Build = 16826
+        Assert.Equal({"my model.lod", dir & "\"}, StartedWith(Path.Combine(dir, "oglLod.exe"), Sub() viewer.ViewModel("my model.lod")))
+        Assert.Equal(dir & "\", Registry.CurrentUser.OpenSubKey(LodKey).GetValue("FalconObjects"))
+        Directory.Delete(Path.GetDirectoryName(dir), True)
     End Sub
 
     <Fact>

@@ -43,6 +43,16 @@ Public Module TableTestKit
         Directory.Delete(dir, True)
     End Sub
 
+    ''' <summary>Saves the table as XML, takes out the whitespace between its elements and loads it again.</summary>
+    Public Sub CompactRoundTrip(Of T)(ByVal xmlName As String, ByVal load As Loader(Of T), ByVal save As Saver(Of T), ByVal table As T(), ParamArray xmlLacks As String())
+        Dim dir As String = NewDir()
+        Dim xml As Boolean = True
+        Assert.True(save(table, dir & xmlName, xml))
+        File.WriteAllText(dir & xmlName, Text.RegularExpressions.Regex.Replace(File.ReadAllText(dir & xmlName), ">\s+<", "><"))
+        AssertSame(table, load(dir, dir & xmlName, xml), xmlLacks)
+        Directory.Delete(dir, True)
+    End Sub
+
     ''' <summary>Compares every public field; Singles to 0.1 %, Char arrays as text without NUL padding.</summary>
     Public Sub AssertSame(Of T)(ByVal expected As T(), ByVal actual As T(), ParamArray skip As String())
         Assert.Equal(expected.Length, actual.Length)

@@ -23,7 +23,10 @@ Public Class TerrainTests
     Public Sub ReadTheaterDotMapFileReadsHeaderPalettesLodSizesAndOptionalFields()
         Dim path As String = IO.Path.GetTempFileName()
         File.WriteAllBytes(path, MapBytes())
-        Dim map = New TheaterDotMapFileReader().ReadTheaterDotMapFile(path)
+        Dim map As Structs.TheaterDotMapFileInfo
+        Using held As New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read) ' open elsewhere for reading only
+            map = New TheaterDotMapFileReader().ReadTheaterDotMapFile(path)
+        End Using
         Assert.Equal(New Object() {80.0F, 64UI, 32UI, 0.5F, 2UI, 1UI, 2UI}, New Object() {map.FeetBetweenL0Posts, map.MEAMapWidth, map.MEAMapHeight, map.FeetToMeaCellConversionFactor, map.NumLODs, map.LastNearTiledLOD, map.LastFarTiledLOD})
         Assert.Equal(Color.FromArgb(128, 200, 100, 40), map.Pallete(5))
         Assert.Equal(Color.FromArgb(128, 0, 110, 0), map.GreenPallete(5))
@@ -91,7 +94,10 @@ Public Class TerrainTests
         Assert.True(tf.WriteElevationFlat(path, flats, 4))
 
         Dim ver As Short
-        Dim back = tf.ReadElevationFlat(path, ver)
+        Dim back As Flattening()
+        Using held As New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read) ' open elsewhere for reading only
+            back = tf.ReadElevationFlat(path, ver)
+        End Using
         Assert.Equal(4S, ver)
         Assert.Equal(2, back.Length)
         For f As Integer = 0 To 1

@@ -61,6 +61,8 @@ Public Class WeaponTableTests
         b.WeaponID(5) = -1 : b.Quantity(7) = 2
         Dim t As New WeaponListData
         RoundTrip("falcon4_wld.xml", "falcon4.wld", AddressOf t.LoadWLD, AddressOf t.SaveWLD, {a, b}, {})
+        CompactRoundTrip("falcon4_wld.xml", AddressOf t.LoadWLD, AddressOf t.SaveWLD, {a, b})
+        CompactRoundTrip("falcon4_wld.xml", Function(d As String, f As String, ByRef x As Boolean) {t.ReadXmlWLD_Single(f)}, AddressOf t.SaveWLD, {b})
     End Sub
 
     Private Shared Function Weapon(ByVal index As Short, ByVal name As String, ByVal ttl As Byte, ByVal velocity As Short) As F4Structs.WeaponClassDataType

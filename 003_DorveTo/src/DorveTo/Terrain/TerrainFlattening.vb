@@ -41,7 +41,7 @@ Public Class TerrainFlattening
         Dim FlatName As String
 
         Try
-            Using fs As New IO.FileStream(fName, IO.FileMode.Open)
+            Using fs As New IO.FileStream(fName, IO.FileMode.Open, IO.FileAccess.Read)
                 fs.Seek(0, IO.SeekOrigin.Begin)
                 fs.Read(tempBuffer, 0, tempBuffer.Length)
                 fs.Close()

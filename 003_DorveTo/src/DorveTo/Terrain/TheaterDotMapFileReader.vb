@@ -21,7 +21,7 @@ Public Class TheaterDotMapFileReader
         ' file length plus one.
         Dim buffer(info.Length) As Byte
 
-        Using reader As New IO.FileStream(theaterDotMapFilePath, IO.FileMode.Open)
+        Using reader As New IO.FileStream(theaterDotMapFilePath, IO.FileMode.Open, IO.FileAccess.Read)
             reader.Seek(0, IO.SeekOrigin.Begin)
             reader.Read(buffer, 0, buffer.Length)
         End Using
