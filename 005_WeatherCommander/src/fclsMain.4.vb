@@ -250,7 +250,7 @@ Partial Public Class fclsMain
       Dim uncompressedSize As Integer
 
       Try
-        Using fs As New FileStream(tac, FileMode.Open)
+        Using fs As New FileStream(tac, FileMode.Open, FileAccess.Read)
           fs.Seek(0, SeekOrigin.Begin)
           fs.Read(fdata, 0, fdata.Length)
           fs.Close()

@@ -24,7 +24,7 @@ Partial Public Class fclsMain
         Dim filedata(finfo.Length - 1) As Byte
         Dim ptr As Integer
         Try
-            Using fs As New FileStream(FileName, FileMode.Open)
+            Using fs As New FileStream(FileName, FileMode.Open, FileAccess.Read)
                 fs.Seek(0, SeekOrigin.Begin)
                 fs.Read(filedata, 0, filedata.Length)
                 fs.Close()

@@ -181,7 +181,9 @@ Public Class FileJobTests
             w.Write(8) : w.Write(10) : w.Write(10) : w.Write(New Byte(32 + 120 * 100 - 1) {})
         End Using
         Assert.Equal(2, Run(f, "ReadFMapData", file, False))
-        Assert.Equal(-1, Run(f, "ReadFMapData", file, True))
+        Using held As New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read) ' open elsewhere for reading only
+            Assert.Equal(-1, Run(f, "ReadFMapData", file, True))
+        End Using
         Assert.Equal(10, Member(f, "XCELLS"))
         ' The theatre's size, but cut short after the map-wide values.
         Using w As New IO.BinaryWriter(IO.File.Create(file))
