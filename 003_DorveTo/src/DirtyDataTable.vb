@@ -158,7 +158,9 @@ Public Class DirtyDataTable
         Dim intNumDDP As Integer
         'Loop through the xml file
         Using DDPReader As XmlReader = XmlReader.Create(DDPFilePath)
-            Do While DDPReader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            Do While DDPReader.NodeType = XmlNodeType.Element OrElse DDPReader.Read()
                 If DDPReader.IsStartElement Then
                     If Not DDPReader.Name = "DDPRecords" Then
                         If DDPReader.Name = "DDP" Then

@@ -208,7 +208,9 @@ Public Class IRSTTable
         Dim tb As Single = CSng(Math.PI) / 180.0F
 
         Using xmlFile As XmlReader = XmlReader.Create(IRSTTableFilePath)
-            Do While xmlFile.Read
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            Do While xmlFile.NodeType = XmlNodeType.Element OrElse xmlFile.Read
                 If xmlFile.IsStartElement Then
                     If xmlFile.Name <> "ICDRecords" Then
                         If xmlFile.Name = "ICD" Then

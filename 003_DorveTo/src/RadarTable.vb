@@ -349,7 +349,9 @@ Public Class RadarTable
         Dim reader As XmlReader = XmlReader.Create(RadarTableFilePath)
 
         Try
-            While reader.Read
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While reader.NodeType = XmlNodeType.Element OrElse reader.Read
                 If reader.IsStartElement Then
                     ' Only RCD elements start a record, and records take array positions in
                     ' document order. Each gets the placeholder name "Radar n", which a Name
@@ -366,8 +368,8 @@ Public Class RadarTable
                 If reader.NodeType = XmlNodeType.Element Then
                     nodeName = reader.Name
                     ' This advances to the element's content. For container elements that content
-                    ' is indented whitespace holding a newline, which is treated as no value.
-                    ' Because this Read consumes a node, the loop's next Read lands past it.
+                    ' is indented whitespace holding a newline, or the first child, either taken
+                    ' as no value.
                     reader.Read()
                     If String.IsNullOrEmpty(reader.Value) Then
                         nodeValue = "" 'no value data

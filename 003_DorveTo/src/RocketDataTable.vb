@@ -210,7 +210,9 @@ Public Class RocketDataTable
         Dim fieldValue As String
         Dim startTime As DateTime = DateTime.Now
         Using xmlReader As XmlReader = XmlReader.Create(RocketTableFilePath)
-            While xmlReader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While xmlReader.NodeType = XmlNodeType.Element OrElse xmlReader.Read()
                 If xmlReader.IsStartElement Then
                     If (xmlReader.Name = "RKTRecords") Then
                     ElseIf xmlReader.Name = "RKT" Then

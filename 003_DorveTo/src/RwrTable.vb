@@ -236,7 +236,9 @@ Public Class RwrTable
         Dim d2r As Single = System.Math.PI / 180.0
         Dim startTime As DateTime = DateTime.Now
         Using xmlReader As XmlReader = XmlReader.Create(RwrTableFilePath)
-            While xmlReader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While xmlReader.NodeType = XmlNodeType.Element OrElse xmlReader.Read()
                 If xmlReader.IsStartElement Then
                     If (xmlReader.Name = "RWDRecords") Then
                     ElseIf xmlReader.Name = "RWD" Then

@@ -293,7 +293,9 @@ Public Class SimWeaponTable
         Dim dt As Date = Now()
 
         Using Reader As XmlReader = XmlReader.Create(SimWpnTableFilePath)
-            While Reader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While Reader.NodeType = XmlNodeType.Element OrElse Reader.Read()
                 If Reader.IsStartElement() Then
                     ' Each SWD start tag appends one record, and the fields that follow fill
                     ' the last one. Records are therefore numbered by their order in the file.
@@ -372,7 +374,9 @@ Public Class SimWeaponTable
         Dim v As String
 
         Using Reader As XmlReader = XmlReader.Create(SimWpnFilePath)
-            While Reader.Read()
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While Reader.NodeType = XmlNodeType.Element OrElse Reader.Read()
                 ' This parses the same way as ReadXmlSWD, but every field goes into one
                 ' record. If the file has several SWD elements, the last value of each field
                 ' wins.

@@ -388,7 +388,9 @@ Public Class WeaponTable
 
         Dim xReader As XmlReader = XmlReader.Create(WeaponTableFilePath)
         Using (xReader)
-            While (xReader.Read())
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While xReader.NodeType = XmlNodeType.Element OrElse xReader.Read()
                 'loop while we are not at the end of the document
                 If xReader.IsStartElement() = True Then
                     If xReader.Name = "WCDRecords" Then
@@ -406,11 +408,10 @@ Public Class WeaponTable
                     End If
                 End If
 
-                ' Reading relies on whitespace between elements, as the indented output of
-                ' WriteXmlWCD has. IsStartElement skips that whitespace to reach the next element,
-                ' and the Read below then moves onto that element's text. Without whitespace, the
-                ' Read after a WCD element lands on its first child, and that child's value is
-                ' skipped.
+                ' IsStartElement skips the whitespace between elements, as the indented output of
+                ' WriteXmlWCD has, to reach the next element, and the Read below then moves onto
+                ' that element's text. Without whitespace, the Read after a WCD element lands on
+                ' its first child, which the loop then takes as it is.
                 If xReader.NodeType = XmlNodeType.Element Then
                     'check to make sure we are at an element before doing work
                     key = xReader.Name
@@ -549,7 +550,9 @@ Public Class WeaponTable
 
         Dim xReader As XmlReader = XmlReader.Create(WeaponFilePath)
         Using (xReader)
-            While (xReader.Read())
+            ' Where the Read after a start tag already stands on the next element (a file without
+            ' whitespace between elements), that element is taken without reading past it.
+            While xReader.NodeType = XmlNodeType.Element OrElse xReader.Read()
                 'loop while we are not at the end of the document
                 If xReader.IsStartElement() = True Then
                     If xReader.Name = "WCDRecords" Then

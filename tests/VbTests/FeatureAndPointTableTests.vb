@@ -22,7 +22,6 @@ Public Class FeatureAndPointTableTests
             .Detection = {8, 7, 6, 5, 4, 3, 2, 1}, .DamageMod = {100, 0, 1, 2, 3, 4, 5, 6, 7, 8, 9}}
         Dim t As New FeatureTable
         RoundTrip("falcon4_fcd.xml", "falcon4.fcd", AddressOf t.LoadFCD, AddressOf t.SaveFCD, {a, b}, {})
-        CompactRoundTrip("falcon4_fcd.xml", AddressOf t.LoadFCD, AddressOf t.SaveFCD, {a, b})
         Dim copy = t.CopyFeatureClassDataType(a) ' a copy of its own
         copy.DamageMod(0) = 99
         Assert.Equal(CByte(0), a.DamageMod(0))
@@ -34,7 +33,6 @@ Public Class FeatureAndPointTableTests
         Dim pd = {New F4Structs.PtDataType With {.xOffset = 10.5F, .yOffset = -20.25F, .type = 3, .flags = 1},
                   New F4Structs.PtDataType With {.xOffset = -1234.125F, .yOffset = 0.5F, .type = 8, .flags = 6}}
         RoundTrip("falcon4_pd.xml", "falcon4.pd", AddressOf t.LoadPD, AddressOf t.SavePD, pd, {})
-        CompactRoundTrip("falcon4_pd.xml", AddressOf t.LoadPD, AddressOf t.SavePD, pd)
     End Sub
 
     Private Shared ReadOnly XmlOnly As String() = {"heading", "branchNbr", "taxiwayLetter", "runwayNumber", "runwaySide", "parkingPointGroup", "isCrossingPoint"}

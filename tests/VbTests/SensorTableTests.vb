@@ -47,7 +47,6 @@ Public Class SensorTableTests
             .left = Rad(-20), .right = Rad(20)}
         Dim t As New VisualDataTable
         RoundTrip("falcon4_vsd.xml", "falcon4.vsd", AddressOf t.LoadVSD, AddressOf t.SaveVSD, {a, b}, {"Name"})
-        CompactRoundTrip("falcon4_vsd.xml", AddressOf t.LoadVSD, AddressOf t.SaveVSD, {a, b})
         Dim unnamed = b : unnamed.Name = "" ' an empty element straight before the next one
         CompactRoundTrip("falcon4_vsd.xml", Function(d As String, f As String, ByRef x As Boolean) {t.ReadXmlVSD_Single(f)}, AddressOf t.SaveVSD, {unnamed})
     End Sub

@@ -4,8 +4,9 @@ Imports Xunit
 
 ''' <summary>
 ''' Shared steps of the DorveTo table tests: each table goes through its own Load*/Save* as the
-''' editor calls them (missing file, XML save over a stale temp file and load, binary save over a
-''' longer file and load through the XML name's fall-back), and records are compared field by field.
+''' editor calls them (missing file, XML save over a stale temp file and load, also without whitespace,
+''' binary save over a longer file and load through the XML name's fall-back), and records are compared
+''' field by field.
 ''' </summary>
 Public Module TableTestKit
     Public Delegate Function Loader(Of T)(ByVal DefaultDir As String, ByVal fName As String, ByRef ReadXml As Boolean) As T()
@@ -34,6 +35,9 @@ Public Module TableTestKit
         Dim got As T() = load(dir, dir & xmlName, xml)
         Assert.True(xml)
         AssertSame(table, got, xmlLacks)
+        ' A file without whitespace between its elements reads the same.
+        File.WriteAllText(dir & xmlName, Text.RegularExpressions.Regex.Replace(File.ReadAllText(dir & xmlName), ">\s+<", "><"))
+        AssertSame(table, load(dir, dir & xmlName, xml), xmlLacks)
 
         xml = False
         ' Saved over an older, longer file, the binary file is the same as one saved fresh.

@@ -61,7 +61,6 @@ Public Class WeaponTableTests
         b.WeaponID(5) = -1 : b.Quantity(7) = 2
         Dim t As New WeaponListData
         RoundTrip("falcon4_wld.xml", "falcon4.wld", AddressOf t.LoadWLD, AddressOf t.SaveWLD, {a, b}, {})
-        CompactRoundTrip("falcon4_wld.xml", AddressOf t.LoadWLD, AddressOf t.SaveWLD, {a, b})
         CompactRoundTrip("falcon4_wld.xml", Function(d As String, f As String, ByRef x As Boolean) {t.ReadXmlWLD_Single(f)}, AddressOf t.SaveWLD, {b})
     End Sub
 
@@ -77,8 +76,10 @@ Public Class WeaponTableTests
     Public Sub WeaponTableSavesAndLoads()
         Dim t As New WeaponTable
         ' Velocity starts at bit 3 of the packed bullet byte, above the TTL's three bits.
-        RoundTrip("falcon4_wcd.xml", "falcon4.wcd", AddressOf t.LoadWCD, Function(w As F4Structs.WeaponClassDataType(), f As String, ByRef x As Boolean) t.SaveWCD(w, f, x, 36, 21419),
-                  {Weapon(1, "AIM-9M", 7, 1), Weapon(2, "M61 Vulcan 20mm", 5, 31)}, {},
+        Dim save As Saver(Of F4Structs.WeaponClassDataType) = Function(w As F4Structs.WeaponClassDataType(), f As String, ByRef x As Boolean) t.SaveWCD(w, f, x, 36, 21419)
+        RoundTrip("falcon4_wcd.xml", "falcon4.wcd", AddressOf t.LoadWCD, save, {Weapon(1, "AIM-9M", 7, 1), Weapon(2, "M61 Vulcan 20mm", 5, 31)}, {},
                   "FuelCapacity", "NumChaffs", "EcmStrength", "numFlares")
+        CompactRoundTrip("falcon4_wcd.xml", Function(d As String, f As String, ByRef x As Boolean) {t.ReadXmlWCD_Single(f)}, save, {Weapon(2, "M61 Vulcan 20mm", 5, 31)},
+                         "FuelCapacity", "NumChaffs", "EcmStrength", "numFlares")
     End Sub
 End Class
