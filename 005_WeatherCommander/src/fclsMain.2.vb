@@ -120,9 +120,9 @@ Partial Public Class fclsMain
         lblXcells.Text = "Cells X: " & TheaterXCells & ExtraSpace
         lblYCells.Text = "Cells Y: " & TheaterYCells & ExtraSpace
 
-        ' These start values are set after Setup has run, so the opacity here replaces the one
-        ' read from the setup file.
-        trbOpacity.Value = 127
+        ' These start values are set after Setup has run; the opacity only without a setup file, so
+        ' the one read from it stays.
+        If Not System.IO.File.Exists(SetupFileName) Then trbOpacity.Value = 127
         cboWeatherType.SelectedIndex = 1
         trbPressure.Value = 1013
         trbTemp.Value = 15

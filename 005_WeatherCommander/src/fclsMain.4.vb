@@ -719,16 +719,16 @@ Partial Public Class fclsMain
     btnSetMove.Enabled = True
 
 
-    ' Original values are kept for editing and animation. The bounds are inclusive upper
-    ' indices, so each dimension gets one more element than XCELLS or YCELLS; the third
-    ' dimension holds 10 wind layers (0 to 9).
-    WeatherTypeOrg = New Integer(XCELLS, YCELLS) {}
-    PressureOrg = New Integer(XCELLS, YCELLS) {}
-    TemperatureOrg = New Single(XCELLS, YCELLS) {}
-    WindSpeedOrgNew = New Single(XCELLS, YCELLS, 9) {}
-    WindHeadingOrgNew = New Single(XCELLS, YCELLS, 9) {}
-    WindSpeedOrg = New Single(XCELLS, YCELLS) {}
-    WindHeadingOrg = New Single(XCELLS, YCELLS) {}
+    ' Original values are kept for editing and animation, indexed (y, x) as the grids are. The
+    ' bounds are inclusive upper indices, so each dimension gets one more element than YCELLS or
+    ' XCELLS; the third dimension holds 10 wind layers (0 to 9).
+    WeatherTypeOrg = New Integer(YCELLS, XCELLS) {}
+    PressureOrg = New Integer(YCELLS, XCELLS) {}
+    TemperatureOrg = New Single(YCELLS, XCELLS) {}
+    WindSpeedOrgNew = New Single(YCELLS, XCELLS, 9) {}
+    WindHeadingOrgNew = New Single(YCELLS, XCELLS, 9) {}
+    WindSpeedOrg = New Single(YCELLS, XCELLS) {}
+    WindHeadingOrg = New Single(YCELLS, XCELLS) {}
 
     For y As Integer = 0 To (XCELLS - 1)
       For x As Integer = 0 To (YCELLS - 1)

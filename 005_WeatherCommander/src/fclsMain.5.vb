@@ -36,6 +36,12 @@ Partial Public Class fclsMain
 
         ptr = 0
 
+        ' Fewer than 12 bytes hold no cells in any version, so the header is not read.
+        If filedata.Length < 12 Then
+            ReadFMapData = 4
+            Exit Function
+        End If
+
         ' A version above LatestFileVersion is taken as a headerless version-0 file. ptr stays at
         ' 0, so these same four bytes are then read as XCELLS.
         FileVersion = CInt(BitConverter.ToUInt32(filedata, ptr))
@@ -49,6 +55,10 @@ Partial Public Class fclsMain
         ' Out-of-range values are skipped, because setting a NumericUpDown Value outside
         ' Minimum..Maximum throws.
         If FileVersion = 6 AndAlso (MinorPart >= 35 And Build > 20383 And Build < 20905) Then
+            If filedata.Length < ptr + 20 Then
+                ReadFMapData = 4
+                Exit Function
+            End If
             Year = BitConverter.ToInt32(filedata, ptr)
             ptr = ptr + 4
             Month = BitConverter.ToInt32(filedata, ptr)
@@ -77,6 +87,10 @@ Partial Public Class fclsMain
         End If
 
         If FileVersion >= 5 Then
+            If filedata.Length < ptr + 32 Then
+                ReadFMapData = 4
+                Exit Function
+            End If
             Map_Wind_Heading = BitConverter.ToInt32(filedata, ptr)
             ptr = ptr + 4
             Map_Wind_Speed = BitConverter.ToSingle(filedata, ptr)
@@ -109,7 +123,7 @@ Partial Public Class fclsMain
             If FileVersion >= 5 Then
                 FrmSize = FrmSize + 7 * 4
                 FrmSize = FrmSize + 4 * 4
-                FrmSize = FrmSize + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 2) + (CLng(XCELLS) * YCELLS * 4)
+                FrmSize = FrmSize + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4)
             End If
         Else
             FrmSize = (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4) + (CLng(XCELLS) * YCELLS * 4)
@@ -136,7 +150,7 @@ Partial Public Class fclsMain
         ' The grids follow one fixed file order: weather type, pressure, temperature, wind speed,
         ' wind heading, cumulus base, density, size, tower flag, shower flag, fog end, fog layer
         ' height. Reordering these blocks shifts ptr and misreads every later grid.
-        ReDim WeatherType(XCELLS, YCELLS)
+        ReDim WeatherType(YCELLS, XCELLS)
         Array.Clear(WeatherType, 0, WeatherType.Length)
         For Y As Integer = 0 To XCELLS - 1
             For X As Integer = 0 To YCELLS - 1
@@ -145,7 +159,7 @@ Partial Public Class fclsMain
             Next X
         Next Y
 
-        ReDim Pressure(XCELLS, YCELLS)
+        ReDim Pressure(YCELLS, XCELLS)
         Array.Clear(Pressure, 0, Pressure.Length)
         For Y As Integer = 0 To XCELLS - 1
             For X As Integer = 0 To YCELLS - 1
@@ -156,7 +170,7 @@ Partial Public Class fclsMain
             Next X
         Next Y
 
-        ReDim Temperature(XCELLS, YCELLS)
+        ReDim Temperature(YCELLS, XCELLS)
         Array.Clear(Temperature, 0, Temperature.Length)
         For Y As Integer = 0 To XCELLS - 1
             For X As Integer = 0 To YCELLS - 1
@@ -166,7 +180,7 @@ Partial Public Class fclsMain
         Next Y
 
 
-        ReDim WindSpeedNew(XCELLS, YCELLS, 9)
+        ReDim WindSpeedNew(YCELLS, XCELLS, 9)
         Array.Clear(WindSpeedNew, 0, WindSpeedNew.Length)
         If (MinorPart >= 34) And (Build > 17665) Then
             For Y As Integer = 0 To XCELLS - 1
@@ -208,7 +222,7 @@ Partial Public Class fclsMain
                 Next X
             Next Y
         Else
-            ReDim WindSpeed(XCELLS, YCELLS)
+            ReDim WindSpeed(YCELLS, XCELLS)
             Array.Clear(WindSpeed, 0, WindSpeed.Length)
             For Y As Integer = 0 To XCELLS - 1
                 For X As Integer = 0 To YCELLS - 1
@@ -218,7 +232,7 @@ Partial Public Class fclsMain
             Next Y
         End If
 
-        ReDim WindHeadingNew(XCELLS, YCELLS, 9)
+        ReDim WindHeadingNew(YCELLS, XCELLS, 9)
         Array.Clear(WindHeadingNew, 0, WindHeadingNew.Length)
 
         If (MinorPart >= 34 And Build > 17665) Then
@@ -259,7 +273,7 @@ Partial Public Class fclsMain
                 Next X
             Next Y
         Else
-            ReDim WindHeading(XCELLS, YCELLS)
+            ReDim WindHeading(YCELLS, XCELLS)
             Array.Clear(WindHeading, 0, WindHeading.Length)
             For Y As Integer = 0 To XCELLS - 1
                 For X As Integer = 0 To YCELLS - 1
@@ -270,21 +284,21 @@ Partial Public Class fclsMain
         End If
 
 
-        ReDim CumulusBase(XCELLS, YCELLS)
+        ReDim CumulusBase(YCELLS, XCELLS)
         Array.Clear(CumulusBase, 0, CumulusBase.Length)
-        ReDim CumulusDensity(XCELLS, YCELLS)
+        ReDim CumulusDensity(YCELLS, XCELLS)
         Array.Clear(CumulusDensity, 0, CumulusDensity.Length)
-        ReDim CumulusSize(XCELLS, YCELLS)
+        ReDim CumulusSize(YCELLS, XCELLS)
         Array.Clear(CumulusSize, 0, CumulusSize.Length)
-        ReDim HasTowerCumulus(XCELLS, YCELLS)
+        ReDim HasTowerCumulus(YCELLS, XCELLS)
         Array.Clear(HasTowerCumulus, 0, HasTowerCumulus.Length)
-        ReDim HasShowerCumulus(XCELLS, YCELLS)
+        ReDim HasShowerCumulus(YCELLS, XCELLS)
         Array.Clear(HasShowerCumulus, 0, HasShowerCumulus.Length)
 
 
-        ReDim FogEndBelowLayerMapData(XCELLS, YCELLS)
+        ReDim FogEndBelowLayerMapData(YCELLS, XCELLS)
         Array.Clear(FogEndBelowLayerMapData, 0, FogEndBelowLayerMapData.Length)
-        ReDim FogLayerZ(XCELLS, YCELLS)
+        ReDim FogLayerZ(YCELLS, XCELLS)
         Array.Clear(FogLayerZ, 0, FogLayerZ.Length)
 
         ' New in file version 5
@@ -430,20 +444,20 @@ Partial Public Class fclsMain
     ''' all zero, with the four contrail layers and the map-wide values cleared.
     ''' </summary>
     Private Sub ClearValues()
-        ReDim WeatherType(TheaterXCells, TheaterYCells)
-        ReDim Pressure(TheaterXCells, TheaterYCells)
-        ReDim Temperature(TheaterXCells, TheaterYCells)
-        ReDim WindSpeedNew(TheaterXCells, TheaterYCells, 10)
-        ReDim WindHeadingNew(TheaterXCells, TheaterYCells, 10)
-        ReDim WindSpeed(TheaterXCells, TheaterYCells)
-        ReDim WindHeading(TheaterXCells, TheaterYCells)
-        ReDim CumulusBase(TheaterXCells, TheaterYCells)
-        ReDim CumulusDensity(TheaterXCells, TheaterYCells)
-        ReDim CumulusSize(TheaterXCells, TheaterYCells)
-        ReDim HasTowerCumulus(TheaterXCells, TheaterYCells)
-        ReDim HasShowerCumulus(TheaterXCells, TheaterYCells)
-        ReDim FogEndBelowLayerMapData(TheaterXCells, TheaterYCells)
-        ReDim FogLayerZ(TheaterXCells, TheaterYCells)
+        ReDim WeatherType(TheaterYCells, TheaterXCells)
+        ReDim Pressure(TheaterYCells, TheaterXCells)
+        ReDim Temperature(TheaterYCells, TheaterXCells)
+        ReDim WindSpeedNew(TheaterYCells, TheaterXCells, 10)
+        ReDim WindHeadingNew(TheaterYCells, TheaterXCells, 10)
+        ReDim WindSpeed(TheaterYCells, TheaterXCells)
+        ReDim WindHeading(TheaterYCells, TheaterXCells)
+        ReDim CumulusBase(TheaterYCells, TheaterXCells)
+        ReDim CumulusDensity(TheaterYCells, TheaterXCells)
+        ReDim CumulusSize(TheaterYCells, TheaterXCells)
+        ReDim HasTowerCumulus(TheaterYCells, TheaterXCells)
+        ReDim HasShowerCumulus(TheaterYCells, TheaterXCells)
+        ReDim FogEndBelowLayerMapData(TheaterYCells, TheaterXCells)
+        ReDim FogLayerZ(TheaterYCells, TheaterXCells)
         ReDim Map_ContrailLayer(3)
         Map_Wind_Heading = 0
         Map_Wind_Speed = 0
@@ -527,40 +541,40 @@ Partial Public Class fclsMain
             FrmSize = (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4)
         End If
 
-        ReDim WeatherType(XCELLS, YCELLS)
+        ReDim WeatherType(YCELLS, XCELLS)
         Array.Clear(WeatherType, 0, WeatherType.Length)
         For X As Integer = 0 To XCELLS - 1
             For Y As Integer = 0 To YCELLS - 1
-                WeatherType(X, Y) = 1
+                WeatherType(Y, X) = 1
             Next Y
         Next X
 
-        ReDim Pressure(XCELLS, YCELLS)
+        ReDim Pressure(YCELLS, XCELLS)
         Array.Clear(Pressure, 0, Pressure.Length)
         For X As Integer = 0 To XCELLS - 1
             For Y As Integer = 0 To YCELLS - 1
-                Pressure(X, Y) = 1013
+                Pressure(Y, X) = 1013
             Next Y
         Next X
 
-        ReDim Temperature(XCELLS, YCELLS)
+        ReDim Temperature(YCELLS, XCELLS)
         Array.Clear(Temperature, 0, Temperature.Length)
         For X As Integer = 0 To XCELLS - 1
             For Y As Integer = 0 To YCELLS - 1
-                Temperature(X, Y) = 15 ' Assign 15 degree default
+                Temperature(Y, X) = 15 ' Assign 15 degree default
             Next Y
         Next X
 
 
         If (MinorPart >= 34) And (Build > 17665) Then
             ' Sized 0 to 10, and both loops below fill all eleven levels.
-            ReDim WindSpeedNew(XCELLS, YCELLS, 10)
+            ReDim WindSpeedNew(YCELLS, XCELLS, 10)
             Array.Clear(WindSpeedNew, 0, WindSpeedNew.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
                     Dim tmp As Integer = 5
                     For CX As Integer = 0 To 10
-                        WindSpeedNew(X, Y, CX) = tmp
+                        WindSpeedNew(Y, X, CX) = tmp
                         ' tmp is an Integer, so each 2.5 step is rounded half to even when stored.
                         ' The levels come out 5, 8, 10, 12, 14 and so on up to 26.
                         tmp = tmp + 2.5F
@@ -568,32 +582,32 @@ Partial Public Class fclsMain
                 Next Y
             Next X
 
-            ReDim WindHeadingNew(XCELLS, YCELLS, 10)
+            ReDim WindHeadingNew(YCELLS, XCELLS, 10)
             Array.Clear(WindHeadingNew, 0, WindHeadingNew.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
                     ' Same pattern for headings in whole degrees: 30, 34 and so on up to 70.
                     Dim tmp As Integer = 30
                     For CX As Integer = 0 To 10
-                        WindHeadingNew(X, Y, CX) = tmp
+                        WindHeadingNew(Y, X, CX) = tmp
                         tmp = tmp + 4
                     Next CX
                 Next Y
             Next X
         Else
-            ReDim WindSpeed(XCELLS, YCELLS)
+            ReDim WindSpeed(YCELLS, XCELLS)
             Array.Clear(WindSpeed, 0, WindSpeed.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
-                    WindSpeed(X, Y) = 5.0F
+                    WindSpeed(Y, X) = 5.0F
                 Next Y
             Next X
 
-            ReDim WindHeading(XCELLS, YCELLS)
+            ReDim WindHeading(YCELLS, XCELLS)
             Array.Clear(WindHeading, 0, WindHeading.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
-                    WindHeading(X, Y) = 300.0F
+                    WindHeading(Y, X) = 300.0F
                 Next Y
             Next X
         End If
@@ -603,7 +617,7 @@ Partial Public Class fclsMain
         ' shower and fog height grids below follow the thresholds for version 7 and the latest
         ' version.
         If (MinorPart >= 34) And (Build > 17665) Then
-            ReDim CumulusBase(XCELLS, YCELLS)
+            ReDim CumulusBase(YCELLS, XCELLS)
             Array.Clear(CumulusBase, 0, CumulusBase.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
@@ -611,7 +625,7 @@ Partial Public Class fclsMain
                 Next Y
             Next X
 
-            ReDim CumulusDensity(XCELLS, YCELLS)
+            ReDim CumulusDensity(YCELLS, XCELLS)
             Array.Clear(CumulusDensity, 0, CumulusDensity.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
@@ -619,7 +633,7 @@ Partial Public Class fclsMain
                 Next Y
             Next X
 
-            ReDim CumulusSize(XCELLS, YCELLS)
+            ReDim CumulusSize(YCELLS, XCELLS)
             Array.Clear(CumulusSize, 0, CumulusSize.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
@@ -627,7 +641,7 @@ Partial Public Class fclsMain
                 Next Y
             Next X
 
-            ReDim HasTowerCumulus(XCELLS, YCELLS)
+            ReDim HasTowerCumulus(YCELLS, XCELLS)
             Array.Clear(HasTowerCumulus, 0, HasTowerCumulus.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
@@ -635,7 +649,7 @@ Partial Public Class fclsMain
                 Next Y
             Next X
 
-            ReDim FogEndBelowLayerMapData(XCELLS, YCELLS)
+            ReDim FogEndBelowLayerMapData(YCELLS, XCELLS)
             Array.Clear(FogEndBelowLayerMapData, 0, FogEndBelowLayerMapData.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
@@ -645,7 +659,7 @@ Partial Public Class fclsMain
         End If
 
         If (MinorPart >= 36) And (Build > 21107) Then
-            ReDim HasShowerCumulus(XCELLS, YCELLS)
+            ReDim HasShowerCumulus(YCELLS, XCELLS)
             Array.Clear(HasShowerCumulus, 0, HasShowerCumulus.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1
@@ -655,7 +669,7 @@ Partial Public Class fclsMain
         End If
 
         If (MinorPart >= 36) And (Build > 24791) Then
-            ReDim FogLayerZ(XCELLS, YCELLS)
+            ReDim FogLayerZ(YCELLS, XCELLS)
             Array.Clear(FogLayerZ, 0, FogLayerZ.Length)
             For X As Integer = 0 To XCELLS - 1
                 For Y As Integer = 0 To YCELLS - 1

@@ -116,13 +116,12 @@ Partial Public Class fclsMain
 
         Try
 
-            Dim blk As IO.StreamWriter
             ' CreateText replaces any existing file at this path.
-            blk = System.IO.File.CreateText(SaveFile)
+            Using blk As IO.StreamWriter = System.IO.File.CreateText(SaveFile)
 
-            blk.Write(strNew)
-            blk.Flush()
-            blk.Dispose()
+                blk.Write(strNew)
+                blk.Flush()
+            End Using
             Me.Cursor = Cursors.Arrow
 
         Catch ex As Exception
@@ -467,9 +466,8 @@ Partial Public Class fclsMain
 
 #Region "Convert data to byte and create array"
 
-        ' This buffer starts with one element rather than zero, so it is one byte longer than n
-        ' throughout.
-        Dim OutArray() As Byte = New Byte(0) {}
+        ' As in SaveFFile, the array starts empty, so n always equals OutArray.Length.
+        Dim OutArray() As Byte = New Byte() {}
         Dim n As Integer = 0
         '---- XCELLS ----
         Dim bytXCELLS() As Byte = BitConverter.GetBytes(Me.XCELLS)
@@ -730,7 +728,7 @@ Partial Public Class fclsMain
             If Mid(s, 1, 1) <> "#" Then
                 ' A line with the wrong word count only produces a message; parsing of that line
                 ' continues.
-                If WordCount(s) <> XCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "WeatherType error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If WordCount(s) <> YCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "WeatherType error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 If n > XCELLS Then Exit For
 
@@ -768,7 +766,7 @@ Partial Public Class fclsMain
         For n As Integer = 0 To XCELLS
             s = arrLines(Start + n)
             If Mid(s, 1, 1) <> "#" Then
-                If WordCount(s) <> XCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "Pressure error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If WordCount(s) <> YCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "Pressure error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 If n > XCELLS Then Exit For
 
@@ -804,7 +802,7 @@ Partial Public Class fclsMain
         For n As Integer = 0 To XCELLS
             s = arrLines(Start + n)
             If Mid(s, 1, 1) <> "#" Then
-                If WordCount(s) <> XCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "Temperature error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If WordCount(s) <> YCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "Temperature error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 If n > XCELLS Then Exit For
 
@@ -840,7 +838,7 @@ Partial Public Class fclsMain
         For n As Integer = 0 To XCELLS
             s = arrLines(Start + n)
             If Mid(s, 1, 1) <> "#" Then
-                If WordCount(s) <> XCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "Wind Speed error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If WordCount(s) <> YCELLS Then MessageBox.Show("Line does not contain the correct amount of values.", "Wind Speed error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 If n > XCELLS Then Exit For
 

@@ -45,7 +45,7 @@ Partial Public Class fclsMain
             If Mid(s, 1, 1) <> "#" Then
 
                 ' A wrong word count only warns; the line is still parsed.
-                If WordCount(s) <> XCELLS Then
+                If WordCount(s) <> YCELLS Then
                     MessageBox.Show("Line does not contain the correct amount of values.", "Wind Heading error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
 
@@ -675,13 +675,13 @@ Partial Public Class fclsMain
                             ElseIf c.csize = 1 Then
                                 lblValue.Text = "LARGER"
                             ElseIf c.csize = 2 Then
-                                lblValue.Text = "LARGE"
-                            ElseIf c.csize = 3 Then
                                 lblValue.Text = "MEDIUM"
+                            ElseIf c.csize = 3 Then
+                                lblValue.Text = "SMALL"
                             ElseIf c.csize = 4 Then
                                 lblValue.Text = "SMALLER"
                             ElseIf c.csize = 5 Then
-                                lblValue.Text = "SMALL"
+                                lblValue.Text = "SMALLEST"
                             End If
 
                         Case 7

@@ -268,7 +268,7 @@ Partial Public Class fclsMain
         For Each c As Cell In e.cell
             ' The first cell outside the grid ends the loop, so the cells after it keep their
             ' previous values.
-            If (c.X < 0 Or c.X > XCELLS) OrElse (c.Y < 0 Or c.Y > XCELLS) Then
+            If (c.X < 0 Or c.X > YCELLS) OrElse (c.Y < 0 Or c.Y > XCELLS) Then
                 Exit For
             End If
             c.weatherType = WeatherType(c.X, c.Y)
@@ -373,7 +373,8 @@ Partial Public Class fclsMain
 
     ''' <summary>
     ''' Each pass advances campaign time by CampaignMinutes, shifts the original grid by the drift
-    ''' for that step and redraws the map. The loop runs max + 1 times unless blnRun is cleared.
+    ''' over the minutes elapsed and redraws the map. The loop runs max + 1 times unless blnRun is
+    ''' cleared.
     ''' </summary>
     Private Sub RunAnimation()
         Dim TimeNow As UInteger
@@ -389,7 +390,7 @@ Partial Public Class fclsMain
                                        End Sub))
 
             Dim x, y As Integer
-            GetShift(i, MoveDir, MoveSpd, x, y)
+            GetShift(TimeNow \ CampaignLib.CampaignMinutes, MoveDir, MoveSpd, x, y)
             Dim cellx, celly As Single
             ' The shift is converted to cells with floating division. The loop then fixes one axis
             ' by one grid width per pass until both lie within 0..XCELLS and 0..YCELLS, ends
@@ -517,8 +518,8 @@ Partial Public Class fclsMain
                     TrueY = TrueY - YCELLS
                 End If
                 If MinorPart >= 34 And build > 17665 Then
-                    For idx As Integer = 0 To 10
-                        WindSpeedNew(y, x, SelectedAlt) = WindSpeedOrgNew(TrueY, TrueX, SelectedAlt)
+                    For idx As Integer = 0 To 9
+                        WindSpeedNew(y, x, idx) = WindSpeedOrgNew(TrueY, TrueX, idx)
                     Next
                 Else
                     WindSpeed(y, x) = WindSpeedOrg(TrueY, TrueX)
@@ -541,8 +542,8 @@ Partial Public Class fclsMain
                     TrueY = TrueY - YCELLS
                 End If
                 If MinorPart >= 34 And build > 17665 Then
-                    For idx As Integer = 0 To 10
-                        WindHeadingNew(y, x, SelectedAlt) = WindHeadingOrgNew(TrueY, TrueX, SelectedAlt)
+                    For idx As Integer = 0 To 9
+                        WindHeadingNew(y, x, idx) = WindHeadingOrgNew(TrueY, TrueX, idx)
                     Next
                 Else
                     WindHeading(y, x) = WindHeadingOrg(TrueY, TrueX)

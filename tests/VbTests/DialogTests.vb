@@ -92,29 +92,40 @@ Public Class DialogTests
         Dim ini As String = IO.Path.GetTempFileName()
         Dim f As fclsMain = W.Started(ini)
         Dim org = SmallMap(f)
+        ' The wind of every level drifts, not only of the level shown (0): level 5's speeds and level 7's headings.
+        Dim speedOrg(,,) As Single = W.Member(f, "WindSpeedOrgNew")
+        Dim headingOrg(,,) As Single = W.Member(f, "WindHeadingOrgNew")
+        For a As Integer = 0 To 5
+            For b As Integer = 0 To 5
+                speedOrg(a, b, 5) = org(a, b)
+                headingOrg(a, b, 7) = org(a, b)
+            Next
+        Next
         W.SetMember(f, "MoveDir", 0)
         W.SetMember(f, "MoveSpd", 50)
         Dim btn As Button = Find(f, "btnAnimation")
         btn.Enabled = True
-        btn.PerformClick()
-        Dim grid(,) As Integer = W.Member(f, "WeatherType")
-        Dim until As Date = Now.AddSeconds(60)
-        Do While grid(0, 0) <= org(0, 0) And Now < until
-            Application.DoEvents()
-        Loop
+        ' Stopped at the sixth pass, six minutes: 50 kt is 5064 ft a minute, 30384 ft rounds to one cell of 56927 ft.
+        Dim passes As Integer = 0
+        AddHandler CType(Find(f, "Map1"), MapControl.Map).GridInitialiseEvent, Sub(s, e)
+                                                                                   passes += 1
+                                                                                   If passes = 6 Then btn.PerformClick()
+                                                                               End Sub
         btn.PerformClick()
         Dim worker As System.ComponentModel.BackgroundWorker = W.Member(f, "_bgwAnim")
-        Do While worker.IsBusy And Now < until
+        Dim until As Date = Now.AddSeconds(60)
+        Do While (passes < 6 Or worker.IsBusy) And Now < until
             Application.DoEvents()
         Loop
         Assert.False(worker.IsBusy)
         Assert.Equal("Run Animation", btn.Text)
-        ' Heading 0 moves along the second index only: every row is the original shifted by the same k cells.
-        Dim k As Integer = grid(0, 0) - org(0, 0)
-        Assert.InRange(k, 1, 5)
+        ' Heading 0 moves along the second index only: every row is the original shifted by one cell.
+        Dim grid(,) As Integer = W.Member(f, "WeatherType")
+        Dim speed(,,) As Single = W.Member(f, "WindSpeedNew")
+        Dim heading(,,) As Single = W.Member(f, "WindHeadingNew")
         For a As Integer = 0 To 5
             For b As Integer = 0 To 5
-                Assert.Equal(org(a, (b + k) Mod 6), grid(a, b))
+                Assert.Equal({org(a, (b + 1) Mod 6), org(a, (b + 1) Mod 6), org(a, (b + 1) Mod 6)}, {grid(a, b), CInt(speed(a, b, 5)), CInt(heading(a, b, 7))})
             Next
         Next
         f.Close()

@@ -173,6 +173,64 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub MapsOfATheatreOfFiveByEightCellsOpenCellByCellInBothFormats()
+        Dim f As fclsMain = Started()
+        ' The theatre's counts and the map's, as Shown sets them: X 5 cells, Y 8; grids are indexed (y, x).
+        SetMember(f, "TheaterXCells", 5)
+        SetMember(f, "TheaterYCells", 8)
+        Dim m As MapControl.Map = f.Controls.Find("Map1", True)(0)
+        m.Columns = 5
+        m.Rows = 8
+        Dim cells As MapControl.Cell() = Nothing
+        AddHandler m.GridInitialiseEvent, Sub(s, a) cells = a.cell
+        Run(f, "CreateNewMapData")
+        Run(f, "ShowMap")
+        Grid(f, "WeatherType").SetValue(4, 7, 4)
+        Grid(f, "Pressure").SetValue(990, 7, 0)
+        Grid(f, "Temperature").SetValue(-2.5F, 0, 4)
+        Grid(f, "WindSpeedNew").SetValue(33.0F, 6, 3, 0)
+        Grid(f, "FogLayerZ").SetValue(1500.0F, 7, 4)
+        Dim before As New Dictionary(Of String, Array)
+        For Each g As String In Grids
+            before(g) = Grid(f, g).Clone()
+        Next
+        Dim boxes As Integer = 0
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each d As Form In Application.OpenForms
+                                   If d.Modal Then
+                                       boxes += 1
+                                       d.DialogResult = DialogResult.OK
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+
+        For Each file As String In {Temp(".fmap"), Temp(".map")}
+            If file.EndsWith(".fmap") Then Run(f, "SaveFFile", file) Else Run(f, "SaveMFile", file)
+            Run(f, "ClearValues")
+            Run(f, "OpenFile", file)
+            Assert.Equal(0, boxes)
+            For Each g As String In If(file.EndsWith(".fmap"), Grids, {"WeatherType", "Pressure", "Temperature"})
+                For y As Integer = 0 To 7
+                    For x As Integer = 0 To 4
+                        Dim same As Boolean = If(Grid(f, g).Rank = 2, Grid(f, g).GetValue(y, x).Equals(before(g).GetValue(y, x)),
+                                                 Grid(f, g).GetValue(y, x, 0).Equals(before(g).GetValue(y, x, 0)))
+                        If Not same Then Assert.Fail(file & " " & g & "(" & y & ", " & x & ")")
+                    Next
+                Next
+            Next
+            ' The animation's originals and the map's cells hold the map as opened.
+            Assert.Equal(4, CType(Member(f, "WeatherTypeOrg"), Integer(,))(7, 4))
+            Assert.Equal(MapControl.WeatherType.INCLEMENT, cells.Single(Function(c) c.X = 7 And c.Y = 4).weatherType)
+            IO.File.Delete(file)
+        Next
+        t.Stop()
+        Close(f)
+    End Sub
+
+    <Fact>
     Public Sub FilesOfAnotherSizeOrCutShortAreRefused()
         Dim file As String = Temp(".fmap")
         Dim f As fclsMain = Started()
@@ -187,6 +245,13 @@ Public Class FileJobTests
         Using w As New IO.BinaryWriter(IO.File.Create(file))
             w.Write(8) : w.Write(59) : w.Write(59) : w.Write(New Byte(32 + 100 - 1) {})
         End Using
+        Assert.Equal(4, Run(f, "ReadFMapData", file, False))
+        ' Cut short inside the header, or empty.
+        Using w As New IO.BinaryWriter(IO.File.Create(file))
+            w.Write(8) : w.Write(59) : w.Write(59) : w.Write(45) : w.Write(20.0F)
+        End Using
+        Assert.Equal(4, Run(f, "ReadFMapData", file, False))
+        IO.File.WriteAllBytes(file, {})
         Assert.Equal(4, Run(f, "ReadFMapData", file, False))
         IO.File.WriteAllLines(file, {"# NBR X CELLS", "10", "# NBR Y CELLS", "10"})
         Assert.Equal(2, Run(f, "ReadMMapData", file))
