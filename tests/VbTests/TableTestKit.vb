@@ -35,9 +35,7 @@ Public Module TableTestKit
         Dim got As T() = load(dir, dir & xmlName, xml)
         Assert.True(xml)
         AssertSame(table, got, xmlLacks)
-        ' A file without whitespace between its elements reads the same.
-        File.WriteAllText(dir & xmlName, Text.RegularExpressions.Regex.Replace(File.ReadAllText(dir & xmlName), ">\s+<", "><"))
-        AssertSame(table, load(dir, dir & xmlName, xml), xmlLacks)
+        CompactRoundTrip(xmlName, load, save, table, xmlLacks) ' no whitespace between the elements
 
         xml = False
         ' Saved over an older, longer file, the binary file is the same as one saved fresh.
