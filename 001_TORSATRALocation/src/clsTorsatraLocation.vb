@@ -11,9 +11,7 @@ Public Class clsTorsatraLocation
 
         Try
             Using objRegHelper As New clsRegistryHelper
-                Dim FalconInt As String() = objRegHelper.GetInstalls(clsRegistryHelper.RegistryHive.LocalMachine, CompanyName)
-
-                Return FalconInt
+                Return objRegHelper.GetInstalls(clsRegistryHelper.RegistryHive.LocalMachine, CompanyName)
             End Using
         Catch
         End Try
@@ -27,7 +25,7 @@ Public Class clsTorsatraLocation
     ''' <summary>
     ''' Returns the version suffix of the installed key whose baseDir equals FalconDir. Names are
     ''' scanned from last to first. With no match, the result is the suffix of the first name. An
-    ''' empty or missing list returns the text set at 62 or 65 instead of a version.
+    ''' empty or missing list returns "FalconInt is empty" or "FalconInt is nothing" instead of a version.
     ''' </summary>
     Public Function FalconKey(ByVal FalconDir As String) As String
 
