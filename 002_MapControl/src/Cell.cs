@@ -2,7 +2,6 @@ using System.Windows.Forms;
 using System;
 using System.Drawing.Drawing2D;
 using System.Drawing;
-using System.Security.Cryptography;
 
 namespace MapControl
 {
@@ -259,7 +258,7 @@ namespace MapControl
                     g.FillRectangle(brush, _rect);
                     if (_fogend < 10.0f) 
                     {
-                        strfogend = String.Format("{0:0.0}", Math.Round(_fogend, 1)).ToString(); ;
+                        strfogend = String.Format("{0:0.0}", Math.Round(_fogend, 1));
                     }
                     else
                     {
