@@ -206,7 +206,7 @@ namespace MapControl
                 // WIND Display
                 case DisplayLayer.WIND:
                     brush = new SolidBrush(Color.FromArgb(opacity, WindSpeedColour));
-                    SolidBrush textBrush2 = new SolidBrush(Color.FromArgb(Color.Black.ToArgb()));
+                    SolidBrush textBrush2 = new SolidBrush(Color.Black);
                     g.FillRectangle(brush, _rect);
                     GraphicsPath flag = WindFlag.CreateFlag(_windSpeed);
                     Matrix m = new Matrix();
@@ -214,7 +214,7 @@ namespace MapControl
                     m.Rotate(_windDirection);
                     m.Scale(_size, _size);
                     flag.Transform(m);
-                    pen.Color = Color.FromArgb(Color.Black.ToArgb());
+                    pen.Color = Color.Black;
                     pen.Width = 2f;
                     g.FillPath(textBrush2, flag);
                     g.DrawPath(pen, flag);
