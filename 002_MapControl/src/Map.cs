@@ -197,8 +197,7 @@ namespace MapControl
             _y = 10;
             _zoom = 1;
             mx = new Matrix();
-            Bitmap tmpImg = new Bitmap(this.CreateParams.Width, this.CreateParams.Height);
-            InitalizeImage(tmpImg);
+            InitalizeImage(new Bitmap(this.CreateParams.Width, this.CreateParams.Height));
             InitialiseGrid();
             InitaliseScrollBars();
         }
@@ -209,7 +208,6 @@ namespace MapControl
             Image tmp = new Bitmap(this.img.Width, this.img.Height);
             Graphics g = Graphics.FromImage(tmp);
             Rectangle rc = new Rectangle(new Point(0,0), tmp.Size);
-            PaintEventArgs pe = new PaintEventArgs(g, rc);
             Paint(g, rc, RenderType.IMAGE);
             return (Bitmap)tmp;
         }
@@ -220,7 +218,6 @@ namespace MapControl
             hScrollBar1.Location = new Point(0, this.ClientSize.Height - 17);
             if (img != null)
             {
-                Rectangle rc = this.destRect;
                 int len = (int)(img.Width * zoom) - destRect.Width;
 
                 if (len <= 0)
@@ -240,7 +237,6 @@ namespace MapControl
             vScrollBar1.Location = new Point(this.ClientSize.Width - 17, 0);
             if (img != null)
             {
-                Rectangle rc = this.destRect;
                 int len = (int)(img.Height * zoom) - destRect.Height;
 
                 if (len <= 0)
@@ -395,8 +391,6 @@ namespace MapControl
             if (idx < 0 || idx >= (Rows * Columns))
                 return -1;
 
-            Cell c = cellList[idx];
-
             return idx;
         }
 
@@ -434,7 +428,6 @@ namespace MapControl
 
             double minDistance = double.MaxValue;
             PointF fpMin = new PointF();
-            int miniIdx = 0;
 
             foreach (PointF fp in scalePoints)
             {
@@ -444,7 +437,6 @@ namespace MapControl
                     minDistance = d;
                     fpMin = fp;
                 }
-                miniIdx++;
             }
 
             return fpMin;
