@@ -205,11 +205,11 @@ namespace MapControl
         /// Draws current control to new image
         public Bitmap GetImage()
         {
-            Image tmp = new Bitmap(this.img.Width, this.img.Height);
+            Bitmap tmp = new Bitmap(this.img.Width, this.img.Height);
             Graphics g = Graphics.FromImage(tmp);
             Rectangle rc = new Rectangle(new Point(0,0), tmp.Size);
             Paint(g, rc, RenderType.IMAGE);
-            return (Bitmap)tmp;
+            return tmp;
         }
 
         void InitaliseScrollBars()
@@ -706,7 +706,7 @@ namespace MapControl
         private void Paint(Graphics g, Rectangle e, RenderType rt = RenderType.ONPAINT)
         {
             // get rectangle defining available draw area
-            RectangleF stackCanvas = (RectangleF)e;
+            RectangleF stackCanvas = e;
             Region cr = new Region(stackCanvas);
 
             float z = 1;
