@@ -54,8 +54,8 @@ namespace MapControl
 
         private int _offsetX;
         private int _offsetY;
-        private int _x;
-        private int _y;
+        private int _rows;
+        private int _columns;
         private int _opacity;
         private float _zoom;
 
@@ -96,12 +96,12 @@ namespace MapControl
         {
             get
             {
-                return _x;
+                return _rows;
             }
 
             set
             {
-                _x = value;
+                _rows = value;
                 InitialiseGrid();
             }
         }
@@ -110,12 +110,12 @@ namespace MapControl
         {
             get
             {
-                return _y;
+                return _columns;
             }
 
             set
             {
-                _y = value;
+                _columns = value;
                 InitialiseGrid();
             }
         }
@@ -193,8 +193,8 @@ namespace MapControl
         public Map()
         {
             InitializeComponent();
-            _x = 10;
-            _y = 10;
+            _rows = 10;
+            _columns = 10;
             _zoom = 1;
             mx = new Matrix();
             InitalizeImage(new Bitmap(this.CreateParams.Width, this.CreateParams.Height));
@@ -280,7 +280,7 @@ namespace MapControl
 
             cellList = new Cell[(Rows * Columns)];
      
-            int length1 = 0;
+            int cellIdx = 0;
             for (int i = 0; i < Rows; i++)
             {
                 for (int j = 0; j < Columns; j++)
@@ -289,7 +289,7 @@ namespace MapControl
                     int y = j*cellSize;
                     Rectangle rc = new Rectangle(x, y, cellSize, cellSize);
                     Cell cell = new Cell(rc, i, j);
-                    cellList[length1++] = cell;
+                    cellList[cellIdx++] = cell;
                 }
             }
             if (GridInitialiseEvent != null)
@@ -340,8 +340,8 @@ namespace MapControl
         private Point CellIdxToArray(int idx)
         {
             Point p = new Point();
-            p.X = idx / (_y);
-            p.Y = idx - (p.X * _y);
+            p.X = idx / (_columns);
+            p.Y = idx - (p.X * _columns);
             return p;
         }
 
@@ -412,7 +412,7 @@ namespace MapControl
             return Math.Sqrt(Math.Pow((p1.X - p0.X), 2) + Math.Pow((p1.Y - p0.Y), 2));
         }
 
-        private PointF currentPointIdx;
+        private PointF currentPoint;
 
         // return point from grid which is closest to mouse position - precaclulate scaled grid points
         private PointF GetClosestPoint(PointF pm)
@@ -589,9 +589,9 @@ namespace MapControl
                     if (e.Button == MouseButtons.Left)
                     {
                         PointF pf = this.GetClosestPoint(new Point(e.X, e.Y));
-                        if (pf != currentPointIdx)
+                        if (pf != currentPoint)
                         {
-                            currentPointIdx = pf;
+                            currentPoint = pf;
                             selPointList.Add(pf);
                           
                             pl.Add(pf);
@@ -706,8 +706,8 @@ namespace MapControl
         private void Paint(Graphics g, Rectangle e, RenderType rt = RenderType.ONPAINT)
         {
             // get rectangle defining available draw area
-            RectangleF stackCanvas = e;
-            Region cr = new Region(stackCanvas);
+            RectangleF drawArea = e;
+            Region cr = new Region(drawArea);
 
             float z = 1;
             int ox = 0;
@@ -715,8 +715,8 @@ namespace MapControl
 
             if (rt == RenderType.ONPAINT)
             {
-                stackCanvas.Width -= vScrollBar1.Width;
-                stackCanvas.Height -= hScrollBar1.Height;
+                drawArea.Width -= vScrollBar1.Width;
+                drawArea.Height -= hScrollBar1.Height;
 
                 Rectangle vrc = new Rectangle(vScrollBar1.Left, vScrollBar1.Top, vScrollBar1.Width, ClientSize.Height);
                 Rectangle hrc = new Rectangle(hScrollBar1.Left, hScrollBar1.Top, ClientSize.Width, hScrollBar1.Height);
