@@ -2,7 +2,6 @@ using System.Windows.Forms;
 using System;
 using System.Drawing.Drawing2D;
 using System.Drawing;
-using System.Security.Cryptography;
 
 namespace MapControl
 {
@@ -207,7 +206,7 @@ namespace MapControl
                 // WIND Display
                 case DisplayLayer.WIND:
                     brush = new SolidBrush(Color.FromArgb(opacity, WindSpeedColour));
-                    SolidBrush textBrush2 = new SolidBrush(Color.FromArgb(Color.Black.ToArgb()));
+                    SolidBrush textBrush2 = new SolidBrush(Color.Black);
                     g.FillRectangle(brush, _rect);
                     GraphicsPath flag = WindFlag.CreateFlag(_windSpeed);
                     Matrix m = new Matrix();
@@ -215,7 +214,7 @@ namespace MapControl
                     m.Rotate(_windDirection);
                     m.Scale(_size, _size);
                     flag.Transform(m);
-                    pen.Color = Color.FromArgb(Color.Black.ToArgb());
+                    pen.Color = Color.Black;
                     pen.Width = 2f;
                     g.FillPath(textBrush2, flag);
                     g.DrawPath(pen, flag);
@@ -259,7 +258,7 @@ namespace MapControl
                     g.FillRectangle(brush, _rect);
                     if (_fogend < 10.0f) 
                     {
-                        strfogend = String.Format("{0:0.0}", Math.Round(_fogend, 1)).ToString(); ;
+                        strfogend = String.Format("{0:0.0}", Math.Round(_fogend, 1));
                     }
                     else
                     {

@@ -54,8 +54,8 @@ namespace MapControl
 
         private int _offsetX;
         private int _offsetY;
-        private int _x;
-        private int _y;
+        private int _rows;
+        private int _columns;
         private int _opacity;
         private float _zoom;
 
@@ -96,12 +96,12 @@ namespace MapControl
         {
             get
             {
-                return _x;
+                return _rows;
             }
 
             set
             {
-                _x = value;
+                _rows = value;
                 InitialiseGrid();
             }
         }
@@ -110,12 +110,12 @@ namespace MapControl
         {
             get
             {
-                return _y;
+                return _columns;
             }
 
             set
             {
-                _y = value;
+                _columns = value;
                 InitialiseGrid();
             }
         }
@@ -193,12 +193,11 @@ namespace MapControl
         public Map()
         {
             InitializeComponent();
-            _x = 10;
-            _y = 10;
+            _rows = 10;
+            _columns = 10;
             _zoom = 1;
             mx = new Matrix();
-            Bitmap tmpImg = new Bitmap(this.CreateParams.Width, this.CreateParams.Height);
-            InitalizeImage(tmpImg);
+            InitalizeImage(new Bitmap(this.CreateParams.Width, this.CreateParams.Height));
             InitialiseGrid();
             InitaliseScrollBars();
         }
@@ -206,12 +205,11 @@ namespace MapControl
         /// Draws current control to new image
         public Bitmap GetImage()
         {
-            Image tmp = new Bitmap(this.img.Width, this.img.Height);
+            Bitmap tmp = new Bitmap(this.img.Width, this.img.Height);
             Graphics g = Graphics.FromImage(tmp);
             Rectangle rc = new Rectangle(new Point(0,0), tmp.Size);
-            PaintEventArgs pe = new PaintEventArgs(g, rc);
             Paint(g, rc, RenderType.IMAGE);
-            return (Bitmap)tmp;
+            return tmp;
         }
 
         void InitaliseScrollBars()
@@ -220,7 +218,6 @@ namespace MapControl
             hScrollBar1.Location = new Point(0, this.ClientSize.Height - 17);
             if (img != null)
             {
-                Rectangle rc = this.destRect;
                 int len = (int)(img.Width * zoom) - destRect.Width;
 
                 if (len <= 0)
@@ -240,7 +237,6 @@ namespace MapControl
             vScrollBar1.Location = new Point(this.ClientSize.Width - 17, 0);
             if (img != null)
             {
-                Rectangle rc = this.destRect;
                 int len = (int)(img.Height * zoom) - destRect.Height;
 
                 if (len <= 0)
@@ -284,7 +280,7 @@ namespace MapControl
 
             cellList = new Cell[(Rows * Columns)];
      
-            int length1 = 0;
+            int cellIdx = 0;
             for (int i = 0; i < Rows; i++)
             {
                 for (int j = 0; j < Columns; j++)
@@ -293,7 +289,7 @@ namespace MapControl
                     int y = j*cellSize;
                     Rectangle rc = new Rectangle(x, y, cellSize, cellSize);
                     Cell cell = new Cell(rc, i, j);
-                    cellList[length1++] = cell;
+                    cellList[cellIdx++] = cell;
                 }
             }
             if (GridInitialiseEvent != null)
@@ -344,8 +340,8 @@ namespace MapControl
         private Point CellIdxToArray(int idx)
         {
             Point p = new Point();
-            p.X = idx / (_y);
-            p.Y = idx - (p.X * _y);
+            p.X = idx / (_columns);
+            p.Y = idx - (p.X * _columns);
             return p;
         }
 
@@ -395,8 +391,6 @@ namespace MapControl
             if (idx < 0 || idx >= (Rows * Columns))
                 return -1;
 
-            Cell c = cellList[idx];
-
             return idx;
         }
 
@@ -418,7 +412,7 @@ namespace MapControl
             return Math.Sqrt(Math.Pow((p1.X - p0.X), 2) + Math.Pow((p1.Y - p0.Y), 2));
         }
 
-        private PointF currentPointIdx;
+        private PointF currentPoint;
 
         // return point from grid which is closest to mouse position - precaclulate scaled grid points
         private PointF GetClosestPoint(PointF pm)
@@ -434,7 +428,6 @@ namespace MapControl
 
             double minDistance = double.MaxValue;
             PointF fpMin = new PointF();
-            int miniIdx = 0;
 
             foreach (PointF fp in scalePoints)
             {
@@ -444,7 +437,6 @@ namespace MapControl
                     minDistance = d;
                     fpMin = fp;
                 }
-                miniIdx++;
             }
 
             return fpMin;
@@ -597,9 +589,9 @@ namespace MapControl
                     if (e.Button == MouseButtons.Left)
                     {
                         PointF pf = this.GetClosestPoint(new Point(e.X, e.Y));
-                        if (pf != currentPointIdx)
+                        if (pf != currentPoint)
                         {
-                            currentPointIdx = pf;
+                            currentPoint = pf;
                             selPointList.Add(pf);
                           
                             pl.Add(pf);
@@ -714,8 +706,8 @@ namespace MapControl
         private void Paint(Graphics g, Rectangle e, RenderType rt = RenderType.ONPAINT)
         {
             // get rectangle defining available draw area
-            RectangleF stackCanvas = (RectangleF)e;
-            Region cr = new Region(stackCanvas);
+            RectangleF drawArea = e;
+            Region cr = new Region(drawArea);
 
             float z = 1;
             int ox = 0;
@@ -723,8 +715,8 @@ namespace MapControl
 
             if (rt == RenderType.ONPAINT)
             {
-                stackCanvas.Width -= vScrollBar1.Width;
-                stackCanvas.Height -= hScrollBar1.Height;
+                drawArea.Width -= vScrollBar1.Width;
+                drawArea.Height -= hScrollBar1.Height;
 
                 Rectangle vrc = new Rectangle(vScrollBar1.Left, vScrollBar1.Top, vScrollBar1.Width, ClientSize.Height);
                 Rectangle hrc = new Rectangle(hScrollBar1.Left, hScrollBar1.Top, ClientSize.Width, hScrollBar1.Height);
