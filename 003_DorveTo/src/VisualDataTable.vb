@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Math
-Imports F4Utils.Math3d
 Imports System.Globalization
 
 Public Class VisualDataTable
@@ -12,11 +11,10 @@ Public Class VisualDataTable
         ' stays on the thread after the call.
         Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
-        Dim VSD As VisualDataTable = New VisualDataTable
         Dim tmpVisualDataTable() As F4Structs.VisualDataType = Nothing
         If ReadXml Then
             If IO.File.Exists(fName) Then
-                tmpVisualDataTable = VSD.ReadXmlVSD(fName)
+                tmpVisualDataTable = ReadXmlVSD(fName)
             Else
                 ' The whole path is lowercased so the file-name replace matches whatever case was
                 ' passed in. If the name differs from "falcon4_vsd.xml", the same path is retried
@@ -24,7 +22,7 @@ Public Class VisualDataTable
                 fName = LCase(fName)
                 fName = fName.Replace("falcon4_vsd.xml", "falcon4.vsd")
                 If IO.File.Exists(fName) Then
-                    tmpVisualDataTable = VSD.ReadVisualTable(fName)
+                    tmpVisualDataTable = ReadVisualTable(fName)
                     ' ReadXml is ByRef so the caller learns that binary data was loaded, and
                     ' SaveVSD then writes the same format back.
                     ReadXml = False
@@ -45,7 +43,7 @@ Public Class VisualDataTable
             End If
         Else
             If IO.File.Exists(fName) Then
-                tmpVisualDataTable = VSD.ReadVisualTable(fName)
+                tmpVisualDataTable = ReadVisualTable(fName)
             Else
                 fName = DefaultDir & "falcon4.vsd"
                 If IO.File.Exists(fName) Then
@@ -69,8 +67,7 @@ Public Class VisualDataTable
             If ReadXml Then
                 IsSaved = WriteXmlVSD(VisualDataTable, fName)
             Else
-                Dim OutputData() As Byte = New Byte() {0}
-                OutputData = WriteFalconVSD(VisualDataTable)
+                Dim OutputData() As Byte = WriteFalconVSD(VisualDataTable)
                 Try
                     Using fOut As New FileStream(fName, FileMode.Create)
                         fOut.Write(OutputData, 0, OutputData.Length)
@@ -136,7 +133,6 @@ Public Class VisualDataTable
     Public Function WriteFalconVSD(ByVal VSD() As F4Structs.VisualDataType) As Byte()
         Dim OutputData() As Byte = New Byte() {0}
         Dim offset As Integer = 0
-        Dim tmpType() As Byte = New Byte() {0, 0, 0}
         Dim tmpData() As Byte = BitConverter.GetBytes(VSD.Length)
         Array.Resize(OutputData, 2)
         ' Only the low 2 bytes of the 4-byte Integer count are kept, so the count must fit in an
@@ -158,11 +154,6 @@ Public Class VisualDataTable
     Private Function WriteVSD(ByVal VSD As F4Structs.VisualDataType) As Byte()
         Dim OutputData() As Byte = New Byte() {0}
         Dim offset As Integer = 0
-        Dim tmpVisual() As Byte = New Byte() {0, 0, 0, 0, 0}
-        Dim tmpType1() As Byte = New Byte() {0, 0, 0, 0, 0}
-        Dim tmpType2() As Byte = New Byte() {0, 0, 0, 0, 0}
-        Dim tmpType3() As Byte = New Byte() {0, 0, 0, 0, 0}
-        Dim tmpType4() As Byte = New Byte() {0, 0, 0, 0, 0}
         Dim tmpData() As Byte = BitConverter.GetBytes(VSD.nominalRange)
         Array.Resize(OutputData, 4)
         Array.Copy(tmpData, 0, OutputData, offset, 4)
@@ -212,7 +203,6 @@ Public Class VisualDataTable
                     Select Case xmlReader.Name
                         Case "VSDRecords"
                         Case "VSD"
-                            Dim AvionicNumber As String = xmlReader("Num") 'Read the attribute value.
                             Index += 1
                             ' Every VSD start tag appends one record with a zero-based default
                             ' name. Property elements are therefore expected inside a VSD; one
@@ -284,7 +274,6 @@ Public Class VisualDataTable
                     Select Case xmlReader.Name
                         Case "VSDRecords"
                         Case "VSD"
-                            Dim AvionicNumber As String = xmlReader("Num") 'Read the attribute value.
                             Index += 1
                     End Select
                 End If
@@ -320,7 +309,6 @@ Public Class VisualDataTable
     End Function
 
     Public Function WriteXmlVSD(ByVal VisualDataTable() As F4Structs.VisualDataType, ByVal fName As String) As Boolean
-        Dim IsSaved As Boolean = False
         If VisualDataTable Is Nothing Then
             Return False
         Else
@@ -428,8 +416,7 @@ Public Class VisualDataTable
 
             ' This returns True whenever the table is not Nothing; errors from the writer are not
             ' caught here and reach the caller.
-            IsSaved = True
-            Return IsSaved
+            Return True
         End If
     End Function
 
