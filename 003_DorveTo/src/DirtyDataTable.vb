@@ -64,8 +64,7 @@ Public Class DirtyDataTable
         If ReadXml = True Then
             bOK = WriteXmlDDP(DirtyDataEntries, fName)
         Else
-            Dim writer(0) As Byte 'initialize
-            writer = WriteFalconDDP(DirtyDataEntries)
+            Dim writer() As Byte = WriteFalconDDP(DirtyDataEntries)
             Try
                 Using s As System.IO.FileStream = New System.IO.FileStream(fName, IO.FileMode.Create)
                     s.Write(writer, 0, writer.Length)
@@ -114,12 +113,12 @@ Public Class DirtyDataTable
 
         Dim W_DDP(0) As Byte 'initialize
         Dim bWriterPOS As Integer = 0
-        Dim writer As Byte() = New Byte(2) {}
+        Dim writer As Byte()
         Dim b_temp() As Byte
 
         ' GetBytes on an Integer returns 4 bytes; only the first two are copied, which on a
         ' little-endian machine are the low 16 bits of the count.
-        writer = BitConverter.GetBytes((DDP.Length)) 'number of records
+        writer = BitConverter.GetBytes(DDP.Length) 'number of records
         Array.Resize(W_DDP, 2)
         Array.Copy(writer, 0, W_DDP, bWriterPOS, 2)
         bWriterPOS += 2
@@ -139,10 +138,9 @@ Public Class DirtyDataTable
     Public Function WriteDDP(ByVal DDP As F4Structs.DirtyDataClassType) As Byte()
         Dim W_DDP(0) As Byte 'initialize
         Dim bWriterPOS As Integer = 0
-        Dim writer As Byte() = New Byte(4) {}
         Dim b_temp() As Byte
 
-        b_temp = BitConverter.GetBytes((DDP.Priority)) 'priority
+        b_temp = BitConverter.GetBytes(DDP.Priority) 'priority
         Array.Resize(W_DDP, 4)
         Array.Copy(b_temp, 0, W_DDP, bWriterPOS, 4)
         bWriterPOS += 4
@@ -164,9 +162,6 @@ Public Class DirtyDataTable
                 If DDPReader.IsStartElement Then
                     If Not DDPReader.Name = "DDPRecords" Then
                         If DDPReader.Name = "DDP" Then
-                            'Get the Attributes (only 1)
-                            Dim AttribNum As String = DDPReader("Num")
-
                             'Increment the record number
                             intNumDDP += 1
                             'Resize!
