@@ -17,21 +17,18 @@ Public Class RocketDataTable
         ' every machine. It remains set on the calling thread.
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
-        ' The methods use no instance state, so calls through RKT and calls on this instance
-        ' behave alike.
-        Dim RKT As New RocketDataTable
         Dim RocketDataTable As F4Structs.RocketClassDataType() = Nothing
 
         If ReadXml = True Then
             If System.IO.File.Exists(fName) Then
-                RocketDataTable = RKT.ReadXmlRKT(fName)
+                RocketDataTable = ReadXmlRKT(fName)
             Else
                 ' Lowered first because Replace is case-sensitive; only the literal name
                 ' falcon4_rkt.xml is mapped to falcon4.rkt.
                 fName = LCase(fName)
                 fName = fName.Replace("falcon4_rkt.xml", "falcon4.rkt")
                 If (System.IO.File.Exists(fName)) Then
-                    RocketDataTable = RKT.ReadRocketTable(fName)
+                    RocketDataTable = ReadRocketTable(fName)
                     ' Reports the binary fallback to the caller so the table is saved in the
                     ' format it was loaded from.
                     ReadXml = False
@@ -56,7 +53,7 @@ Public Class RocketDataTable
         Else
 
             If System.IO.File.Exists(fName) Then
-                RocketDataTable = RKT.ReadRocketTable(fName)
+                RocketDataTable = ReadRocketTable(fName)
             Else
                 'Try to load one in the GameData directory
                 fName = DefaultDir & "falcon4.rkt"
@@ -82,8 +79,7 @@ Public Class RocketDataTable
             ReturnValue = WriteXmlRKT(RocketDataTable, fName)
         Else
             ' Write the custom file
-            Dim RKTData As Byte() = New Byte(0) {}
-            RKTData = WriteFalconRKT(RocketDataTable)
+            Dim RKTData As Byte() = WriteFalconRKT(RocketDataTable)
             ' Now write the file
             Try
                 Using outfile As New FileStream(fName, FileMode.Create)
@@ -150,7 +146,6 @@ Public Class RocketDataTable
         ' back as a positive count.
         Dim RKTdata As Byte() = New Byte(0) {}
         Dim arrayp As Integer = 0
-        Dim term(2) As Byte
         Dim templength As Byte()
         Dim temp As Byte()
         templength = BitConverter.GetBytes(RKT.Length)
@@ -174,9 +169,6 @@ Public Class RocketDataTable
         ' Six-byte record whose field order must match ReadRocketTable.
         Dim RKTdata As Byte() = New Byte(0) {}
         Dim arrayp As Integer = 0
-        Dim name(2) As Byte
-        Dim flag(2) As Byte
-        Dim term(2) As Byte
         Dim temp As Byte()
 
         temp = BitConverter.GetBytes(RKT.weaponId)
@@ -208,7 +200,6 @@ Public Class RocketDataTable
         Dim RocketDataTable(-1) As F4Structs.RocketClassDataType
         Dim RocketDataTableEntryNumber As Integer
         Dim fieldValue As String
-        Dim startTime As DateTime = DateTime.Now
         Using xmlReader As XmlReader = XmlReader.Create(RocketTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -216,9 +207,8 @@ Public Class RocketDataTable
                 If xmlReader.IsStartElement Then
                     If (xmlReader.Name = "RKTRecords") Then
                     ElseIf xmlReader.Name = "RKT" Then
-                        ' Entries are appended in document order; Num is read but not used to
-                        ' place them.
-                        Dim Num As String = xmlReader("Num")
+                        ' Entries are appended in document order; Num is not used to place
+                        ' them.
                         RocketDataTableEntryNumber += 1
                         ReDim Preserve RocketDataTable(RocketDataTableEntryNumber - 1)
                     End If
@@ -245,7 +235,6 @@ Public Class RocketDataTable
                 End If
             End While
         End Using
-        Dim ElapsedTime As TimeSpan = DateTime.Now - startTime
         Return RocketDataTable
     End Function
 
