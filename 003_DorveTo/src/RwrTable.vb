@@ -83,8 +83,7 @@ Public Class RwrTable
             ReturnValue = WriteXmlRWD(RwrDataTable, fName)
         Else
             ' Write the custom file
-            Dim RKTData As Byte() = New Byte(0) {}
-            RKTData = WriteFalconRWD(RwrDataTable)
+            Dim RKTData As Byte() = WriteFalconRWD(RwrDataTable)
             ' Now write the file
             Try
                 Using outfile As New FileStream(fName, FileMode.Create)
@@ -166,7 +165,6 @@ Public Class RwrTable
         ' 00.
         Dim RWDdata As Byte() = New Byte(0) {}
         Dim arrayp As Integer = 0
-        Dim term(2) As Byte
         Dim templength As Byte()
         Dim temp As Byte()
         templength = BitConverter.GetBytes(RWD.Length)
@@ -190,12 +188,6 @@ Public Class RwrTable
         ' ReadRwrTable.
         Dim RWDdata As Byte() = New Byte(0) {}
         Dim arrayp As Integer = 0
-        Dim name(4) As Byte
-        Dim flag(4) As Byte
-        Dim nominalRange(4) As Byte
-        Dim top(4) As Byte
-        Dim bottom(4) As Byte
-        Dim term(2) As Byte
         Dim temp As Byte()
         temp = BitConverter.GetBytes(RWD.nominalRange)
         Array.Resize(RWDdata, 4)
@@ -234,7 +226,6 @@ Public Class RwrTable
         Dim RwrDataTableEntryNumber As Integer
         Dim fieldValue As String
         Dim d2r As Single = System.Math.PI / 180.0
-        Dim startTime As DateTime = DateTime.Now
         Using xmlReader As XmlReader = XmlReader.Create(RwrTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -242,10 +233,9 @@ Public Class RwrTable
                 If xmlReader.IsStartElement Then
                     If (xmlReader.Name = "RWDRecords") Then
                     ElseIf xmlReader.Name = "RWD" Then
-                        ' Entries are numbered by document order; the Num attribute is read but
-                        ' not used to place them. The default name keeps the zero-based position,
-                        ' so the third RWD becomes "RWR 2" unless a Name element follows.
-                        Dim RWDNum As String = xmlReader("Num")
+                        ' Entries are numbered by document order; the Num attribute is not used
+                        ' to place them. The default name keeps the zero-based position, so the
+                        ' third RWD becomes "RWR 2" unless a Name element follows.
                         RwrDataTableEntryNumber += 1
                         ReDim Preserve RwrDataTable(RwrDataTableEntryNumber - 1)
                         RwrDataTable(RwrDataTableEntryNumber - 1).Name = "RWR " & RwrDataTableEntryNumber - 1
@@ -286,7 +276,6 @@ Public Class RwrTable
                 End If
             End While
         End Using
-        Dim ElapsedTime As TimeSpan = DateTime.Now - startTime
         Return RwrDataTable
     End Function
 
