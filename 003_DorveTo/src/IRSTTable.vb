@@ -4,10 +4,6 @@ Imports System.IO
 
 Public Class IRSTTable
 
-    Public Sub New()
-
-    End Sub
-
     ''' <summary>
     ''' Tries four paths in order: fName; fName lowercased with falcon4_icd.xml swapped for
     ''' falcon4.icd; DefaultDir's falcon4_icd.xml; then its .icd twin. ReadXml turns False when
@@ -16,10 +12,9 @@ Public Class IRSTTable
     ''' </summary>
     Public Function LoadICD(ByVal DefaultDir As String, ByVal fName As String, ByRef ReadXml As Boolean) As F4Structs.IRDataType()
         ' Set Culture info to US English for decimal numbers
-        Dim ukEnglishCultureInfo As CultureInfo = New CultureInfo("en-US")
         ' ReadXmlIRST parses with CDbl and IsNumeric, which follow the thread culture, so this
         ' forces "." as the decimal separator. The thread keeps this setting after return.
-        Threading.Thread.CurrentThread.CurrentCulture = ukEnglishCultureInfo
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
         LoadICD = Nothing
 
@@ -55,7 +50,6 @@ Public Class IRSTTable
                 If System.IO.File.Exists(fName) Then LoadICD = ReadIRSTTable(fName)
             End If
         End If
-        LoadICD = LoadICD
     End Function
 
     ''' <summary>
@@ -64,14 +58,12 @@ Public Class IRSTTable
     ''' throwing.
     ''' </summary>
     Public Function SaveICD(ByVal IRSTDataTable() As F4Structs.IRDataType, ByVal fName As String, ByRef ReadXml As Boolean) As Boolean
-        SaveICD = False
         Dim Written As Boolean = False
         If IsNothing(IRSTDataTable) Then Return False
         If ReadXml Then
             Written = WriteXmlICD(IRSTDataTable, fName)
         Else
-            Dim myTable(0) As Byte
-            myTable = WriteFalconICD(IRSTDataTable)
+            Dim myTable() As Byte = WriteFalconICD(IRSTDataTable)
             Try
                 Using fs As New System.IO.FileStream(fName, FileMode.Create)
                     fs.Write(myTable, 0, myTable.Length)
@@ -132,7 +124,6 @@ Public Class IRSTTable
     End Function
 
     Public Function WriteFalconICD(ByVal ICD() As F4Structs.IRDataType) As Byte()
-        WriteFalconICD = Nothing
         Dim out(0) As Byte
         Dim offset As Integer = 0
         Dim tmp(2) As Byte
@@ -158,14 +149,9 @@ Public Class IRSTTable
     ''' GimbalLimitHalfAngle, GroundFactor, FlareChance.
     ''' </summary>
     Public Function WriteICD(ByVal ICD As F4Structs.IRDataType) As Byte()
-        WriteICD = Nothing
         Dim out(0) As Byte
         Dim offset As Integer = 0
         Dim tmp(4) As Byte
-        Dim tmp1(4) As Byte
-        Dim tmp2(4) As Byte
-        Dim tmp3(4) As Byte
-        Dim tmp4(4) As Byte
 
         tmp = BitConverter.GetBytes(ICD.NominalRange)
         Array.Resize(out, 4)
@@ -197,14 +183,12 @@ Public Class IRSTTable
     ''' the Num attribute is ignored.
     ''' </summary>
     Public Function ReadXmlIRST(ByVal IRSTTableFilePath As String) As F4Structs.IRDataType()
-        ReadXmlIRST = Nothing
-        If Not System.IO.File.Exists(IRSTTableFilePath) Then Return ReadXmlIRST
+        If Not System.IO.File.Exists(IRSTTableFilePath) Then Return Nothing
         Dim irstData() As F4Structs.IRDataType = New F4Structs.IRDataType() {}
         Dim c As Integer
         Dim currentTEC As String
         Dim sTmp As String
         Dim nm2ft As Single = 6076.211F
-        Dim StartTime As DateTime = DateTime.Now
         Dim tb As Single = CSng(Math.PI) / 180.0F
 
         Using xmlFile As XmlReader = XmlReader.Create(IRSTTableFilePath)
@@ -214,7 +198,6 @@ Public Class IRSTTable
                 If xmlFile.IsStartElement Then
                     If xmlFile.Name <> "ICDRecords" Then
                         If xmlFile.Name = "ICD" Then
-                            sTmp = xmlFile("Num")
                             c += 1
                             ReDim Preserve irstData(c - 1)
                             ' This default name stays until a Name child overrides it.
@@ -250,8 +233,6 @@ Public Class IRSTTable
                 End If
             Loop
         End Using
-        Dim EndTime As DateTime = DateTime.Now
-        Dim Time As TimeSpan = EndTime - StartTime
         Return irstData
     End Function
 
@@ -261,7 +242,6 @@ Public Class IRSTTable
     ''' and 0.2618 rad gives 30.0. The output goes to a _Temp.xml beside fName first.
     ''' </summary>
     Public Function WriteXmlICD(ByVal IRSTDataTable() As F4Structs.IRDataType, ByVal fName As String) As Boolean
-        WriteXmlICD = False
         If IRSTDataTable Is Nothing Then Return False
         Dim sFileName As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
         Dim rad2deg As Single = 180.0F / CSng(Math.PI)
