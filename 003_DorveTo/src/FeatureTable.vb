@@ -73,8 +73,7 @@ Public Class FeatureTable
         If (ReadXml) Then
             ret = WriteXmlFCD(FeatureDataEntries, fName)
         Else
-            Dim FCDData As Byte() = New Byte() {0}
-            FCDData = WriteFalconFCD(FeatureDataEntries)
+            Dim FCDData As Byte() = WriteFalconFCD(FeatureDataEntries)
             Try
                 Using FCDFS As New System.IO.FileStream(fName, IO.FileMode.Create)
                     FCDFS.Write(FCDData, 0, FCDData.Length)
@@ -112,9 +111,6 @@ Public Class FeatureTable
     ''' Nothing if the file is missing.
     ''' </summary>
     Public Function ReadFalconFCD(ByVal FeatureDataFilePath As String) As F4Structs.FeatureClassDataType()
-        Dim ReturnValue As Boolean = False
-
-
         If Not System.IO.File.Exists(FeatureDataFilePath) Then Return Nothing
 
         Dim FCDFS As New System.IO.FileStream(FeatureDataFilePath, IO.FileMode.Open, IO.FileAccess.Read)
@@ -123,7 +119,6 @@ Public Class FeatureTable
         FCDFS.Close()
 
         Dim ptr As Integer = 0
-        Dim retval As Boolean
 
         Dim FeatureDataCount As Short = System.BitConverter.ToInt16(FCDData, ptr)
         ptr = ptr + 2
@@ -183,11 +178,7 @@ Public Class FeatureTable
         Dim FCDData As Byte() = {0}
         Dim rPtr As Integer = 0
 
-        Dim name As Byte() = {0, 0, 0}
-        Dim FeatureDataCount As Byte() = {0, 0, 0}
-
-
-        FeatureDataCount = System.BitConverter.GetBytes(FCD.Length)
+        Dim FeatureDataCount As Byte() = System.BitConverter.GetBytes(FCD.Length)
         ReDim Preserve FCDData(1)
         ' Only the low two bytes of the Int32 count are written, and the reader reads them back as
         ' a signed Int16.
@@ -210,14 +201,6 @@ Public Class FeatureTable
     Public Function WriteFCD(ByVal FCD As F4Structs.FeatureClassDataType) As Byte()
         Dim FCDData As Byte() = {0}
         Dim rPtr As Integer = 0
-        Dim unk As Byte() = {0, 0, 0}
-        Dim name As Byte() = {0, 0, 0}
-        Dim hitpoints As Byte() = {0, 0, 0}
-        Dim height As Byte() = {0, 0, 0}
-        Dim angle As Byte() = {0, 0, 0}
-        Dim radar As Byte() = {0, 0, 0}
-        Dim detect() As Byte = {0, 0, 0, 0, 0}
-        Dim damage() As Byte = {0, 0, 0}
 
         Dim ctidx As Byte() = BitConverter.GetBytes(FCD.Index)
         ' ReDim takes an upper bound, so bound 1 means 2 bytes, and Length + 1 adds 2 bytes.
@@ -301,9 +284,7 @@ Public Class FeatureTable
     Public Function ReadXmlFCD(ByVal FeatureDataFilePath As String) As F4Structs.FeatureClassDataType()
         If Not System.IO.File.Exists(FeatureDataFilePath) Then Return Nothing
 
-        Dim dataStruct As New F4Structs
         Dim retFeatureDataEntries As F4Structs.FeatureClassDataType() = {}
-        Dim start = DateTime.Now
         Dim NodeName As String
         Dim rval As String
         Dim id As Integer
@@ -319,7 +300,6 @@ Public Class FeatureTable
                         ' Records are placed in the order their FCD elements appear; the Num
                         ' attribute does not set the position. Each FCD start grows the array by
                         ' one, and later child elements fill that last entry.
-                        Dim IDstring As String = reader.GetAttribute("Num")
                         id += 1
                         ReDim Preserve retFeatureDataEntries(id - 1)
                         ReDim Preserve retFeatureDataEntries(id - 1).Detection(7)
@@ -412,7 +392,7 @@ Public Class FeatureTable
                         If iCtr = 0 Then
                             tempDStr = "None"
                         Else
-                            tempDStr = (L.DamageDataTypeToString(iCtr).Replace("Dam", "")).ToString
+                            tempDStr = L.DamageDataTypeToString(iCtr).Replace("Dam", "")
                         End If
                         If (NodeName = "Dam_" & tempDStr) Then
                             If (IsNumeric(rval)) Then
@@ -425,7 +405,6 @@ Public Class FeatureTable
             End While
         End Using
 
-        Dim end1 = DateTime.Now - start
         Return retFeatureDataEntries
     End Function
 
@@ -441,9 +420,6 @@ Public Class FeatureTable
         If Not System.IO.File.Exists(NewFile) Then
 
             Dim Name As String = ""
-            Dim rVal As String = ""
-            Dim ColName As String = ""
-            Dim ColVal As String = ""
             Dim tempM As Double
             Dim tempD As Double
             Dim settings As New XmlWriterSettings()
@@ -453,7 +429,6 @@ Public Class FeatureTable
             writer.WriteStartDocument()
             writer.WriteStartElement("FCDRecords")
 
-            Dim TempFCD As New F4Structs.FeatureClassDataType
             Dim usCI As System.Globalization.NumberFormatInfo _
                    = New System.Globalization.CultureInfo("en-US", False).NumberFormat
 
@@ -473,7 +448,7 @@ Public Class FeatureTable
                 writer.WriteElementString("RepairTime", FeatureDataEntries(ctr).RepairTime.ToString)
                 writer.WriteElementString("DisplayPriority", FeatureDataEntries(ctr).Priority.ToString)
                 writer.WriteElementString("Flags", FeatureDataEntries(ctr).Flags.ToString)
-                writer.WriteElementString("Name", Name.ToString)
+                writer.WriteElementString("Name", Name)
                 writer.WriteElementString("HitPoints", FeatureDataEntries(ctr).HitPoints.ToString)
                 writer.WriteElementString("RampHeight", FeatureDataEntries(ctr).Height.ToString)
                 usCI.NumberDecimalDigits = 3
@@ -497,7 +472,7 @@ Public Class FeatureTable
                     If iCtr = 0 Then
                         tempDStr = "None"
                     Else
-                        tempDStr = (L.DamageDataTypeToString(iCtr).Replace("Dam", "")).ToString
+                        tempDStr = L.DamageDataTypeToString(iCtr).Replace("Dam", "")
                     End If
                     writer.WriteElementString("Dam_" & tempDStr, FeatureDataEntries(ctr).DamageMod(iCtr).ToString)
                 Next iCtr
