@@ -19,7 +19,7 @@ Public Class PtDataTable
         'Force Culture Info fo avoiding problems in xml files if Language is not english a comma will be used instead of point
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
-        Dim PtDataEntries As F4Structs.PtDataType()
+        Dim PtDataEntries As F4Structs.PtDataType() = Nothing
         If ReadXml Then
             If File.Exists(fName) Then
                 PtDataEntries = ReadXmlPD(fName)
@@ -76,8 +76,7 @@ Public Class PtDataTable
         If ReadXml Then
             Saved = WriteXmlPD(PtDataEntries, fName)
         Else
-            Dim NewFileContent() As Byte = New Byte(0) {}
-            NewFileContent = WriteFalconPD(PtDataEntries)
+            Dim NewFileContent() As Byte = WriteFalconPD(PtDataEntries)
             ' Only the binary write is guarded, so exceptions from WriteXmlPD reach the
             ' caller.
             Try
@@ -137,7 +136,6 @@ Public Class PtDataTable
     Public Function WriteFalconPD(PD() As F4Structs.PtDataType) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(2) {}
         Dim buff As Byte() = BitConverter.GetBytes(PD.Length)
         Array.Resize(PDBytes, 2)
         ' Only the low two bytes of the Int32 count are written, matching the Int16 that the
@@ -161,8 +159,6 @@ Public Class PtDataTable
     Public Function WritePD(PD As F4Structs.PtDataType) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(4) {}
-        Dim b2 As Byte() = New Byte(4) {}
         Dim buff As Byte() = BitConverter.GetBytes(PD.xOffset)
         Array.Resize(PDBytes, 4)
         Array.Copy(buff, 0, PDBytes, counter, 4)
@@ -199,8 +195,6 @@ Public Class PtDataTable
         Dim currBuff As String
         Dim PDCount As Integer
         Dim reader2 As System.Xml.XmlReader
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
 
         reader2 = System.Xml.XmlReader.Create(PtTableFilePath)
         Using (reader2)
@@ -210,7 +204,6 @@ Public Class PtDataTable
                 If reader2.IsStartElement Then
                     If reader2.Name <> "PDRecords" Then
                         If reader2.Name = "PD" Then
-                            Dim RecNum As String = reader2.Item("Num")
                             ' Each PD start tag adds a slot, and the children that follow fill
                             ' it through PDCount - 1. Records are therefore numbered by
                             ' document order, and the Num attribute is not used.
@@ -258,7 +251,6 @@ Public Class PtDataTable
                 End If
             End While
         End Using
-        t1 = DateTime.Now - t0
 
         Return PDs
 
@@ -282,8 +274,6 @@ Public Class PtDataTable
             writer.WriteStartElement("PDRecords")
 
             For cRec = 0 To PtDataEntries.Length - 1
-                Dim nfi2 As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
-                nfi2.NumberDecimalDigits = 9
                 writer.WriteStartElement("PD")
                 ' Num is the array index, and ReadXmlPD ignores it and relies on document
                 ' order instead.
@@ -317,7 +307,7 @@ Public Class PtDataTable
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
 
-        Dim PtDataEntries As F4Structs.PtDataTypeExtended()
+        Dim PtDataEntries As F4Structs.PtDataTypeExtended() = Nothing
         Dim currDir As String = Path.GetDirectoryName(fName)
         ' The per-objective folders are looked for in ObjectiveRelatedData beside fName,
         ' whatever DefaultDir is.
@@ -386,8 +376,7 @@ Public Class PtDataTable
         If ReadXml Then
             Saved = WriteXmlPDX(PtDataEntriesNew, fName)
         Else
-            Dim NewFileContent() As Byte = New Byte(0) {}
-            NewFileContent = WriteFalconPDX(PtDataEntriesNew)
+            Dim NewFileContent() As Byte = WriteFalconPDX(PtDataEntriesNew)
             ' Only the binary write is guarded, so exceptions from WriteXmlPDX reach the
             ' caller.
             Try
@@ -457,7 +446,6 @@ Public Class PtDataTable
     Public Function WriteFalconPDX(PD() As F4Structs.PtDataTypeExtended) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(2) {}
         Dim buff As Byte() = BitConverter.GetBytes(PD.Length)
         Array.Resize(PDBytes, 2)
         ' Only the low two bytes of the Int32 count are written, matching the Int16 that
@@ -482,12 +470,6 @@ Public Class PtDataTable
     Public Function WritePDX(PD As F4Structs.PtDataTypeExtended) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(4) {}
-        Dim b2 As Byte() = New Byte(4) {}
-        Dim b3 As Byte() = New Byte(4) {}
-        Dim b4 As Byte() = New Byte(4) {}
-        Dim b5 As Byte() = New Byte(4) {}
-        Dim b6 As Byte() = New Byte(4) {}
 
         Dim buff As Byte() = BitConverter.GetBytes(PD.xOffset)
         Array.Resize(PDBytes, 4)
@@ -546,8 +528,6 @@ Public Class PtDataTable
         ' With no resolver, Load does not fetch external DTDs or entities referenced by the
         ' file.
         doc.XmlResolver = Nothing
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
         doc.Load(fName)
         Dim PDxList As XmlNodeList = doc.SelectNodes("/PDRecords/PD")
         PDxNbr = PDxList.Count
@@ -692,7 +672,6 @@ Public Class PtDataTable
 
 
         Next
-        t1 = DateTime.Now - t0
         Return PDxs
     End Function
 
@@ -708,8 +687,6 @@ Public Class PtDataTable
         Dim currBuff As String
         Dim PDxCount As Integer
         Dim reader2 As System.Xml.XmlReader
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
 
         reader2 = System.Xml.XmlReader.Create(fName)
         Using (reader2)
@@ -719,7 +696,6 @@ Public Class PtDataTable
                 If reader2.IsStartElement Then
                     If reader2.Name <> "PDRecords" Then
                         If reader2.Name = "PD" Then
-                            Dim RecNum As String = reader2.Item("Num")
                             ' Records are numbered by document order here too, unlike the DOM
                             ' readers, which place each record by Num.
                             PDxCount += 1
@@ -850,7 +826,6 @@ Public Class PtDataTable
                 End If
             End While
         End Using
-        t1 = DateTime.Now - t0
 
         Return PDxs
     End Function
@@ -878,7 +853,6 @@ Public Class PtDataTable
             Dim Multiplier As Double
             Dim buff As Double
             For cRec = 0 To PtDataEntriesNew.Length - 1
-                nfi2.NumberDecimalDigits = 9
                 writer.WriteStartElement("PD")
                 ' Num is the array index, which ReadXmlPDX_DOM and ReadXmlSeparatePDX use to
                 ' put each record back in place.
@@ -898,14 +872,14 @@ Public Class PtDataTable
                 writer.WriteElementString("OffsetX", buff.ToString("F", nfi2))
                 nfi2.NumberDecimalDigits = 3
                 Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                buff = CDbl(PtDataEntriesNew(cRec).yOffset)
+                buff = PtDataEntriesNew(cRec).yOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
                 writer.WriteElementString("OffsetY", buff.ToString("F", nfi2))
                 nfi2.NumberDecimalDigits = 3
                 Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                buff = CDbl(PtDataEntriesNew(cRec).zOffset)
+                buff = PtDataEntriesNew(cRec).zOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
@@ -915,7 +889,7 @@ Public Class PtDataTable
                 If PtDataEntriesNew(cRec).maxheight < PT_DEFAULT_SIZE Then
                     nfi2.NumberDecimalDigits = 3
                     Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).maxheight)
+                    buff = PtDataEntriesNew(cRec).maxheight
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
@@ -925,7 +899,7 @@ Public Class PtDataTable
 
                     nfi2.NumberDecimalDigits = 3
                     Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).maxwidth)
+                    buff = PtDataEntriesNew(cRec).maxwidth
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
@@ -935,7 +909,7 @@ Public Class PtDataTable
                 If PtDataEntriesNew(cRec).maxlength < PT_DEFAULT_SIZE Then
                     nfi2.NumberDecimalDigits = 3
                     Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).maxlength)
+                    buff = PtDataEntriesNew(cRec).maxlength
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
@@ -962,7 +936,7 @@ Public Class PtDataTable
                 If PtDataEntriesNew(cRec).heading < 360 Then
                     nfi2.NumberDecimalDigits = 3
                     Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).heading)
+                    buff = PtDataEntriesNew(cRec).heading
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
@@ -1023,15 +997,12 @@ Public Class PtDataTable
         Dim currBuff As String
         Dim PDxCount As Integer = 0
 
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
-
         Dim di As New IO.DirectoryInfo(NewDirPath)
         Dim diFileSet As IO.DirectoryInfo() = di.GetDirectories()
         Dim fiFile As IO.DirectoryInfo
         Dim NewFilename, ObDataFileName As String
         For Each fiFile In diFileSet
-            NewFilename = fiFile.Name.ToString
+            NewFilename = fiFile.Name
             ' The data file inside each folder takes the folder name with OCD replaced by PDX,
             ' so folder OCD_5 is read from OCD_5\PDX_5.xml.
             NewFilename = NewFilename.Replace("OCD", "PDX")
@@ -1192,12 +1163,10 @@ Public Class PtDataTable
                 Next
             End If
         Next
-        t1 = DateTime.Now - t0
         Return PDxs
     End Function
     Public Function ReadXmlPdxItemCount(NewDirPath As String) As F4Structs.ItemCountVec()
         Dim ItemCount() As F4Structs.ItemCountVec
-        Dim element As XmlNode
         Dim ItemCountNum As Integer
         If Not Directory.Exists(NewDirPath) Then
             Return Nothing
@@ -1211,7 +1180,7 @@ Public Class PtDataTable
         ReDim Preserve ItemCount(diFileSet.Length - 1)
         Dim NewFilename, ObDataFileName As String
         For cDir = 0 To diFileSet.Length - 1
-            NewFilename = diFileSet(cDir).Name.ToString
+            NewFilename = diFileSet(cDir).Name
             NewFilename = NewFilename.Replace("OCD", "PDX")
             ObDataFileName = diFileSet(cDir).FullName & "\" & NewFilename & ".xml"
             If File.Exists(ObDataFileName) Then
