@@ -75,8 +75,7 @@ Public Class RadarTable
         If ReadXml Then
             Written = WriteXmlRCD(RadarDataTable, fName)
         Else
-            Dim RCDfile() As Byte = New Byte(0) {}
-            RCDfile = WriteFalconRCD(RadarDataTable)
+            Dim RCDfile() As Byte = WriteFalconRCD(RadarDataTable)
             ' Write the new .rcd file
             Try
 
@@ -358,7 +357,6 @@ Public Class RadarTable
                     ' element overwrites. Lethality is sized here so both lethality indices below
                     ' exist.
                     If reader.Name <> "RCDRecords" AndAlso reader.Name = "RCD" Then
-                        Dim RcdAttri = reader("Num")
                         count += 1
                         Array.Resize(RCD, count)
                         Array.Resize(RCD(count - 1).Lethality, 2)
@@ -475,7 +473,7 @@ Public Class RadarTable
             End While
         Finally
             If reader IsNot Nothing Then
-                DirectCast(reader, IDisposable).Dispose()
+                reader.Dispose()
             End If
         End Try
 
