@@ -86,8 +86,7 @@ Public Class SimWeaponTable
         If ReadXml = True Then
             Saved = WriteXmlSWD(SimWeaponDataEntries, fName)
         Else
-            Dim fData() As Byte = New Byte(0) {}
-            fData = WriteFalconSWD(SimWeaponDataEntries)
+            Dim fData() As Byte = WriteFalconSWD(SimWeaponDataEntries)
 
             ' Write errors are reported only through the False return.
             Try
@@ -290,8 +289,6 @@ Public Class SimWeaponTable
         Dim i As Integer
         Dim v As String
 
-        Dim dt As Date = Now()
-
         Using Reader As XmlReader = XmlReader.Create(SimWpnTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -301,7 +298,6 @@ Public Class SimWeaponTable
                     ' the last one. Records are therefore numbered by their order in the file.
                     If Not Reader.Name = "SWDRecords" Then
                         If Reader.Name = "SWD" Then
-                            Dim anum = Reader("Num")
                             i += 1
                             Array.Resize(tSWDs, i)
                         End If
@@ -340,7 +336,7 @@ Public Class SimWeaponTable
                         ' Names longer than 8 characters are cut to the 8 that the binary
                         ' record holds.
                         If v.Length <= 8 Then
-                            tSWDs(i - 1).mnemonic = CStr(v)
+                            tSWDs(i - 1).mnemonic = v
                         Else
                             tSWDs(i - 1).mnemonic = Mid(v, 1, 8)
                         End If
@@ -360,8 +356,6 @@ Public Class SimWeaponTable
                 End If
             End While
         End Using
-
-        Dim tt = Now() - dt
 
         Return tSWDs
     End Function
@@ -383,7 +377,6 @@ Public Class SimWeaponTable
                 If Reader.IsStartElement() Then
                     If Not Reader.Name = "SWDRecords" Then
                         If Reader.Name = "SWD" Then
-                            Dim anum = Reader("Num")
                             i += 1
                         End If
                     End If
@@ -417,7 +410,7 @@ Public Class SimWeaponTable
                     End If
                     If elname = "WpnName" Then
                         If v.Length <= 8 Then
-                            tSWDs.mnemonic = CStr(v)
+                            tSWDs.mnemonic = v
                         Else
                             tSWDs.mnemonic = Mid(v, 1, 8)
                         End If
