@@ -85,8 +85,7 @@ Public Class SquadronStoresTable
         If ReadXml Then
             blnSaved = WriteXmlSSD(SquadronStoresDataTable, fName)
         Else
-            Dim bytes() As Byte = New Byte(0) {}
-            bytes = WriteFalconSSD(SquadronStoresDataTable)
+            Dim bytes() As Byte = WriteFalconSSD(SquadronStoresDataTable)
             Try
                 Using x As New System.IO.FileStream(fName, IO.FileMode.Create)
                     x.Write(bytes, 0, bytes.Length)
@@ -152,7 +151,6 @@ Public Class SquadronStoresTable
         Dim bytes As Byte() = New Byte(0) {}
         Dim offset As Integer = 0
         Dim ssdBytes() As Byte
-        Dim extraBytes() As Byte = New Byte(2) {}
 
         ' GetBytes on an Int32 yields 4 little-endian bytes; only the low two are kept. The reader
         ' takes them as a signed Int16, so more than 32767 records would not read back.
@@ -211,7 +209,6 @@ Public Class SquadronStoresTable
         Dim nList As Xml.XmlNodeList
         Dim nNode As Xml.XmlNode
         Dim doc As New System.Xml.XmlDocument
-        Dim timer As DateTime = DateTime.Now
         doc.Load(fName)
 
         nList = doc.SelectNodes("/SSDRecords/SSD")
@@ -290,8 +287,6 @@ Public Class SquadronStoresTable
                 End If
             Next
         Next
-        Dim TimeTaken As TimeSpan = DateTime.Now - timer
-
 
         Return AllSSD
     End Function
@@ -307,16 +302,14 @@ Public Class SquadronStoresTable
         Dim AllSSD As New F4Structs.SquadronStoresDataType
         AllSSD.Stores = Nothing
         AllSSD.flags = Nothing
-        Dim SSdnum, i As Integer
+        Dim i As Integer
         Dim s As String
         Dim nList As Xml.XmlNodeList
         Dim nNode As Xml.XmlNode
         Dim doc As New System.Xml.XmlDocument
-        Dim timer As DateTime = DateTime.Now
         doc.Load(fName)
 
         nList = doc.SelectNodes("/SSDRecords/SSD")
-        SSdnum = nList.Count
         If m_MinorPart >= 34 And m_Build >= 17837 Then
             ReDim Preserve AllSSD.Stores(L.MAXIMUM_WEAPTYPES_NEW - 1)
             ReDim Preserve AllSSD.flags(L.MAXIMUM_WEAPTYPES_NEW - 1)
@@ -381,7 +374,6 @@ Public Class SquadronStoresTable
                 End If
             Next
         Next
-        Dim TimeTaken As TimeSpan = DateTime.Now - timer
 
         Return AllSSD
     End Function
@@ -398,7 +390,6 @@ Public Class SquadronStoresTable
         Dim SSDCount As Integer
         Dim varName, varValue As String
 
-        Dim timer As DateTime = DateTime.Now
         Using reader As System.Xml.XmlReader = System.Xml.XmlReader.Create(fName)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -407,7 +398,6 @@ Public Class SquadronStoresTable
                     ' Read all branches and process each as required
                     If reader.Name <> "SSDRecords" Then
                         If reader.Name = "SSD" Then
-                            Dim TmpSSDnum As String = reader.Item("Num")
                             SSDCount += 1
                             ReDim Preserve AllSSD(SSDCount - 1)
                             If m_MinorPart >= 34 And m_Build >= 17837 Then
@@ -467,7 +457,6 @@ Public Class SquadronStoresTable
                 End If
             End While
         End Using
-        Dim TimeTaken As TimeSpan = DateTime.Now - timer
 
         Return AllSSD
     End Function
