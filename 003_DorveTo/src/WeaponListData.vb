@@ -89,8 +89,7 @@ Public Class WeaponListData
             ' write errors become False.
             SaveWLD = WriteXmlWLD(WeaponListDataTable, fName)
         Else
-            Dim DataTable(0) As Byte
-            DataTable = WriteFalconWLD(WeaponListDataTable)
+            Dim DataTable() As Byte = WriteFalconWLD(WeaponListDataTable)
             Try
                 Using LData As New IO.FileStream(fName, IO.FileMode.Create)
                     LData.Write(DataTable, 0, DataTable.Length)
@@ -127,7 +126,6 @@ Public Class WeaponListData
     ''' <returns>WeaponListDataType()</returns>
     Public Function ReadWLDTable(ByVal WLDTableFilePath As String) As F4Structs.WeaponListDataType()
         Dim FRecord As Byte()
-        Dim RecLen As Integer
         Dim WLDTable As F4Structs.WeaponListDataType()
         Dim Indx As Integer = 0
         Dim RecNum As Short
@@ -181,10 +179,9 @@ Public Class WeaponListData
     ''' <returns>WeaponListDataType() as byte()</returns>
     Public Function WriteFalconWLD(ByVal WLD() As F4Structs.WeaponListDataType) As Byte()
         Dim FRecord(0), RecLenB() As Byte
-        Dim i, RecLen As Integer
+        Dim i As Integer
 
         i = 0
-        RecLenB = New Byte(2) {}
 
         ' GetBytes of an Integer gives four bytes. Only the low two, in machine byte order, are
         ' stored, which matches the Int16 count read by ReadWLDTable.
@@ -211,8 +208,6 @@ Public Class WeaponListData
     Public Function WriteWLD(ByVal WLD As F4Structs.WeaponListDataType) As Byte()
         Dim WLDrec(0) As Byte
         Dim i As Integer
-        Dim qty(16) As Byte
-        Dim WepID(2) As Byte
         Dim ename() As Byte
 
         i = 0
@@ -230,7 +225,6 @@ Public Class WeaponListData
         Next
         ' WeaponID and Quantity must hold at least MAX_WEAPONS_IN_LIST entries.
         For k As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
-            Dim G As Short = WLD.WeaponID(k)
             ename = BitConverter.GetBytes(WLD.WeaponID(k))
             ReDim Preserve WLDrec(WLDrec.Length + 1)
             Array.Copy(ename, 0, WLDrec, i, 2)
@@ -257,8 +251,6 @@ Public Class WeaponListData
         Dim Cnt As Integer
         Dim recv As String
         Dim srecv As String
-        Dim strNum As String
-        Dim endTime As TimeSpan
 
         If Not IO.File.Exists(WLDTableFilePath) Then
             Return (Nothing)
@@ -267,7 +259,6 @@ Public Class WeaponListData
         ' Cnt is 0 here, so the table starts empty. A file with no WLD element returns an empty
         ' array rather than Nothing.
         Dim WLDTable(Cnt - 1) As F4Structs.WeaponListDataType
-        Dim startTime As System.DateTime = Date.Now
         Using CampXmlDoc As Xml.XmlReader = Xml.XmlReader.Create(WLDTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -278,7 +269,6 @@ Public Class WeaponListData
                         ' choose the slot. A field element before the first WLD would index slot
                         ' -1 and throw.
                         If CampXmlDoc.Name = "WLD" Then
-                            strNum = CampXmlDoc("Num")
                             Cnt += 1
                             ReDim Preserve WLDTable(Cnt - 1)
                             ReDim Preserve WLDTable(Cnt - 1).WeaponID(L.MAX_WEAPONS_IN_LIST - 1)
@@ -321,15 +311,12 @@ Public Class WeaponListData
                 End If
             End While
         End Using
-        endTime = Date.Now - startTime
-        ReadXmlWLD = WLDTable
-        Return (ReadXmlWLD)
+        Return (WLDTable)
     End Function
 
     Public Function ReadXmlWLD_Single(ByVal WLDFilePath As String) As F4Structs.WeaponListDataType
         Dim recv As String
         Dim srecv As String
-        Dim strNum As String
         Dim WLDTable As F4Structs.WeaponListDataType
 
         ' Returning Nothing gives a default record whose arrays are all Nothing.
@@ -352,7 +339,6 @@ Public Class WeaponListData
                         ' earlier values, so the fields merge into one and later ones win. A
                         ' weapon element before any WLD meets a Nothing array.
                         If CampXmlDoc.Name = "WLD" Then
-                            strNum = CampXmlDoc("Num")
                             ReDim Preserve WLDTable.WeaponID(L.MAX_WEAPONS_IN_LIST - 1)
                             ReDim Preserve WLDTable.Quantity(L.MAX_WEAPONS_IN_LIST - 1)
                         End If
@@ -388,8 +374,7 @@ Public Class WeaponListData
                 End If
             End While
         End Using
-        ReadXmlWLD_Single = WLDTable
-        Return (ReadXmlWLD_Single)
+        Return (WLDTable)
     End Function
 
     ''' <summary>
