@@ -85,8 +85,7 @@ Public Class WeaponTable
         If ReadXml = True Then
             ret = WriteXmlWCD(WeaponDataEntries, fName, Minor, Build)
         Else
-            Dim temp() As Byte = New Byte() {0}
-            temp = WriteFalconWCD(WeaponDataEntries)
+            Dim temp() As Byte = WriteFalconWCD(WeaponDataEntries)
             Try
                 ' FileMode.Create truncates an existing file, so a shorter table leaves no old
                 ' bytes behind.
@@ -225,12 +224,10 @@ Public Class WeaponTable
         Dim idx As Integer = 0
 
         '---------- Add Master Header
-        Dim ItemsToWrite As Byte() = New Byte(2) {}
-        Dim Entries As Integer = WCD.Length
 
         ' Only the low two bytes of the Int32 count are stored, and ReadWeaponTable reads them as
         ' a signed Int16, so more than 32767 entries do not read back.
-        Dim Temp As Byte() = BitConverter.GetBytes(Entries) 'number of entries
+        Dim Temp As Byte() = BitConverter.GetBytes(WCD.Length) 'number of entries
         Array.Resize(byteArray, 2)
         Array.Copy(Temp, 0, byteArray, idx, 2) : idx = idx + 2
 
@@ -256,7 +253,6 @@ Public Class WeaponTable
         Dim byteArray As Byte() = New Byte(0) {}
         Dim idx As Integer = 0
 
-        Dim ItemsToWrite As Byte() = New Byte(2) {}
         Dim TempArray1 As Byte() = BitConverter.GetBytes(WCD.Index) : Array.Resize(byteArray, 2)
         Array.Copy(TempArray1, 0, byteArray, idx, 2) : idx += 2
 
@@ -373,7 +369,6 @@ Public Class WeaponTable
     ''' </summary>
     Public Function ReadXmlWCD(ByVal WeaponTableFilePath As String) As F4Structs.WeaponClassDataType()
         Dim c As Integer
-        Dim max As String
         Dim key, value, temp As String
 
         'check to see if the file ecists
@@ -382,9 +377,6 @@ Public Class WeaponTable
         End If
 
         Dim WCD(-1) As F4Structs.WeaponClassDataType
-
-        'we use this to determine how long to took for the datatable to load
-        Dim StartTime As DateTime = DateTime.Now
 
         Dim xReader As XmlReader = XmlReader.Create(WeaponTableFilePath)
         Using (xReader)
@@ -396,7 +388,6 @@ Public Class WeaponTable
                     If xReader.Name = "WCDRecords" Then
                         'do nothing
                     ElseIf xReader.Name = "WCD" Then
-                        max = xReader("Num")
                         c += 1
                         'now resize the array to hold the correct ammount of records
                         Array.Resize(WCD, c)
@@ -491,23 +482,17 @@ Public Class WeaponTable
                         If IsNumeric(value) = True Then WCD(c - 1).MinAlt = CByte(value)
                     End If
                     If key = "BulletTTL" Then
-                        Dim i As Integer
                         If IsNumeric(value) = True Then
-                            i = CInt((CDbl(value) / 2) - 1)
                             WCD(c - 1).BulletTTL = CByte(value)
                         End If
                     End If
                     If key = "BulletVelocity" Then
-                        Dim i As Integer
                         If IsNumeric(value) = True Then
-                            i = CInt((CDbl(value) / 256) - 1)
                             WCD(c - 1).BulletVelocity = CShort(value)
                         End If
                     End If
                     If key = "BulletDispersion" Then
-                        Dim i As Integer
                         If IsNumeric(value) = True Then
-                            i = CInt((CDbl(value) / 4))
                             WCD(c - 1).BulletDispersion = CByte(value)
                         End If
                     End If
@@ -527,8 +512,6 @@ Public Class WeaponTable
             End While
         End Using
 
-        'get the total amount of time required to load the structure
-        Dim Duration As TimeSpan = DateTime.Now - StartTime
         Return WCD
     End Function
 
@@ -539,7 +522,6 @@ Public Class WeaponTable
     ''' </summary>
     Public Function ReadXmlWCD_Single(ByVal WeaponFilePath As String) As F4Structs.WeaponClassDataType
         Dim c As Integer
-        Dim max As String
         Dim key, value, temp As String
         'check to see if the file ecists
         If File.Exists(WeaponFilePath) = False Then
@@ -558,7 +540,6 @@ Public Class WeaponTable
                     If xReader.Name = "WCDRecords" Then
                         'do nothing
                     ElseIf xReader.Name = "WCD" Then
-                        max = xReader("Num")
                         c += 1
                         ' Array.Resize keeps existing contents when the array already has eight
                         ' slots, so hit chances from an earlier WCD element remain.
@@ -639,23 +620,17 @@ Public Class WeaponTable
                         If IsNumeric(value) = True Then WCD.MinAlt = CByte(value)
                     End If
                     If key = "BulletTTL" Then
-                        Dim i As Integer
                         If IsNumeric(value) = True Then
-                            i = CInt((CDbl(value) / 2) - 1)
                             WCD.BulletTTL = CByte(value)
                         End If
                     End If
                     If key = "BulletVelocity" Then
-                        Dim i As Integer
                         If IsNumeric(value) = True Then
-                            i = CInt((CDbl(value) / 256) - 1)
                             WCD.BulletVelocity = CShort(value)
                         End If
                     End If
                     If key = "BulletDispersion" Then
-                        Dim i As Integer
                         If IsNumeric(value) = True Then
-                            i = CInt((CDbl(value) / 4))
                             WCD.BulletDispersion = CByte(value)
                         End If
                     End If
@@ -686,7 +661,6 @@ Public Class WeaponTable
         End If
         Dim XmlTempFile As String = Path.Combine(Path.GetDirectoryName(fName), _
                                     Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
-        Dim F As New F4Structs
         Dim key, value As String
         Dim Range As Single
         If File.Exists(XmlTempFile) = True Then File.Delete(XmlTempFile)
@@ -723,7 +697,7 @@ Public Class WeaponTable
                 Else
                     value = Format(Range, "#0")
                 End If
-                writer.WriteElementString("Range", value.ToString)
+                writer.WriteElementString("Range", value)
                 writer.WriteElementString("Flags", WeaponDataEntries(i).Flags.ToString)
                 writer.WriteElementString("Name", key)
                 For x As Integer = 0 To 7
