@@ -186,10 +186,10 @@ Public Class IRSTTable
         If Not System.IO.File.Exists(IRSTTableFilePath) Then Return Nothing
         Dim irstData() As F4Structs.IRDataType = New F4Structs.IRDataType() {}
         Dim c As Integer
-        Dim currentTEC As String
+        Dim elementName As String
         Dim sTmp As String
         Dim nm2ft As Single = 6076.211F
-        Dim tb As Single = CSng(Math.PI) / 180.0F
+        Dim deg2rad As Single = CSng(Math.PI) / 180.0F
 
         Using xmlFile As XmlReader = XmlReader.Create(IRSTTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
@@ -206,7 +206,7 @@ Public Class IRSTTable
                     End If
                 End If
                 If xmlFile.NodeType = XmlNodeType.Element Then
-                    currentTEC = xmlFile.Name
+                    elementName = xmlFile.Name
                     xmlFile.Read()
                     ' Text holding a line break is whitespace between child elements, so it is
                     ' treated as empty.
@@ -215,16 +215,16 @@ Public Class IRSTTable
                     Else
                         sTmp = xmlFile.Value
                     End If
-                    Select Case currentTEC
+                    Select Case elementName
                         Case "Name"
                             irstData(c - 1).Name = sTmp
                         Case "DetectionRange"
                             ' Non-numeric or empty values leave the field unchanged.
                             If IsNumeric(sTmp) Then irstData(c - 1).NominalRange = CDbl(sTmp) * nm2ft
                         Case "FOV"
-                            If IsNumeric(sTmp) Then irstData(c - 1).FOVHalfAngle = CDbl(sTmp) / 2 * tb
+                            If IsNumeric(sTmp) Then irstData(c - 1).FOVHalfAngle = CDbl(sTmp) / 2 * deg2rad
                         Case "GimbalLimit"
-                            If IsNumeric(sTmp) Then irstData(c - 1).GimbalLimitHalfAngle = CDbl(sTmp) / 2 * tb
+                            If IsNumeric(sTmp) Then irstData(c - 1).GimbalLimitHalfAngle = CDbl(sTmp) / 2 * deg2rad
                         Case "GroundFactor"
                             If IsNumeric(sTmp) Then irstData(c - 1).GroundFactor = CSng(sTmp)
                         Case "FlareChance"
@@ -245,7 +245,7 @@ Public Class IRSTTable
         If IRSTDataTable Is Nothing Then Return False
         Dim sFileName As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
         Dim rad2deg As Single = 180.0F / CSng(Math.PI)
-        Dim nm2ft As Single = 0.0001646F
+        Dim ft2nm As Single = 0.0001646F
         If File.Exists(sFileName) Then File.Delete(sFileName)
         If Not File.Exists(sFileName) Then
             ' create an XmlWriterSettings object with the correct options
@@ -253,14 +253,14 @@ Public Class IRSTTable
             settings.Indent = True
             settings.IndentChars = ("    ")
             ' create the XmlWriter object and write some content
-            Dim doc As XmlWriter = XmlWriter.Create(sFileName, settings)
-            doc.WriteStartDocument()
-            doc.WriteStartElement("ICDRecords")
+            Dim writer As XmlWriter = XmlWriter.Create(sFileName, settings)
+            writer.WriteStartDocument()
+            writer.WriteStartElement("ICDRecords")
 
             For i As Integer = 0 To IRSTDataTable.Length - 1
-                doc.WriteStartElement("ICD")
-                doc.WriteAttributeString("Num", CStr(i))
-                doc.WriteElementString("Name", IRSTDataTable(i).Name)
+                writer.WriteStartElement("ICD")
+                writer.WriteAttributeString("Num", CStr(i))
+                writer.WriteElementString("Name", IRSTDataTable(i).Name)
 
                 ' A fixed en-US format keeps "." in the output whatever the thread culture is.
                 ' "F" prints NumberDecimalDigits places.
@@ -269,31 +269,30 @@ Public Class IRSTTable
                 ' Rounds to the same places "F" prints: one decimal here, three for
                 ' GroundFactor.
                 Dim multiplier As Single = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("DetectionRange", (Math.Round(IRSTDataTable(i).NominalRange * nm2ft * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("DetectionRange", (Math.Round(IRSTDataTable(i).NominalRange * ft2nm * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 1
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("FOV", (Math.Round(IRSTDataTable(i).FOVHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("FOV", (Math.Round(IRSTDataTable(i).FOVHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 1
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("GimbalLimit", (Math.Round(IRSTDataTable(i).GimbalLimitHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("GimbalLimit", (Math.Round(IRSTDataTable(i).GimbalLimitHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 3
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("GroundFactor", (Math.Round(IRSTDataTable(i).GroundFactor * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("GroundFactor", (Math.Round(IRSTDataTable(i).GroundFactor * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 1
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("FlareChance", (Math.Round(IRSTDataTable(i).FlareChance * 100 * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("FlareChance", (Math.Round(IRSTDataTable(i).FlareChance * 100 * multiplier) / multiplier).ToString("F", ni))
 
-                doc.WriteEndElement()
+                writer.WriteEndElement()
             Next
 
-            doc.WriteEndDocument()
-            ' writer is closed.
-            doc.Close()
-            doc = Nothing
+            writer.WriteEndDocument()
+            writer.Close()
+            writer = Nothing
             Using w As StreamWriter = File.AppendText(sFileName)
                 w.WriteLine("")
             End Using

@@ -186,13 +186,11 @@ Public Class VisualDataTable
         Dim tmpVSD(-1) As F4Structs.VisualDataType
         Dim Index As Integer
         Dim sValue As String
-        ' Multiplying the XML degree value by 0.01745329 (pi/180) gives radians; 30 becomes
-        ' 0.5236.
-        Dim RadiantToDegrees As Single = 0.01745329F
+        Dim DegreesToRadians As Single = 0.01745329F
         ' Multiplying the XML value by 6076.211 gives the stored range; 10 nm becomes 60762.11.
         ' WriteXmlVSD multiplies by 0.0001646 to go back: 60762.11 * 0.0001646 = 10.0014, which is
         ' written as 10.0.
-        Dim NauticalMileToM As Single = 6076.211F
+        Dim NauticalMilesToFeet As Single = 6076.211F
         Using xmlReader As Xml.XmlReader = Xml.XmlReader.Create(VisualTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -224,20 +222,20 @@ Public Class VisualDataTable
                     End If
                     ' A non-numeric or empty value leaves the field at its default of 0.
                     If AvionicPropName = "DetectionRange" AndAlso IsNumeric(sValue) Then
-                        tmpVSD(Index - 1).nominalRange = CSng(CDbl(sValue) * NauticalMileToM)
+                        tmpVSD(Index - 1).nominalRange = CSng(CDbl(sValue) * NauticalMilesToFeet)
                     End If
 
                     If AvionicPropName = "ScanAngleTop" AndAlso IsNumeric(sValue) Then
-                        tmpVSD(Index - 1).top = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD(Index - 1).top = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                     If AvionicPropName = "ScanAngleBottom" AndAlso IsNumeric(sValue) Then
-                        tmpVSD(Index - 1).bottom = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD(Index - 1).bottom = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                     If AvionicPropName = "ScanAngleLeft" AndAlso IsNumeric(sValue) Then
-                        tmpVSD(Index - 1).left = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD(Index - 1).left = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                     If AvionicPropName = "ScanAngleRight" AndAlso IsNumeric(sValue) Then
-                        tmpVSD(Index - 1).right = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD(Index - 1).right = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                 End If
             End While
@@ -254,8 +252,8 @@ Public Class VisualDataTable
         Dim tmpVSD As New F4Structs.VisualDataType
         Dim Index As Integer
         Dim sValue As String
-        Dim RadiantToDegrees As Single = 0.01745329F
-        Dim NauticalMileToM As Single = 6076.211F
+        Dim DegreesToRadians As Single = 0.01745329F
+        Dim NauticalMilesToFeet As Single = 6076.211F
         ' Every field starts at zero or empty, so properties missing from the file read as 0. If
         ' the file holds several VSD records, later values overwrite earlier ones.
         tmpVSD.Name = ""
@@ -286,20 +284,20 @@ Public Class VisualDataTable
                         tmpVSD.Name = sValue
                     End If
                     If AvionicPropName = "DetectionRange" AndAlso IsNumeric(sValue) Then
-                        tmpVSD.nominalRange = CSng(CDbl(sValue) * NauticalMileToM)
+                        tmpVSD.nominalRange = CSng(CDbl(sValue) * NauticalMilesToFeet)
                     End If
 
                     If AvionicPropName = "ScanAngleTop" AndAlso IsNumeric(sValue) Then
-                        tmpVSD.top = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD.top = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                     If AvionicPropName = "ScanAngleBottom" AndAlso IsNumeric(sValue) Then
-                        tmpVSD.bottom = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD.bottom = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                     If AvionicPropName = "ScanAngleLeft" AndAlso IsNumeric(sValue) Then
-                        tmpVSD.left = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD.left = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
                     If AvionicPropName = "ScanAngleRight" AndAlso IsNumeric(sValue) Then
-                        tmpVSD.right = CSng(CDbl(sValue) * RadiantToDegrees)
+                        tmpVSD.right = CSng(CDbl(sValue) * DegreesToRadians)
                     End If
 
                 End If
@@ -314,10 +312,8 @@ Public Class VisualDataTable
         Else
             ' The old file is deleted first so the new document fully replaces it.
             If File.Exists(fName) Then File.Delete(fName)
-            ' Multiplying by 57.29578 (180/pi) turns stored radians into degrees; 0.5236 becomes
-            ' 30.0000, which is written as 30.0.
-            Dim DegreeToRadiant As Single = 57.29578F
-            Dim MtoNauticalMile As Single = 0.0001646F
+            Dim RadiansToDegrees As Single = 57.29578F
+            Dim FeetToNauticalMiles As Single = 0.0001646F
             If Not File.Exists(fName) Then
                 Dim settings As New Xml.XmlWriterSettings()
                 settings.Indent = True
@@ -326,7 +322,7 @@ Public Class VisualDataTable
                 ' A new en-US culture without user overrides keeps the decimal separator fixed
                 ' whatever the machine's settings. Its NumberFormat is writable, so
                 ' NumberDecimalDigits can be set below.
-                Dim NfoInfox As Globalization.NumberFormatInfo = New Globalization.CultureInfo("en-US", False).NumberFormat
+                Dim nfi As Globalization.NumberFormatInfo = New Globalization.CultureInfo("en-US", False).NumberFormat
 
                 Dim Pow As Double
                 Dim OutValue As Double
@@ -338,67 +334,67 @@ Public Class VisualDataTable
                         .WriteStartElement("VSD")
                         .WriteAttributeString("Num", i)
                         .WriteElementString("Name", VisualDataTable(i).Name)
-                        'm to NauticalMile
+                        'feet to NauticalMile
                         '--------------------------------------------------------------------------------
-                        NfoInfox.NumberDecimalDigits = 1
+                        nfi.NumberDecimalDigits = 1
                         ' Values are rounded half away from zero to one decimal by scaling by 10,
                         ' rounding and dividing back. "F" with NumberDecimalDigits = 1 then prints
                         ' exactly one decimal with an en-US "." separator.
-                        Pow = Math.Pow(10, NfoInfox.NumberDecimalDigits)
+                        Pow = Math.Pow(10, nfi.NumberDecimalDigits)
                         OutValue = VisualDataTable(i).nominalRange
-                        OutValue *= MtoNauticalMile
+                        OutValue *= FeetToNauticalMiles
                         OutValue *= Pow
                         OutValue = Math.Round(OutValue, MidpointRounding.AwayFromZero)
                         OutValue /= Pow
-                        .WriteElementString("DetectionRange", OutValue.ToString("F", NfoInfox))
+                        .WriteElementString("DetectionRange", OutValue.ToString("F", nfi))
                         '--------------------------------------------------------------------------------
-                        'END m to NauticalMile
+                        'END feet to NauticalMile
                         'Conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
-                        NfoInfox.NumberDecimalDigits = 1
-                        Pow = Math.Pow(10, NfoInfox.NumberDecimalDigits)
+                        nfi.NumberDecimalDigits = 1
+                        Pow = Math.Pow(10, nfi.NumberDecimalDigits)
                         OutValue = VisualDataTable(i).top
-                        OutValue *= DegreeToRadiant
+                        OutValue *= RadiansToDegrees
                         OutValue *= Pow
                         OutValue = Math.Round(OutValue, MidpointRounding.AwayFromZero)
                         OutValue /= Pow
-                        .WriteElementString("ScanAngleTop", OutValue.ToString("F", NfoInfox))
+                        .WriteElementString("ScanAngleTop", OutValue.ToString("F", nfi))
                         ' END conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
                         'Conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
-                        NfoInfox.NumberDecimalDigits = 1
-                        Pow = Math.Pow(10, NfoInfox.NumberDecimalDigits)
+                        nfi.NumberDecimalDigits = 1
+                        Pow = Math.Pow(10, nfi.NumberDecimalDigits)
                         OutValue = VisualDataTable(i).bottom
-                        OutValue *= DegreeToRadiant
+                        OutValue *= RadiansToDegrees
                         OutValue *= Pow
                         OutValue = Math.Round(OutValue, MidpointRounding.AwayFromZero)
                         OutValue /= Pow
-                        .WriteElementString("ScanAngleBottom", OutValue.ToString("F", NfoInfox))
+                        .WriteElementString("ScanAngleBottom", OutValue.ToString("F", nfi))
                         ' END conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
                         'Conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
-                        NfoInfox.NumberDecimalDigits = 1
-                        Pow = Math.Pow(10, NfoInfox.NumberDecimalDigits)
+                        nfi.NumberDecimalDigits = 1
+                        Pow = Math.Pow(10, nfi.NumberDecimalDigits)
                         OutValue = VisualDataTable(i).left
-                        OutValue *= DegreeToRadiant
+                        OutValue *= RadiansToDegrees
                         OutValue *= Pow
                         OutValue = Math.Round(OutValue, MidpointRounding.AwayFromZero)
                         OutValue /= Pow
-                        .WriteElementString("ScanAngleLeft", OutValue.ToString("F", NfoInfox))
+                        .WriteElementString("ScanAngleLeft", OutValue.ToString("F", nfi))
                         ' END conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
                         'Conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
-                        NfoInfox.NumberDecimalDigits = 1
-                        Pow = Math.Pow(10, NfoInfox.NumberDecimalDigits)
+                        nfi.NumberDecimalDigits = 1
+                        Pow = Math.Pow(10, nfi.NumberDecimalDigits)
                         OutValue = VisualDataTable(i).right
-                        OutValue *= DegreeToRadiant
+                        OutValue *= RadiansToDegrees
                         OutValue *= Pow
                         OutValue = Math.Round(OutValue, MidpointRounding.AwayFromZero)
                         OutValue /= Pow
-                        .WriteElementString("ScanAngleRight", OutValue.ToString("F", NfoInfox))
+                        .WriteElementString("ScanAngleRight", OutValue.ToString("F", nfi))
                         ' END conversion from Rad to Deg
                         '--------------------------------------------------------------------------------
                         .WriteEndElement()
