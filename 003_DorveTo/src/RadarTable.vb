@@ -220,7 +220,7 @@ Public Class RadarTable
         ' These preset sizes do not matter, because each variable is replaced by the array
         ' GetBytes returns, sized by the field's type: 4 bytes for Int32, UInt32 and Single, 2 for
         ' Int16. The copy lengths below must match those widths.
-        Dim FalconByteNames(4) As Byte
+        Dim RwrSoundData(4) As Byte
         Dim RdrCoastTime(2) As Byte
         Dim RdrDataIndex(2) As Byte
         Dim RdrLethlHighAlt(4) As Byte
@@ -235,11 +235,11 @@ Public Class RadarTable
         Dim RdrJammDegr(4) As Byte
         Dim RdrNotchDegr(4) As Byte
         Dim RdrChaffChance(4) As Byte
-        Dim FalconNameFlags(2) As Byte
+        Dim RdrFlags(2) As Byte
 
-        FalconByteNames = BitConverter.GetBytes(RCD.RWRsound)
+        RwrSoundData = BitConverter.GetBytes(RCD.RWRsound)
         Array.Resize(TempArray, 4)
-        Array.Copy(FalconByteNames, 0, TempArray, ptr, 4)
+        Array.Copy(RwrSoundData, 0, TempArray, ptr, 4)
         ptr = ptr + 4
 
         RwrSpecChar = BitConverter.GetBytes(RCD.RWRsymbol)
@@ -312,9 +312,9 @@ Public Class RadarTable
         Array.Copy(RdrChaffChance, 0, TempArray, ptr, 4)
         ptr = ptr + 4
 
-        FalconNameFlags = BitConverter.GetBytes(RCD.flag)
+        RdrFlags = BitConverter.GetBytes(RCD.flag)
         Array.Resize(TempArray, TempArray.Length + 2)
-        Array.Copy(FalconNameFlags, 0, TempArray, ptr, 2)
+        Array.Copy(RdrFlags, 0, TempArray, ptr, 2)
         ptr = ptr + 2
 
         Return TempArray

@@ -278,8 +278,8 @@ Public Class RocketDataTable
             '************************************************************
             ' Append a new line to the end
             '************************************************************
-            Using atomicr As StreamWriter = File.AppendText(tempFile)
-                atomicr.WriteLine("")
+            Using sw As StreamWriter = File.AppendText(tempFile)
+                sw.WriteLine("")
             End Using
         End If
 

@@ -83,11 +83,11 @@ Public Class RwrTable
             ReturnValue = WriteXmlRWD(RwrDataTable, fName)
         Else
             ' Write the custom file
-            Dim RKTData As Byte() = WriteFalconRWD(RwrDataTable)
+            Dim RWDData As Byte() = WriteFalconRWD(RwrDataTable)
             ' Now write the file
             Try
                 Using outfile As New FileStream(fName, FileMode.Create)
-                    outfile.Write(RKTData, 0, RKTData.Length)
+                    outfile.Write(RWDData, 0, RWDData.Length)
                     outfile.Close()
                     ReturnValue = True
                 End Using
@@ -125,31 +125,31 @@ Public Class RwrTable
         ' Start by opening a stream
         '*******************************************
         If Not System.IO.File.Exists(RwrTableFilePath) Then Return Nothing
-        Dim lstfilestream As New FileStream(RwrTableFilePath, FileMode.Open, FileAccess.Read)
+        Dim rwdfilestream As New FileStream(RwrTableFilePath, FileMode.Open, FileAccess.Read)
         ' A VB array bound is the last index, so the buffer is one byte longer than the file.
         ' Files over Integer.MaxValue bytes throw OverflowException in this conversion.
-        Dim lstdata(CType(lstfilestream.Length, Integer)) As Byte
-        lstfilestream.Read(lstdata, 0, CType(lstfilestream.Length, Integer))
-        lstfilestream.Close()
+        Dim rwddata(CType(rwdfilestream.Length, Integer)) As Byte
+        rwdfilestream.Read(rwddata, 0, CType(rwdfilestream.Length, Integer))
+        rwdfilestream.Close()
         Dim arrayp As Integer = 0
         ' A file shorter than the count implies makes BitConverter throw. A count of zero yields
         ' an empty array.
-        Dim RWD_entries As Short = BitConverter.ToInt16(lstdata, arrayp)
+        Dim RWD_entries As Short = BitConverter.ToInt16(rwddata, arrayp)
         arrayp += 2
         Dim RwrDataTable(RWD_entries - 1) As F4Structs.RwrDataType
         For count As Integer = 0 To RWD_entries - 1
             Dim RWD As New F4Structs.RwrDataType
-            RWD.nominalRange = BitConverter.ToSingle(lstdata, arrayp)
+            RWD.nominalRange = BitConverter.ToSingle(rwddata, arrayp)
             arrayp += 4
-            RWD.top = BitConverter.ToSingle(lstdata, arrayp)
+            RWD.top = BitConverter.ToSingle(rwddata, arrayp)
             arrayp += 4
-            RWD.bottom = BitConverter.ToSingle(lstdata, arrayp)
+            RWD.bottom = BitConverter.ToSingle(rwddata, arrayp)
             arrayp += 4
-            RWD.left = BitConverter.ToSingle(lstdata, arrayp)
+            RWD.left = BitConverter.ToSingle(rwddata, arrayp)
             arrayp += 4
-            RWD.right = BitConverter.ToSingle(lstdata, arrayp)
+            RWD.right = BitConverter.ToSingle(rwddata, arrayp)
             arrayp += 4
-            RWD.flag = BitConverter.ToInt16(lstdata, arrayp)
+            RWD.flag = BitConverter.ToInt16(rwddata, arrayp)
             arrayp += 2
             RwrDataTable(count) = RWD
         Next count
@@ -304,62 +304,62 @@ Public Class RwrTable
             ' A fresh en-US culture without user overrides keeps "." as the decimal separator
             ' regardless of the thread culture. NumberDecimalDigits sets how many digits the "F"
             ' format prints.
-            Dim fArea As NumberFormatInfo = f4Culture.NumberFormat
+            Dim nfi As NumberFormatInfo = f4Culture.NumberFormat
             For i As Integer = 0 To RwrDataTable.Length - 1
                 writer.WriteStartElement("RWD")
                 writer.WriteAttributeString("Num", i)
                 writer.WriteElementString("Name", RwrDataTable(i).Name)
 
 
-                Dim coor_mult As Double
-                Dim coor As Double
+                Dim multiplier As Double
+                Dim value As Double
 
-                fArea.NumberDecimalDigits = 1
-                coor_mult = Math.Pow(10, fArea.NumberDecimalDigits)
-                coor = RwrDataTable(i).nominalRange
-                coor = coor * coor_mult
+                nfi.NumberDecimalDigits = 1
+                multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                value = RwrDataTable(i).nominalRange
+                value = value * multiplier
                 ' Rounds half away from zero to one decimal before formatting: 12.25 becomes
                 ' 122.5, then 123, then 12.3.
-                coor = Math.Round(coor, MidpointRounding.AwayFromZero)
-                coor = coor / coor_mult
-                writer.WriteElementString("DetectionRange", coor.ToString("F", fArea))
+                value = Math.Round(value, MidpointRounding.AwayFromZero)
+                value = value / multiplier
+                writer.WriteElementString("DetectionRange", value.ToString("F", nfi))
 
-                fArea.NumberDecimalDigits = 1
-                coor_mult = Math.Pow(10, fArea.NumberDecimalDigits)
-                coor = RwrDataTable(i).top
+                nfi.NumberDecimalDigits = 1
+                multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                value = RwrDataTable(i).top
                 ' Converts back to degrees; 0.5236 radians gives 30.0001, written as "30.0".
-                coor = coor * rad2deg
-                coor = coor * coor_mult
-                coor = Math.Round(coor, MidpointRounding.AwayFromZero)
-                coor = coor / coor_mult
-                writer.WriteElementString("ScanAngleTop", coor.ToString("F", fArea))
+                value = value * rad2deg
+                value = value * multiplier
+                value = Math.Round(value, MidpointRounding.AwayFromZero)
+                value = value / multiplier
+                writer.WriteElementString("ScanAngleTop", value.ToString("F", nfi))
 
-                fArea.NumberDecimalDigits = 1
-                coor_mult = Math.Pow(10, fArea.NumberDecimalDigits)
-                coor = RwrDataTable(i).bottom
-                coor = coor * rad2deg
-                coor = coor * coor_mult
-                coor = Math.Round(coor, MidpointRounding.AwayFromZero)
-                coor = coor / coor_mult
-                writer.WriteElementString("ScanAngleBottom", coor.ToString("F", fArea))
+                nfi.NumberDecimalDigits = 1
+                multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                value = RwrDataTable(i).bottom
+                value = value * rad2deg
+                value = value * multiplier
+                value = Math.Round(value, MidpointRounding.AwayFromZero)
+                value = value / multiplier
+                writer.WriteElementString("ScanAngleBottom", value.ToString("F", nfi))
 
-                fArea.NumberDecimalDigits = 1
-                coor_mult = Math.Pow(10, fArea.NumberDecimalDigits)
-                coor = RwrDataTable(i).left
-                coor = coor * rad2deg
-                coor = coor * coor_mult
-                coor = Math.Round(coor, MidpointRounding.AwayFromZero)
-                coor = coor / coor_mult
-                writer.WriteElementString("ScanAngleLeft", coor.ToString("F", fArea))
+                nfi.NumberDecimalDigits = 1
+                multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                value = RwrDataTable(i).left
+                value = value * rad2deg
+                value = value * multiplier
+                value = Math.Round(value, MidpointRounding.AwayFromZero)
+                value = value / multiplier
+                writer.WriteElementString("ScanAngleLeft", value.ToString("F", nfi))
 
-                fArea.NumberDecimalDigits = 1
-                coor_mult = Math.Pow(10, fArea.NumberDecimalDigits)
-                coor = RwrDataTable(i).right
-                coor = coor * rad2deg
-                coor = coor * coor_mult
-                coor = Math.Round(coor, MidpointRounding.AwayFromZero)
-                coor = coor / coor_mult
-                writer.WriteElementString("ScanAngleRight", coor.ToString("F", fArea))
+                nfi.NumberDecimalDigits = 1
+                multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                value = RwrDataTable(i).right
+                value = value * rad2deg
+                value = value * multiplier
+                value = Math.Round(value, MidpointRounding.AwayFromZero)
+                value = value / multiplier
+                writer.WriteElementString("ScanAngleRight", value.ToString("F", nfi))
                 writer.WriteElementString("Flags", RwrDataTable(i).flag.ToString)
                 writer.WriteEndElement()
 
@@ -370,8 +370,8 @@ Public Class RwrTable
             '************************************************************
             ' Append a new line to the end
             '************************************************************
-            Using atomicr As StreamWriter = File.AppendText(tempFile)
-                atomicr.WriteLine("")
+            Using sw As StreamWriter = File.AppendText(tempFile)
+                sw.WriteLine("")
             End Using
         End If
         ' Replace the target file
