@@ -194,16 +194,16 @@ Public Class PtDataTable
         ReDim PDs(-1)
         Dim currBuff As String
         Dim PDCount As Integer
-        Dim reader2 As System.Xml.XmlReader
+        Dim reader As System.Xml.XmlReader
 
-        reader2 = System.Xml.XmlReader.Create(PtTableFilePath)
-        Using (reader2)
+        reader = System.Xml.XmlReader.Create(PtTableFilePath)
+        Using (reader)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
-            While reader2.NodeType = Xml.XmlNodeType.Element OrElse reader2.Read()
-                If reader2.IsStartElement Then
-                    If reader2.Name <> "PDRecords" Then
-                        If reader2.Name = "PD" Then
+            While reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read()
+                If reader.IsStartElement Then
+                    If reader.Name <> "PDRecords" Then
+                        If reader.Name = "PD" Then
                             ' Each PD start tag adds a slot, and the children that follow fill
                             ' it through PDCount - 1. Records are therefore numbered by
                             ' document order, and the Num attribute is not used.
@@ -212,17 +212,17 @@ Public Class PtDataTable
                         End If
                     End If
                 End If
-                If reader2.NodeType = Xml.XmlNodeType.Element Then
-                    Dim NodeCurrName As String = reader2.Name
+                If reader.NodeType = Xml.XmlNodeType.Element Then
+                    Dim NodeCurrName As String = reader.Name
                     ' This advances to the element's content. Only the field names below use
                     ' currBuff, so container elements such as PD take no value.
-                    reader2.Read()
+                    reader.Read()
                     ' Empty content, or content containing a newline, counts as no value and
                     ' leaves the field unchanged.
-                    If String.IsNullOrEmpty(reader2.Value) OrElse reader2.Value.Contains(Environment.NewLine) Then
+                    If String.IsNullOrEmpty(reader.Value) OrElse reader.Value.Contains(Environment.NewLine) Then
                         currBuff = ""
                     Else
-                        currBuff = reader2.Value
+                        currBuff = reader.Value
                     End If
                     If NodeCurrName = "OffsetX" Then
                         ' IsNumeric gates each field, so a non-numeric value leaves it
@@ -523,7 +523,7 @@ Public Class PtDataTable
 
         Dim currBuff As String
         Dim PDxNbr As Integer
-        Dim PDxCount As Integer = 0
+        Dim BranchCount As Integer = 0
         Dim doc As XmlDocument = New XmlDocument()
         ' With no resolver, Load does not fetch external DTDs or entities referenced by the
         ' file.
@@ -628,11 +628,11 @@ Public Class PtDataTable
                 ' counter carries over from one PD element to the next, so branchNbr depends on
                 ' the order of records in the file.
                 If element.ChildNodes(cpd).Name = "Flags" AndAlso (PDxs(CInt(RecNumS)).flags And 2) <> 0 Then
-                    PDxCount = 0
+                    BranchCount = 0
                 End If
                 If element.ChildNodes(cpd).Name = "RootIdx" AndAlso PDxs(CInt(RecNumS)).rootIdx <> 0 Then
-                    PDxCount += 1
-                    PDxs(CInt(RecNumS)).branchNbr = PDxCount
+                    BranchCount += 1
+                    PDxs(CInt(RecNumS)).branchNbr = BranchCount
                 End If
                 If element.ChildNodes(cpd).Name = "TaxiwayLetter" Then
                     currBuff = element.ChildNodes.Item(cpd).InnerText
@@ -686,16 +686,16 @@ Public Class PtDataTable
         Dim BranchCount As Integer = 0
         Dim currBuff As String
         Dim PDxCount As Integer
-        Dim reader2 As System.Xml.XmlReader
+        Dim reader As System.Xml.XmlReader
 
-        reader2 = System.Xml.XmlReader.Create(fName)
-        Using (reader2)
+        reader = System.Xml.XmlReader.Create(fName)
+        Using (reader)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
-            While reader2.NodeType = Xml.XmlNodeType.Element OrElse reader2.Read()
-                If reader2.IsStartElement Then
-                    If reader2.Name <> "PDRecords" Then
-                        If reader2.Name = "PD" Then
+            While reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read()
+                If reader.IsStartElement Then
+                    If reader.Name <> "PDRecords" Then
+                        If reader.Name = "PD" Then
                             ' Records are numbered by document order here too, unlike the DOM
                             ' readers, which place each record by Num.
                             PDxCount += 1
@@ -708,13 +708,13 @@ Public Class PtDataTable
                         End If
                     End If
                 End If
-                If reader2.NodeType = Xml.XmlNodeType.Element Then
-                    Dim NodeCurrName As String = reader2.Name
-                    reader2.Read()
-                    If String.IsNullOrEmpty(reader2.Value) OrElse reader2.Value.Contains(Environment.NewLine) Then
+                If reader.NodeType = Xml.XmlNodeType.Element Then
+                    Dim NodeCurrName As String = reader.Name
+                    reader.Read()
+                    If String.IsNullOrEmpty(reader.Value) OrElse reader.Value.Contains(Environment.NewLine) Then
                         currBuff = ""
                     Else
-                        currBuff = reader2.Value
+                        currBuff = reader.Value
                     End If
 
 
@@ -839,8 +839,8 @@ Public Class PtDataTable
         Dim TempFile As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp" & ".xml")
 
         ' A culture created with useUserOverride False keeps the en-US decimal point whatever
-        ' the user or thread settings are, so numbers formatted with nfi2 always use a point.
-        Dim nfi2 As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
+        ' the user or thread settings are, so numbers formatted with nfi always use a point.
+        Dim nfi As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
 
         If File.Exists(TempFile) Then File.Delete(TempFile)
         If Not File.Exists(TempFile) Then
@@ -857,63 +857,63 @@ Public Class PtDataTable
                 ' Num is the array index, which ReadXmlPDX_DOM and ReadXmlSeparatePDX use to
                 ' put each record back in place.
                 writer.WriteAttributeString("Num", cRec)
-                nfi2.NumberDecimalDigits = 3
+                nfi.NumberDecimalDigits = 3
                 ' Each value is rounded to three decimals away from zero before formatting.
                 ' For example, 12.3456 becomes 12345.6, then 12346, then 12.346. The Single is
                 ' widened to Double first, so 0.1 becomes 0.100000001490116 and still rounds
                 ' to 0.100.
-                Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                 buff = PtDataEntriesNew(cRec).xOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
                 ' "F" with NumberDecimalDigits 3 always prints three decimals, so 1 is written
                 ' as 1.000.
-                writer.WriteElementString("OffsetX", buff.ToString("F", nfi2))
-                nfi2.NumberDecimalDigits = 3
-                Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                writer.WriteElementString("OffsetX", buff.ToString("F", nfi))
+                nfi.NumberDecimalDigits = 3
+                Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                 buff = PtDataEntriesNew(cRec).yOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
-                writer.WriteElementString("OffsetY", buff.ToString("F", nfi2))
-                nfi2.NumberDecimalDigits = 3
-                Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                writer.WriteElementString("OffsetY", buff.ToString("F", nfi))
+                nfi.NumberDecimalDigits = 3
+                Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                 buff = PtDataEntriesNew(cRec).zOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
-                writer.WriteElementString("OffsetZ", buff.ToString("F", nfi2))
+                writer.WriteElementString("OffsetZ", buff.ToString("F", nfi))
                 ' Sizes at or above PT_DEFAULT_SIZE are left out, and the DOM readers restore
                 ' PT_DEFAULT_SIZE when the element is missing.
                 If PtDataEntriesNew(cRec).maxheight < PT_DEFAULT_SIZE Then
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                     buff = PtDataEntriesNew(cRec).maxheight
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("MaxHeight", buff.ToString("F", nfi2))
+                    writer.WriteElementString("MaxHeight", buff.ToString("F", nfi))
                 End If
                 If PtDataEntriesNew(cRec).maxwidth < PT_DEFAULT_SIZE Then
 
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                     buff = PtDataEntriesNew(cRec).maxwidth
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("MaxWidth", buff.ToString("F", nfi2))
+                    writer.WriteElementString("MaxWidth", buff.ToString("F", nfi))
                 End If
 
                 If PtDataEntriesNew(cRec).maxlength < PT_DEFAULT_SIZE Then
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                     buff = PtDataEntriesNew(cRec).maxlength
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("MaxLength", buff.ToString("F", nfi2))
+                    writer.WriteElementString("MaxLength", buff.ToString("F", nfi))
                 End If
 
                 ' Zero-valued byte fields are left out, and the readers leave them at 0.
@@ -934,13 +934,13 @@ Public Class PtDataTable
                 End If
                 ' A heading of 360 or more is treated as unset and left out.
                 If PtDataEntriesNew(cRec).heading < 360 Then
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                     buff = PtDataEntriesNew(cRec).heading
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("Heading", buff.ToString("F", nfi2))
+                    writer.WriteElementString("Heading", buff.ToString("F", nfi))
                 End If
 
                 ' The three runway fields are written together when any one of them is
@@ -995,7 +995,7 @@ Public Class PtDataTable
         ReDim PDxs(-1)
         Dim PDxNbr As Integer
         Dim currBuff As String
-        Dim PDxCount As Integer = 0
+        Dim BranchCount As Integer = 0
 
         Dim di As New IO.DirectoryInfo(NewDirPath)
         Dim diFileSet As IO.DirectoryInfo() = di.GetDirectories()
@@ -1114,14 +1114,14 @@ Public Class PtDataTable
                                 PDxs(PDxIdx).heading = CSng(currBuff)
                             End If
                         End If
-                        ' The same branch counter rule applies here, and PDxCount is not reset
+                        ' The same branch counter rule applies here, and BranchCount is not reset
                         ' between objective files, so numbering continues across folders.
                         If element.ChildNodes(cpd).Name = "Flags" AndAlso (PDxs(PDxIdx).flags And 2) <> 0 Then
-                            PDxCount = 0
+                            BranchCount = 0
                         End If
                         If element.ChildNodes(cpd).Name = "RootIdx" AndAlso PDxs(PDxIdx).rootIdx <> 0 Then
-                            PDxCount += 1
-                            PDxs(PDxIdx).branchNbr = PDxCount
+                            BranchCount += 1
+                            PDxs(PDxIdx).branchNbr = BranchCount
                         End If
                         If element.ChildNodes(cpd).Name = "TaxiwayLetter" Then
                             currBuff = element.ChildNodes.Item(cpd).InnerText
@@ -1184,22 +1184,22 @@ Public Class PtDataTable
             NewFilename = NewFilename.Replace("OCD", "PDX")
             ObDataFileName = diFileSet(cDir).FullName & "\" & NewFilename & ".xml"
             If File.Exists(ObDataFileName) Then
-                Dim z As Integer
+                Dim PDxNbr As Integer
                 Dim doc As XmlDocument = New XmlDocument()
                 ' The count uses the same /PDRecords/PD selection as ReadXmlSeparatePDX, so
                 ' Count matches the number of records that method appends for this folder.
                 doc.XmlResolver = Nothing
                 doc.Load(ObDataFileName)
                 Dim PDxList As XmlNodeList = doc.SelectNodes("/PDRecords/PD")
-                z = PDxList.Count
+                PDxNbr = PDxList.Count
                 ' First is the running start index of this folder's records in the array
                 ' ReadXmlSeparatePDX builds, because both walk the same folder list with the
                 ' same file naming rule. With counts 3, 5 and 2, First is 0, 3 and 8. A folder
                 ' without a matching file keeps First and Count at 0 and adds nothing to the
                 ' running total.
                 ItemCount(cDir).First = ItemCountNum
-                ItemCount(cDir).Count = z
-                ItemCountNum += z
+                ItemCount(cDir).Count = PDxNbr
+                ItemCountNum += PDxNbr
             End If
         Next
         Return ItemCount
