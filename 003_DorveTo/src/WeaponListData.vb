@@ -208,7 +208,7 @@ Public Class WeaponListData
     Public Function WriteWLD(ByVal WLD As F4Structs.WeaponListDataType) As Byte()
         Dim WLDrec(0) As Byte
         Dim i As Integer
-        Dim ename() As Byte
+        Dim idBytes() As Byte
 
         i = 0
         ' The array starts empty, and each ReDim below grows it by exactly the bytes about to be
@@ -225,9 +225,9 @@ Public Class WeaponListData
         Next
         ' WeaponID and Quantity must hold at least MAX_WEAPONS_IN_LIST entries.
         For k As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
-            ename = BitConverter.GetBytes(WLD.WeaponID(k))
+            idBytes = BitConverter.GetBytes(WLD.WeaponID(k))
             ReDim Preserve WLDrec(WLDrec.Length + 1)
-            Array.Copy(ename, 0, WLDrec, i, 2)
+            Array.Copy(idBytes, 0, WLDrec, i, 2)
             i += 2
         Next
         For k As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
@@ -249,8 +249,8 @@ Public Class WeaponListData
     ''' <returns>WeaponListDataType()</returns>
     Public Function ReadXmlWLD(ByVal WLDTableFilePath As String) As F4Structs.WeaponListDataType()
         Dim Cnt As Integer
-        Dim recv As String
-        Dim srecv As String
+        Dim nodeName As String
+        Dim nodeValue As String
 
         If Not IO.File.Exists(WLDTableFilePath) Then
             Return (Nothing)
@@ -259,16 +259,16 @@ Public Class WeaponListData
         ' Cnt is 0 here, so the table starts empty. A file with no WLD element returns an empty
         ' array rather than Nothing.
         Dim WLDTable(Cnt - 1) As F4Structs.WeaponListDataType
-        Using CampXmlDoc As Xml.XmlReader = Xml.XmlReader.Create(WLDTableFilePath)
+        Using reader As Xml.XmlReader = Xml.XmlReader.Create(WLDTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
-            While (CampXmlDoc.NodeType = Xml.XmlNodeType.Element OrElse CampXmlDoc.Read)
-                If CampXmlDoc.IsStartElement Then
-                    If CampXmlDoc.Name <> "WLDRecords" Then
+            While (reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read)
+                If reader.IsStartElement Then
+                    If reader.Name <> "WLDRecords" Then
                         ' Records are appended in document order, and the Num attribute does not
                         ' choose the slot. A field element before the first WLD would index slot
                         ' -1 and throw.
-                        If CampXmlDoc.Name = "WLD" Then
+                        If reader.Name = "WLD" Then
                             Cnt += 1
                             ReDim Preserve WLDTable(Cnt - 1)
                             ReDim Preserve WLDTable(Cnt - 1).WeaponID(L.MAX_WEAPONS_IN_LIST - 1)
@@ -276,17 +276,17 @@ Public Class WeaponListData
                         End If
                     End If
                 End If
-                If CampXmlDoc.NodeType = Xml.XmlNodeType.Element Then
-                    recv = CampXmlDoc.Name
-                    CampXmlDoc.Read()
-                    If String.IsNullOrEmpty(CampXmlDoc.Value) OrElse (CampXmlDoc.Value.Contains(Environment.NewLine) = True) Then
-                        srecv = ""
+                If reader.NodeType = Xml.XmlNodeType.Element Then
+                    nodeName = reader.Name
+                    reader.Read()
+                    If String.IsNullOrEmpty(reader.Value) OrElse (reader.Value.Contains(Environment.NewLine) = True) Then
+                        nodeValue = ""
                     Else
-                        srecv = CampXmlDoc.Value
+                        nodeValue = reader.Value
                     End If
-                    If recv = "Name" Then
+                    If nodeName = "Name" Then
                         Dim tmpName As String
-                        tmpName = Trim(srecv)
+                        tmpName = Trim(nodeValue)
                         ' Names are capped at 16 characters, the fixed width of the binary name
                         ' field.
                         If tmpName.Length <= 16 Then
@@ -299,13 +299,13 @@ Public Class WeaponListData
                     ' stays 0. This matches WriteXmlWLD, which omits zero entries. Values outside
                     ' the Int16 range or 0 to 255 make CShort or CByte throw.
                     For i As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
-                        If recv = "WpnIdx_" & i Then
-                            If IsNumeric(srecv) Then WLDTable(Cnt - 1).WeaponID(i) = CShort(srecv)
+                        If nodeName = "WpnIdx_" & i Then
+                            If IsNumeric(nodeValue) Then WLDTable(Cnt - 1).WeaponID(i) = CShort(nodeValue)
                         End If
                     Next
                     For i As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
-                        If recv = "WpnCount_" & i Then
-                            If IsNumeric(srecv) Then WLDTable(Cnt - 1).Quantity(i) = CByte(srecv)
+                        If nodeName = "WpnCount_" & i Then
+                            If IsNumeric(nodeValue) Then WLDTable(Cnt - 1).Quantity(i) = CByte(nodeValue)
                         End If
                     Next
                 End If
@@ -315,8 +315,8 @@ Public Class WeaponListData
     End Function
 
     Public Function ReadXmlWLD_Single(ByVal WLDFilePath As String) As F4Structs.WeaponListDataType
-        Dim recv As String
-        Dim srecv As String
+        Dim nodeName As String
+        Dim nodeValue As String
         Dim WLDTable As F4Structs.WeaponListDataType
 
         ' Returning Nothing gives a default record whose arrays are all Nothing.
@@ -329,32 +329,32 @@ Public Class WeaponListData
         WLDTable.WeaponID = Nothing
         WLDTable.Quantity = Nothing
 
-        Using CampXmlDoc As Xml.XmlReader = Xml.XmlReader.Create(WLDFilePath)
+        Using reader As Xml.XmlReader = Xml.XmlReader.Create(WLDFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
-            While (CampXmlDoc.NodeType = Xml.XmlNodeType.Element OrElse CampXmlDoc.Read)
-                If CampXmlDoc.IsStartElement Then
-                    If CampXmlDoc.Name <> "WLDRecords" Then
+            While (reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read)
+                If reader.IsStartElement Then
+                    If reader.Name <> "WLDRecords" Then
                         ' A second WLD element does not start a new record. Preserve keeps the
                         ' earlier values, so the fields merge into one and later ones win. A
                         ' weapon element before any WLD meets a Nothing array.
-                        If CampXmlDoc.Name = "WLD" Then
+                        If reader.Name = "WLD" Then
                             ReDim Preserve WLDTable.WeaponID(L.MAX_WEAPONS_IN_LIST - 1)
                             ReDim Preserve WLDTable.Quantity(L.MAX_WEAPONS_IN_LIST - 1)
                         End If
                     End If
                 End If
-                If CampXmlDoc.NodeType = Xml.XmlNodeType.Element Then
-                    recv = CampXmlDoc.Name
-                    CampXmlDoc.Read()
-                    If String.IsNullOrEmpty(CampXmlDoc.Value) OrElse (CampXmlDoc.Value.Contains(Environment.NewLine) = True) Then
-                        srecv = ""
+                If reader.NodeType = Xml.XmlNodeType.Element Then
+                    nodeName = reader.Name
+                    reader.Read()
+                    If String.IsNullOrEmpty(reader.Value) OrElse (reader.Value.Contains(Environment.NewLine) = True) Then
+                        nodeValue = ""
                     Else
-                        srecv = CampXmlDoc.Value
+                        nodeValue = reader.Value
                     End If
-                    If recv = "Name" Then
+                    If nodeName = "Name" Then
                         Dim tmpName As String
-                        tmpName = Trim(srecv)
+                        tmpName = Trim(nodeValue)
                         If tmpName.Length <= 16 Then
                             WLDTable.Name = tmpName
                         Else
@@ -362,13 +362,13 @@ Public Class WeaponListData
                         End If
                     End If
                     For i As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
-                        If recv = "WpnIdx_" & i Then
-                            If IsNumeric(srecv) Then WLDTable.WeaponID(i) = CShort(srecv)
+                        If nodeName = "WpnIdx_" & i Then
+                            If IsNumeric(nodeValue) Then WLDTable.WeaponID(i) = CShort(nodeValue)
                         End If
                     Next
                     For i As Integer = 0 To L.MAX_WEAPONS_IN_LIST - 1
-                        If recv = "WpnCount_" & i Then
-                            If IsNumeric(srecv) Then WLDTable.Quantity(i) = CByte(srecv)
+                        If nodeName = "WpnCount_" & i Then
+                            If IsNumeric(nodeValue) Then WLDTable.Quantity(i) = CByte(nodeValue)
                         End If
                     Next
                 End If
@@ -394,10 +394,10 @@ Public Class WeaponListData
         If IO.File.Exists(fpath) Then IO.File.Delete(fpath)
         If Not IO.File.Exists(fpath) Then
             Dim WLDRec As String
-            Dim WLDwritter As New Xml.XmlWriterSettings()
-            WLDwritter.Indent = True
-            WLDwritter.IndentChars = "    "
-            Dim WRITER As Xml.XmlWriter = Xml.XmlWriter.Create(fpath, WLDwritter)
+            Dim settings As New Xml.XmlWriterSettings()
+            settings.Indent = True
+            settings.IndentChars = "    "
+            Dim WRITER As Xml.XmlWriter = Xml.XmlWriter.Create(fpath, settings)
 
             WRITER.WriteStartDocument()
             WRITER.WriteStartElement("WLDRecords")

@@ -232,13 +232,13 @@ Public Class WeaponTable
         Array.Copy(Temp, 0, byteArray, idx, 2) : idx = idx + 2
 
         For pass As Integer = 0 To WCD.Length - 1
-            Dim DataRadarRecord As Byte() = WriteWCD(WCD(pass))
+            Dim WCDRecord As Byte() = WriteWCD(WCD(pass))
             ' Output grows by one record per pass; idx always equals the number of bytes written
             ' so far.
-            Array.Resize(byteArray, byteArray.Length + DataRadarRecord.Length)
-            Array.Copy(DataRadarRecord, 0, byteArray, idx, DataRadarRecord.Length)
+            Array.Resize(byteArray, byteArray.Length + WCDRecord.Length)
+            Array.Copy(WCDRecord, 0, byteArray, idx, WCDRecord.Length)
 
-            idx = idx + DataRadarRecord.Length
+            idx = idx + WCDRecord.Length
         Next
 
         Return byteArray
@@ -661,7 +661,7 @@ Public Class WeaponTable
         End If
         Dim XmlTempFile As String = Path.Combine(Path.GetDirectoryName(fName), _
                                     Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
-        Dim key, value As String
+        Dim WCDName, value As String
         Dim Range As Single
         If File.Exists(XmlTempFile) = True Then File.Delete(XmlTempFile)
         If File.Exists(XmlTempFile) = False Then
@@ -674,13 +674,13 @@ Public Class WeaponTable
             writer.WriteStartElement("WCDRecords")
 
             For i As Integer = 0 To WeaponDataEntries.Length - 1
-                key = New String(WeaponDataEntries(i).Name)
+                WCDName = New String(WeaponDataEntries(i).Name)
                 ' Names read from the binary file carry NUL padding, which becomes spaces that are
                 ' then trimmed. A name that is empty after trimming is written as a single space,
                 ' and ReadXmlWCD trims it back to empty.
-                key = key.Replace(Chr(0), Chr(32))
-                key = Trim(key)
-                If key = Nothing Then key = " "
+                WCDName = WCDName.Replace(Chr(0), Chr(32))
+                WCDName = Trim(WCDName)
+                If WCDName = Nothing Then WCDName = " "
                 writer.WriteStartElement("WCD")
                 ' Num is the array position. ReadXmlWCD orders records by element order, not by
                 ' this attribute.
@@ -699,7 +699,7 @@ Public Class WeaponTable
                 End If
                 writer.WriteElementString("Range", value)
                 writer.WriteElementString("Flags", WeaponDataEntries(i).Flags.ToString)
-                writer.WriteElementString("Name", key)
+                writer.WriteElementString("Name", WCDName)
                 For x As Integer = 0 To 7
                     writer.WriteElementString("Hit_" + L.MoveTypeToString(x), WeaponDataEntries(i).HitChance(x).ToString)
                 Next
