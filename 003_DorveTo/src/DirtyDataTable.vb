@@ -64,10 +64,10 @@ Public Class DirtyDataTable
         If ReadXml = True Then
             bOK = WriteXmlDDP(DirtyDataEntries, fName)
         Else
-            Dim writer() As Byte = WriteFalconDDP(DirtyDataEntries)
+            Dim DDPData() As Byte = WriteFalconDDP(DirtyDataEntries)
             Try
                 Using s As System.IO.FileStream = New System.IO.FileStream(fName, IO.FileMode.Create)
-                    s.Write(writer, 0, writer.Length)
+                    s.Write(DDPData, 0, DDPData.Length)
                     s.Close()
                     bOK = True
                 End Using
@@ -98,11 +98,11 @@ Public Class DirtyDataTable
         ' A count of 0 gives ReDim ddps(-1), which yields an empty array.
         ReDim ddps(numOffsets - 1)
 
-        For xxx As Integer = 0 To numOffsets - 1
+        For i As Integer = 0 To numOffsets - 1
             Dim ddp As New F4Structs.DirtyDataClassType 'initialize
             ddp.Priority = BitConverter.ToInt32(bin, binPOS)
             binPOS += 4
-            ddps(xxx) = ddp
+            ddps(i) = ddp
         Next
 
         Return ddps
@@ -113,18 +113,18 @@ Public Class DirtyDataTable
 
         Dim W_DDP(0) As Byte 'initialize
         Dim bWriterPOS As Integer = 0
-        Dim writer As Byte()
+        Dim countBytes As Byte()
         Dim b_temp() As Byte
 
         ' GetBytes on an Integer returns 4 bytes; only the first two are copied, which on a
         ' little-endian machine are the low 16 bits of the count.
-        writer = BitConverter.GetBytes(DDP.Length) 'number of records
+        countBytes = BitConverter.GetBytes(DDP.Length) 'number of records
         Array.Resize(W_DDP, 2)
-        Array.Copy(writer, 0, W_DDP, bWriterPOS, 2)
+        Array.Copy(countBytes, 0, W_DDP, bWriterPOS, 2)
         bWriterPOS += 2
 
-        For xx = 0 To DDP.Length - 1
-            b_temp = WriteDDP(DDP(xx))
+        For i = 0 To DDP.Length - 1
+            b_temp = WriteDDP(DDP(i))
             ' The output grows by exactly the record size each pass, so it ends at 2 + 4 *
             ' record count bytes.
             Array.Resize(W_DDP, W_DDP.Length + b_temp.Length)
@@ -215,12 +215,12 @@ Public Class DirtyDataTable
             XMLWriter.WriteStartDocument()
             'The XMLHeader
             XMLWriter.WriteStartElement("DDPRecords") '<--- root
-            For xxx As Integer = 0 To DirtyDataEntries.Length - 1
+            For i As Integer = 0 To DirtyDataEntries.Length - 1
                 XMLWriter.WriteStartElement("DDP")
                 ' Num is the zero-based position of the record.
-                XMLWriter.WriteAttributeString("Num", xxx)
+                XMLWriter.WriteAttributeString("Num", i)
                 'Priority
-                XMLWriter.WriteElementString("Priority", DirtyDataEntries(xxx).Priority.ToString)
+                XMLWriter.WriteElementString("Priority", DirtyDataEntries(i).Priority.ToString)
                 'End Record
                 XMLWriter.WriteEndElement() '<--- End record
             Next

@@ -174,7 +174,7 @@ Public Class FeatureTable
     ''' Builds the whole binary file: the 2-byte count followed by each WriteFCD record.
     ''' </summary>
     Public Function WriteFalconFCD(ByVal FCD As F4Structs.FeatureClassDataType()) As Byte()
-        Dim FCDHDRData() As Byte
+        Dim FCDRecord() As Byte
         Dim FCDData As Byte() = {0}
         Dim rPtr As Integer = 0
 
@@ -186,10 +186,10 @@ Public Class FeatureTable
         rPtr = rPtr + 2
 
         For i As Integer = 0 To FCD.Length - 1
-            FCDHDRData = WriteFCD(FCD(i))
-            ReDim Preserve FCDData(FCDData.Length + FCDHDRData.Length - 1)
-            Array.Copy(FCDHDRData, 0, FCDData, rPtr, FCDHDRData.Length)
-            rPtr = rPtr + FCDHDRData.Length
+            FCDRecord = WriteFCD(FCD(i))
+            ReDim Preserve FCDData(FCDData.Length + FCDRecord.Length - 1)
+            Array.Copy(FCDRecord, 0, FCDData, rPtr, FCDRecord.Length)
+            rPtr = rPtr + FCDRecord.Length
         Next i
 
         Return FCDData

@@ -363,7 +363,7 @@ Public Class SimWeaponTable
     Function ReadXmlSWD_Single(ByVal SimWpnFilePath As String) As F4Structs.SimWeaponDataType
         If Not System.IO.File.Exists(SimWpnFilePath) Then Return Nothing
 
-        Dim tSWDs As New F4Structs.SimWeaponDataType
+        Dim tSWD As New F4Structs.SimWeaponDataType
         Dim i As Integer
         Dim v As String
 
@@ -388,50 +388,50 @@ Public Class SimWeaponTable
                     v = If(String.IsNullOrEmpty(Reader.Value), "", If(Reader.Value.Contains(Environment.NewLine), "", Reader.Value))
 
                     If elname = "Flags" AndAlso IsNumeric(v) Then
-                        tSWDs.flags = CInt(v)
+                        tSWD.flags = CInt(v)
                     End If
                     If elname = "Drag" AndAlso IsNumeric(v) Then
-                        tSWDs.cd = CSng(v)
+                        tSWD.cd = CSng(v)
                     End If
                     If elname = "Weight" AndAlso IsNumeric(v) Then
-                        tSWDs.weight = CSng(v)
+                        tSWD.weight = CSng(v)
                     End If
                     If elname = "Area" AndAlso IsNumeric(v) Then
-                        tSWDs.area = CSng(v)
+                        tSWD.area = CSng(v)
                     End If
                     If elname = "EjectX" AndAlso IsNumeric(v) Then
-                        tSWDs.xEjection = CSng(v)
+                        tSWD.xEjection = CSng(v)
                     End If
                     If elname = "EjectY" AndAlso IsNumeric(v) Then
-                        tSWDs.yEjection = CSng(v)
+                        tSWD.yEjection = CSng(v)
                     End If
                     If elname = "EjectZ" AndAlso IsNumeric(v) Then
-                        tSWDs.zEjection = CSng(v)
+                        tSWD.zEjection = CSng(v)
                     End If
                     If elname = "WpnName" Then
                         If v.Length <= 8 Then
-                            tSWDs.mnemonic = v
+                            tSWD.mnemonic = v
                         Else
-                            tSWDs.mnemonic = Mid(v, 1, 8)
+                            tSWD.mnemonic = Mid(v, 1, 8)
                         End If
                     End If
                     If elname = "WpnClass" AndAlso IsNumeric(v) Then
-                        tSWDs.weaponClass = CInt(v)
+                        tSWD.weaponClass = CInt(v)
                     End If
                     If elname = "Domain" AndAlso IsNumeric(v) Then
-                        tSWDs.domain = CInt(v)
+                        tSWD.domain = CInt(v)
                     End If
                     If elname = "WpnType" AndAlso IsNumeric(v) Then
-                        tSWDs.weaponType = CInt(v)
+                        tSWD.weaponType = CInt(v)
                     End If
                     If elname = "WpnDatIdx" AndAlso IsNumeric(v) Then
-                        tSWDs.dataIdx = CInt(v)
+                        tSWD.dataIdx = CInt(v)
                     End If
                 End If
             End While
         End Using
 
-        Return tSWDs
+        Return tSWD
     End Function
 
     Function WriteXmlSWD(ByVal SimWeaponDataEntries() As F4Structs.SimWeaponDataType,

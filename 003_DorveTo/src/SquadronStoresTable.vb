@@ -87,9 +87,9 @@ Public Class SquadronStoresTable
         Else
             Dim bytes() As Byte = WriteFalconSSD(SquadronStoresDataTable)
             Try
-                Using x As New System.IO.FileStream(fName, IO.FileMode.Create)
-                    x.Write(bytes, 0, bytes.Length)
-                    x.Close()
+                Using ssdStream As New System.IO.FileStream(fName, IO.FileMode.Create)
+                    ssdStream.Write(bytes, 0, bytes.Length)
+                    ssdStream.Close()
                     blnSaved = True
                 End Using
             Catch ex As Exception
@@ -109,12 +109,12 @@ Public Class SquadronStoresTable
         If Not IO.File.Exists(SquadStoresTableFilePath) Then
             Return Nothing
         End If
-        Dim tempbuffer As IO.FileStream = New IO.FileStream(SquadStoresTableFilePath, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim ssdStream As IO.FileStream = New IO.FileStream(SquadStoresTableFilePath, IO.FileMode.Open, IO.FileAccess.Read)
         ' A VB upper bound of Length allocates Length + 1 bytes; the final byte is never read.
-        Dim bytearray(tempbuffer.Length) As Byte
-        tempbuffer.Read(bytearray, 0, tempbuffer.Length)
+        Dim bytearray(ssdStream.Length) As Byte
+        ssdStream.Read(bytearray, 0, ssdStream.Length)
 
-        tempbuffer.Close()
+        ssdStream.Close()
         Dim offset As Integer = 0
         Dim i As Integer
         Dim SSDs As Int16
