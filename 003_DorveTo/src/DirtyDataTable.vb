@@ -83,8 +83,6 @@ Public Class DirtyDataTable
         If System.IO.File.Exists(DDPFilePath) = False Then Return Nothing
 
         Dim fs As New System.IO.FileStream(DDPFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-        ' The array is sized one byte longer than the file because VB gives the upper bound,
-        ' not the length; the extra trailing byte stays zero and is never read.
         Dim bin(fs.Length) As Byte 'declare array size. 0 based.
         fs.Read(bin, 0, fs.Length)
         fs.Close()
@@ -95,7 +93,6 @@ Public Class DirtyDataTable
         Dim numOffsets = BitConverter.ToInt16(bin, 0)
         binPOS += 2
         Dim ddps As F4Structs.DirtyDataClassType()
-        ' A count of 0 gives ReDim ddps(-1), which yields an empty array.
         ReDim ddps(numOffsets - 1)
 
         For i As Integer = 0 To numOffsets - 1
@@ -116,8 +113,6 @@ Public Class DirtyDataTable
         Dim countBytes As Byte()
         Dim b_temp() As Byte
 
-        ' GetBytes on an Integer returns 4 bytes; only the first two are copied, which on a
-        ' little-endian machine are the low 16 bits of the count.
         countBytes = BitConverter.GetBytes(DDP.Length) 'number of records
         Array.Resize(W_DDP, 2)
         Array.Copy(countBytes, 0, W_DDP, bWriterPOS, 2)
@@ -125,8 +120,6 @@ Public Class DirtyDataTable
 
         For i = 0 To DDP.Length - 1
             b_temp = WriteDDP(DDP(i))
-            ' The output grows by exactly the record size each pass, so it ends at 2 + 4 *
-            ' record count bytes.
             Array.Resize(W_DDP, W_DDP.Length + b_temp.Length)
             Array.Copy(b_temp, 0, W_DDP, bWriterPOS, b_temp.Length)
             bWriterPOS += b_temp.Length

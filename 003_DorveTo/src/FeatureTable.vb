@@ -203,7 +203,6 @@ Public Class FeatureTable
         Dim rPtr As Integer = 0
 
         Dim ctidx As Byte() = BitConverter.GetBytes(FCD.Index)
-        ' ReDim takes an upper bound, so bound 1 means 2 bytes, and Length + 1 adds 2 bytes.
         ReDim Preserve FCDData(1)
         Array.Copy(ctidx, 0, FCDData, rPtr, 2)
         rPtr = rPtr + 2

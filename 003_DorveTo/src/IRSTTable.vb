@@ -103,7 +103,6 @@ Public Class IRSTTable
         Dim offset As Integer = 0
         Dim numIRSTs As Short = BitConverter.ToInt16(strBuffer, offset)
         offset += 2
-        ' A count of zero gives an empty array.
         Dim myICDs(numIRSTs - 1) As F4Structs.IRDataType
         Dim MyIRST As F4Structs.IRDataType
         For i As Integer = 0 To numIRSTs - 1

@@ -111,7 +111,6 @@ Public Class PtDataTable
         Dim PdNbr = BitConverter.ToInt16(fileBytes, counter)
         counter += 2
 
-        ' A count of 0 gives an empty array, not Nothing.
         ReDim Pds(PdNbr - 1)
         For PdIdx = 0 To PdNbr - 1
             Dim buff As New F4Structs.PtDataType
@@ -410,7 +409,6 @@ Public Class PtDataTable
         Dim PdNbr = BitConverter.ToInt16(fileBytes, counter)
         counter += 2
 
-        ' A count of 0 gives an empty array, not Nothing.
         ReDim Pds(PdNbr - 1)
         For PdIdx = 0 To PdNbr - 1
             ' Binary records carry no heading or runway data, so those fields keep whatever

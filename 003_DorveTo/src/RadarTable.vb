@@ -135,8 +135,6 @@ Public Class RadarTable
 
         'First element of the file is a short that defines number of parts
         Dim ptr As Integer = 0
-        ' The count is a signed 16-bit value, and 0 gives an empty table through ReDim(-1). A file
-        ' more than one byte shorter than 2 + 58 x count makes BitConverter throw partway through.
         Dim count As Short = BitConverter.ToInt16(RCDfile, ptr)
         ptr += 2
 

@@ -115,13 +115,10 @@ Public Class RocketDataTable
         '*******************************************
         If Not System.IO.File.Exists(RocketTableFilePath) Then Return Nothing
         Dim rktfilestream As New FileStream(RocketTableFilePath, FileMode.Open, FileAccess.Read)
-        ' The buffer is one byte longer than the file because the VB bound is the last index.
         Dim rktdata(CType(rktfilestream.Length, Integer)) As Byte
         rktfilestream.Read(rktdata, 0, CType(rktfilestream.Length, Integer))
         rktfilestream.Close()
         Dim arrayp As Integer = 0
-        ' A count of zero yields an empty array; a file shorter than the count implies makes
-        ' BitConverter throw.
         Dim Rocket_entries As Short = BitConverter.ToInt16(rktdata, arrayp)
         arrayp += 2
         Dim RocketDataTable(Rocket_entries - 1) As F4Structs.RocketClassDataType

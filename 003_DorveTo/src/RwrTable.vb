@@ -126,14 +126,10 @@ Public Class RwrTable
         '*******************************************
         If Not System.IO.File.Exists(RwrTableFilePath) Then Return Nothing
         Dim rwdfilestream As New FileStream(RwrTableFilePath, FileMode.Open, FileAccess.Read)
-        ' A VB array bound is the last index, so the buffer is one byte longer than the file.
-        ' Files over Integer.MaxValue bytes throw OverflowException in this conversion.
         Dim rwddata(CType(rwdfilestream.Length, Integer)) As Byte
         rwdfilestream.Read(rwddata, 0, CType(rwdfilestream.Length, Integer))
         rwdfilestream.Close()
         Dim arrayp As Integer = 0
-        ' A file shorter than the count implies makes BitConverter throw. A count of zero yields
-        ' an empty array.
         Dim RWD_entries As Short = BitConverter.ToInt16(rwddata, arrayp)
         arrayp += 2
         Dim RwrDataTable(RWD_entries - 1) As F4Structs.RwrDataType

@@ -136,8 +136,6 @@ Public Class SimWeaponTable
         If Not System.IO.File.Exists(SimWpnTableFilePath) Then Return Nothing
 
         Dim tFS As New FileStream(SimWpnTableFilePath, FileMode.Open, FileAccess.Read)
-        ' VB array bounds are inclusive, so the buffer is one byte longer than the file. Only
-        ' Length bytes are filled.
         Dim fData(CInt(tFS.Length)) As Byte
         tFS.Read(fData, 0, CInt(tFS.Length))
         tFS.Close()
@@ -258,7 +256,6 @@ Public Class SimWeaponTable
         Array.Resize(SWD.mnemonic, 8)
         For i2 As Integer = 0 To 7
             Array.Resize(SWDData, (SWDData.Length + 1))
-            ' Convert.ToByte throws OverflowException for a character above 255.
             SWDData(iPos) = Convert.ToByte(SWD.mnemonic(i2))
             iPos += 1
         Next

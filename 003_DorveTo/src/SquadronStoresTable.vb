@@ -110,7 +110,6 @@ Public Class SquadronStoresTable
             Return Nothing
         End If
         Dim ssdStream As IO.FileStream = New IO.FileStream(SquadStoresTableFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-        ' A VB upper bound of Length allocates Length + 1 bytes; the final byte is never read.
         Dim bytearray(ssdStream.Length) As Byte
         ssdStream.Read(bytearray, 0, ssdStream.Length)
 
@@ -121,7 +120,6 @@ Public Class SquadronStoresTable
         SSDs = BitConverter.ToInt16(bytearray, offset)
         offset += 2
 
-        ' A count of zero gives an empty array rather than Nothing.
         Dim SSDtable(SSDs - 1) As F4Structs.SquadronStoresDataType
         Dim WeaponCount As Integer = L.MAXIMUM_WEAPTYPES
         If m_MinorPart >= 34 And m_Build >= 17837 Then WeaponCount = L.MAXIMUM_WEAPTYPES_NEW
@@ -160,8 +158,6 @@ Public Class SquadronStoresTable
         offset += 2
         For x As Integer = 0 To SSD.Length - 1
             ssdBytes = WriteSSD(SSD(x))
-            ' The buffer grows by exactly one record each pass, so offset always equals the used
-            ' length.
             ReDim Preserve bytes(bytes.Length + ssdBytes.Length - 1)
             Array.Copy(ssdBytes, 0, bytes, offset, ssdBytes.Length)
             offset += ssdBytes.Length
@@ -175,7 +171,6 @@ Public Class SquadronStoresTable
     Public Function WriteSSD(ByVal SSD As F4Structs.SquadronStoresDataType) As Byte()
         Dim bytes() As Byte = New Byte(0) {}
         Dim offset As Integer = 0
-        ' Bound -1 gives an empty array; each later ReDim to bytes.Length adds one slot.
         ReDim Preserve bytes(-1)
         For C As Integer = 0 To SSD.Stores.Length - 1
             ReDim Preserve bytes(bytes.Length)

@@ -111,7 +111,6 @@ Public Class VisualDataTable
         ' unset. A file shorter than the count implies makes BitConverter throw.
         Dim NumOfVisual As Short = BitConverter.ToInt16(VisualDatByteBuff, offset)
         offset += 2
-        ' A count of zero gives an empty array, not Nothing.
         Dim tmpVSD(NumOfVisual - 1) As F4Structs.VisualDataType
         For i As Integer = 0 To NumOfVisual - 1
             Dim tmpVisualType As New F4Structs.VisualDataType

@@ -219,7 +219,6 @@ Public Class WeaponListData
         ReDim Preserve WLD.Name(15)
         For k As Integer = 0 To WLD.Name.Length - 1
             ReDim Preserve WLDrec(WLDrec.Length)
-            ' A character above U+00FF makes Convert.ToByte throw an OverflowException.
             WLDrec(i) = Convert.ToByte(WLD.Name(k))
             i += 1
         Next

@@ -233,8 +233,6 @@ Public Class WeaponTable
 
         For pass As Integer = 0 To WCD.Length - 1
             Dim WCDRecord As Byte() = WriteWCD(WCD(pass))
-            ' Output grows by one record per pass; idx always equals the number of bytes written
-            ' so far.
             Array.Resize(byteArray, byteArray.Length + WCDRecord.Length)
             Array.Copy(WCDRecord, 0, byteArray, idx, WCDRecord.Length)
 
