@@ -64,11 +64,10 @@ Public Class DirtyDataTable
         If ReadXml = True Then
             bOK = WriteXmlDDP(DirtyDataEntries, fName)
         Else
-            Dim writer(0) As Byte 'initialize
-            writer = WriteFalconDDP(DirtyDataEntries)
+            Dim DDPData() As Byte = WriteFalconDDP(DirtyDataEntries)
             Try
                 Using s As System.IO.FileStream = New System.IO.FileStream(fName, IO.FileMode.Create)
-                    s.Write(writer, 0, writer.Length)
+                    s.Write(DDPData, 0, DDPData.Length)
                     s.Close()
                     bOK = True
                 End Using
@@ -84,8 +83,6 @@ Public Class DirtyDataTable
         If System.IO.File.Exists(DDPFilePath) = False Then Return Nothing
 
         Dim fs As New System.IO.FileStream(DDPFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-        ' The array is sized one byte longer than the file because VB gives the upper bound,
-        ' not the length; the extra trailing byte stays zero and is never read.
         Dim bin(fs.Length) As Byte 'declare array size. 0 based.
         fs.Read(bin, 0, fs.Length)
         fs.Close()
@@ -96,14 +93,13 @@ Public Class DirtyDataTable
         Dim numOffsets = BitConverter.ToInt16(bin, 0)
         binPOS += 2
         Dim ddps As F4Structs.DirtyDataClassType()
-        ' A count of 0 gives ReDim ddps(-1), which yields an empty array.
         ReDim ddps(numOffsets - 1)
 
-        For xxx As Integer = 0 To numOffsets - 1
+        For i As Integer = 0 To numOffsets - 1
             Dim ddp As New F4Structs.DirtyDataClassType 'initialize
             ddp.Priority = BitConverter.ToInt32(bin, binPOS)
             binPOS += 4
-            ddps(xxx) = ddp
+            ddps(i) = ddp
         Next
 
         Return ddps
@@ -114,20 +110,16 @@ Public Class DirtyDataTable
 
         Dim W_DDP(0) As Byte 'initialize
         Dim bWriterPOS As Integer = 0
-        Dim writer As Byte() = New Byte(2) {}
+        Dim countBytes As Byte()
         Dim b_temp() As Byte
 
-        ' GetBytes on an Integer returns 4 bytes; only the first two are copied, which on a
-        ' little-endian machine are the low 16 bits of the count.
-        writer = BitConverter.GetBytes((DDP.Length)) 'number of records
+        countBytes = BitConverter.GetBytes(DDP.Length) 'number of records
         Array.Resize(W_DDP, 2)
-        Array.Copy(writer, 0, W_DDP, bWriterPOS, 2)
+        Array.Copy(countBytes, 0, W_DDP, bWriterPOS, 2)
         bWriterPOS += 2
 
-        For xx = 0 To DDP.Length - 1
-            b_temp = WriteDDP(DDP(xx))
-            ' The output grows by exactly the record size each pass, so it ends at 2 + 4 *
-            ' record count bytes.
+        For i = 0 To DDP.Length - 1
+            b_temp = WriteDDP(DDP(i))
             Array.Resize(W_DDP, W_DDP.Length + b_temp.Length)
             Array.Copy(b_temp, 0, W_DDP, bWriterPOS, b_temp.Length)
             bWriterPOS += b_temp.Length
@@ -139,10 +131,9 @@ Public Class DirtyDataTable
     Public Function WriteDDP(ByVal DDP As F4Structs.DirtyDataClassType) As Byte()
         Dim W_DDP(0) As Byte 'initialize
         Dim bWriterPOS As Integer = 0
-        Dim writer As Byte() = New Byte(4) {}
         Dim b_temp() As Byte
 
-        b_temp = BitConverter.GetBytes((DDP.Priority)) 'priority
+        b_temp = BitConverter.GetBytes(DDP.Priority) 'priority
         Array.Resize(W_DDP, 4)
         Array.Copy(b_temp, 0, W_DDP, bWriterPOS, 4)
         bWriterPOS += 4
@@ -164,9 +155,6 @@ Public Class DirtyDataTable
                 If DDPReader.IsStartElement Then
                     If Not DDPReader.Name = "DDPRecords" Then
                         If DDPReader.Name = "DDP" Then
-                            'Get the Attributes (only 1)
-                            Dim AttribNum As String = DDPReader("Num")
-
                             'Increment the record number
                             intNumDDP += 1
                             'Resize!
@@ -220,12 +208,12 @@ Public Class DirtyDataTable
             XMLWriter.WriteStartDocument()
             'The XMLHeader
             XMLWriter.WriteStartElement("DDPRecords") '<--- root
-            For xxx As Integer = 0 To DirtyDataEntries.Length - 1
+            For i As Integer = 0 To DirtyDataEntries.Length - 1
                 XMLWriter.WriteStartElement("DDP")
                 ' Num is the zero-based position of the record.
-                XMLWriter.WriteAttributeString("Num", xxx)
+                XMLWriter.WriteAttributeString("Num", i)
                 'Priority
-                XMLWriter.WriteElementString("Priority", DirtyDataEntries(xxx).Priority.ToString)
+                XMLWriter.WriteElementString("Priority", DirtyDataEntries(i).Priority.ToString)
                 'End Record
                 XMLWriter.WriteEndElement() '<--- End record
             Next

@@ -4,10 +4,6 @@ Imports System.IO
 
 Public Class IRSTTable
 
-    Public Sub New()
-
-    End Sub
-
     ''' <summary>
     ''' Tries four paths in order: fName; fName lowercased with falcon4_icd.xml swapped for
     ''' falcon4.icd; DefaultDir's falcon4_icd.xml; then its .icd twin. ReadXml turns False when
@@ -16,10 +12,9 @@ Public Class IRSTTable
     ''' </summary>
     Public Function LoadICD(ByVal DefaultDir As String, ByVal fName As String, ByRef ReadXml As Boolean) As F4Structs.IRDataType()
         ' Set Culture info to US English for decimal numbers
-        Dim ukEnglishCultureInfo As CultureInfo = New CultureInfo("en-US")
         ' ReadXmlIRST parses with CDbl and IsNumeric, which follow the thread culture, so this
         ' forces "." as the decimal separator. The thread keeps this setting after return.
-        Threading.Thread.CurrentThread.CurrentCulture = ukEnglishCultureInfo
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
         LoadICD = Nothing
 
@@ -55,7 +50,6 @@ Public Class IRSTTable
                 If System.IO.File.Exists(fName) Then LoadICD = ReadIRSTTable(fName)
             End If
         End If
-        LoadICD = LoadICD
     End Function
 
     ''' <summary>
@@ -64,14 +58,12 @@ Public Class IRSTTable
     ''' throwing.
     ''' </summary>
     Public Function SaveICD(ByVal IRSTDataTable() As F4Structs.IRDataType, ByVal fName As String, ByRef ReadXml As Boolean) As Boolean
-        SaveICD = False
         Dim Written As Boolean = False
         If IsNothing(IRSTDataTable) Then Return False
         If ReadXml Then
             Written = WriteXmlICD(IRSTDataTable, fName)
         Else
-            Dim myTable(0) As Byte
-            myTable = WriteFalconICD(IRSTDataTable)
+            Dim myTable() As Byte = WriteFalconICD(IRSTDataTable)
             Try
                 Using fs As New System.IO.FileStream(fName, FileMode.Create)
                     fs.Write(myTable, 0, myTable.Length)
@@ -111,7 +103,6 @@ Public Class IRSTTable
         Dim offset As Integer = 0
         Dim numIRSTs As Short = BitConverter.ToInt16(strBuffer, offset)
         offset += 2
-        ' A count of zero gives an empty array.
         Dim myICDs(numIRSTs - 1) As F4Structs.IRDataType
         Dim MyIRST As F4Structs.IRDataType
         For i As Integer = 0 To numIRSTs - 1
@@ -132,7 +123,6 @@ Public Class IRSTTable
     End Function
 
     Public Function WriteFalconICD(ByVal ICD() As F4Structs.IRDataType) As Byte()
-        WriteFalconICD = Nothing
         Dim out(0) As Byte
         Dim offset As Integer = 0
         Dim tmp(2) As Byte
@@ -158,14 +148,9 @@ Public Class IRSTTable
     ''' GimbalLimitHalfAngle, GroundFactor, FlareChance.
     ''' </summary>
     Public Function WriteICD(ByVal ICD As F4Structs.IRDataType) As Byte()
-        WriteICD = Nothing
         Dim out(0) As Byte
         Dim offset As Integer = 0
         Dim tmp(4) As Byte
-        Dim tmp1(4) As Byte
-        Dim tmp2(4) As Byte
-        Dim tmp3(4) As Byte
-        Dim tmp4(4) As Byte
 
         tmp = BitConverter.GetBytes(ICD.NominalRange)
         Array.Resize(out, 4)
@@ -197,15 +182,13 @@ Public Class IRSTTable
     ''' the Num attribute is ignored.
     ''' </summary>
     Public Function ReadXmlIRST(ByVal IRSTTableFilePath As String) As F4Structs.IRDataType()
-        ReadXmlIRST = Nothing
-        If Not System.IO.File.Exists(IRSTTableFilePath) Then Return ReadXmlIRST
+        If Not System.IO.File.Exists(IRSTTableFilePath) Then Return Nothing
         Dim irstData() As F4Structs.IRDataType = New F4Structs.IRDataType() {}
         Dim c As Integer
-        Dim currentTEC As String
+        Dim elementName As String
         Dim sTmp As String
         Dim nm2ft As Single = 6076.211F
-        Dim StartTime As DateTime = DateTime.Now
-        Dim tb As Single = CSng(Math.PI) / 180.0F
+        Dim deg2rad As Single = CSng(Math.PI) / 180.0F
 
         Using xmlFile As XmlReader = XmlReader.Create(IRSTTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
@@ -214,7 +197,6 @@ Public Class IRSTTable
                 If xmlFile.IsStartElement Then
                     If xmlFile.Name <> "ICDRecords" Then
                         If xmlFile.Name = "ICD" Then
-                            sTmp = xmlFile("Num")
                             c += 1
                             ReDim Preserve irstData(c - 1)
                             ' This default name stays until a Name child overrides it.
@@ -223,7 +205,7 @@ Public Class IRSTTable
                     End If
                 End If
                 If xmlFile.NodeType = XmlNodeType.Element Then
-                    currentTEC = xmlFile.Name
+                    elementName = xmlFile.Name
                     xmlFile.Read()
                     ' Text holding a line break is whitespace between child elements, so it is
                     ' treated as empty.
@@ -232,16 +214,16 @@ Public Class IRSTTable
                     Else
                         sTmp = xmlFile.Value
                     End If
-                    Select Case currentTEC
+                    Select Case elementName
                         Case "Name"
                             irstData(c - 1).Name = sTmp
                         Case "DetectionRange"
                             ' Non-numeric or empty values leave the field unchanged.
                             If IsNumeric(sTmp) Then irstData(c - 1).NominalRange = CDbl(sTmp) * nm2ft
                         Case "FOV"
-                            If IsNumeric(sTmp) Then irstData(c - 1).FOVHalfAngle = CDbl(sTmp) / 2 * tb
+                            If IsNumeric(sTmp) Then irstData(c - 1).FOVHalfAngle = CDbl(sTmp) / 2 * deg2rad
                         Case "GimbalLimit"
-                            If IsNumeric(sTmp) Then irstData(c - 1).GimbalLimitHalfAngle = CDbl(sTmp) / 2 * tb
+                            If IsNumeric(sTmp) Then irstData(c - 1).GimbalLimitHalfAngle = CDbl(sTmp) / 2 * deg2rad
                         Case "GroundFactor"
                             If IsNumeric(sTmp) Then irstData(c - 1).GroundFactor = CSng(sTmp)
                         Case "FlareChance"
@@ -250,8 +232,6 @@ Public Class IRSTTable
                 End If
             Loop
         End Using
-        Dim EndTime As DateTime = DateTime.Now
-        Dim Time As TimeSpan = EndTime - StartTime
         Return irstData
     End Function
 
@@ -261,11 +241,10 @@ Public Class IRSTTable
     ''' and 0.2618 rad gives 30.0. The output goes to a _Temp.xml beside fName first.
     ''' </summary>
     Public Function WriteXmlICD(ByVal IRSTDataTable() As F4Structs.IRDataType, ByVal fName As String) As Boolean
-        WriteXmlICD = False
         If IRSTDataTable Is Nothing Then Return False
         Dim sFileName As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp.xml")
         Dim rad2deg As Single = 180.0F / CSng(Math.PI)
-        Dim nm2ft As Single = 0.0001646F
+        Dim ft2nm As Single = 0.0001646F
         If File.Exists(sFileName) Then File.Delete(sFileName)
         If Not File.Exists(sFileName) Then
             ' create an XmlWriterSettings object with the correct options
@@ -273,14 +252,14 @@ Public Class IRSTTable
             settings.Indent = True
             settings.IndentChars = ("    ")
             ' create the XmlWriter object and write some content
-            Dim doc As XmlWriter = XmlWriter.Create(sFileName, settings)
-            doc.WriteStartDocument()
-            doc.WriteStartElement("ICDRecords")
+            Dim writer As XmlWriter = XmlWriter.Create(sFileName, settings)
+            writer.WriteStartDocument()
+            writer.WriteStartElement("ICDRecords")
 
             For i As Integer = 0 To IRSTDataTable.Length - 1
-                doc.WriteStartElement("ICD")
-                doc.WriteAttributeString("Num", CStr(i))
-                doc.WriteElementString("Name", IRSTDataTable(i).Name)
+                writer.WriteStartElement("ICD")
+                writer.WriteAttributeString("Num", CStr(i))
+                writer.WriteElementString("Name", IRSTDataTable(i).Name)
 
                 ' A fixed en-US format keeps "." in the output whatever the thread culture is.
                 ' "F" prints NumberDecimalDigits places.
@@ -289,31 +268,30 @@ Public Class IRSTTable
                 ' Rounds to the same places "F" prints: one decimal here, three for
                 ' GroundFactor.
                 Dim multiplier As Single = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("DetectionRange", (Math.Round(IRSTDataTable(i).NominalRange * nm2ft * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("DetectionRange", (Math.Round(IRSTDataTable(i).NominalRange * ft2nm * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 1
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("FOV", (Math.Round(IRSTDataTable(i).FOVHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("FOV", (Math.Round(IRSTDataTable(i).FOVHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 1
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("GimbalLimit", (Math.Round(IRSTDataTable(i).GimbalLimitHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("GimbalLimit", (Math.Round(IRSTDataTable(i).GimbalLimitHalfAngle * rad2deg * 2 * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 3
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("GroundFactor", (Math.Round(IRSTDataTable(i).GroundFactor * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("GroundFactor", (Math.Round(IRSTDataTable(i).GroundFactor * multiplier) / multiplier).ToString("F", ni))
 
                 ni.NumberDecimalDigits = 1
                 multiplier = CSng(Math.Pow(10, ni.NumberDecimalDigits))
-                doc.WriteElementString("FlareChance", (Math.Round(IRSTDataTable(i).FlareChance * 100 * multiplier) / multiplier).ToString("F", ni))
+                writer.WriteElementString("FlareChance", (Math.Round(IRSTDataTable(i).FlareChance * 100 * multiplier) / multiplier).ToString("F", ni))
 
-                doc.WriteEndElement()
+                writer.WriteEndElement()
             Next
 
-            doc.WriteEndDocument()
-            ' writer is closed.
-            doc.Close()
-            doc = Nothing
+            writer.WriteEndDocument()
+            writer.Close()
+            writer = Nothing
             Using w As StreamWriter = File.AppendText(sFileName)
                 w.WriteLine("")
             End Using

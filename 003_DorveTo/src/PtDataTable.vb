@@ -19,7 +19,7 @@ Public Class PtDataTable
         'Force Culture Info fo avoiding problems in xml files if Language is not english a comma will be used instead of point
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
-        Dim PtDataEntries As F4Structs.PtDataType()
+        Dim PtDataEntries As F4Structs.PtDataType() = Nothing
         If ReadXml Then
             If File.Exists(fName) Then
                 PtDataEntries = ReadXmlPD(fName)
@@ -76,8 +76,7 @@ Public Class PtDataTable
         If ReadXml Then
             Saved = WriteXmlPD(PtDataEntries, fName)
         Else
-            Dim NewFileContent() As Byte = New Byte(0) {}
-            NewFileContent = WriteFalconPD(PtDataEntries)
+            Dim NewFileContent() As Byte = WriteFalconPD(PtDataEntries)
             ' Only the binary write is guarded, so exceptions from WriteXmlPD reach the
             ' caller.
             Try
@@ -112,7 +111,6 @@ Public Class PtDataTable
         Dim PdNbr = BitConverter.ToInt16(fileBytes, counter)
         counter += 2
 
-        ' A count of 0 gives an empty array, not Nothing.
         ReDim Pds(PdNbr - 1)
         For PdIdx = 0 To PdNbr - 1
             Dim buff As New F4Structs.PtDataType
@@ -137,7 +135,6 @@ Public Class PtDataTable
     Public Function WriteFalconPD(PD() As F4Structs.PtDataType) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(2) {}
         Dim buff As Byte() = BitConverter.GetBytes(PD.Length)
         Array.Resize(PDBytes, 2)
         ' Only the low two bytes of the Int32 count are written, matching the Int16 that the
@@ -161,8 +158,6 @@ Public Class PtDataTable
     Public Function WritePD(PD As F4Structs.PtDataType) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(4) {}
-        Dim b2 As Byte() = New Byte(4) {}
         Dim buff As Byte() = BitConverter.GetBytes(PD.xOffset)
         Array.Resize(PDBytes, 4)
         Array.Copy(buff, 0, PDBytes, counter, 4)
@@ -198,19 +193,16 @@ Public Class PtDataTable
         ReDim PDs(-1)
         Dim currBuff As String
         Dim PDCount As Integer
-        Dim reader2 As System.Xml.XmlReader
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
+        Dim reader As System.Xml.XmlReader
 
-        reader2 = System.Xml.XmlReader.Create(PtTableFilePath)
-        Using (reader2)
+        reader = System.Xml.XmlReader.Create(PtTableFilePath)
+        Using (reader)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
-            While reader2.NodeType = Xml.XmlNodeType.Element OrElse reader2.Read()
-                If reader2.IsStartElement Then
-                    If reader2.Name <> "PDRecords" Then
-                        If reader2.Name = "PD" Then
-                            Dim RecNum As String = reader2.Item("Num")
+            While reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read()
+                If reader.IsStartElement Then
+                    If reader.Name <> "PDRecords" Then
+                        If reader.Name = "PD" Then
                             ' Each PD start tag adds a slot, and the children that follow fill
                             ' it through PDCount - 1. Records are therefore numbered by
                             ' document order, and the Num attribute is not used.
@@ -219,17 +211,17 @@ Public Class PtDataTable
                         End If
                     End If
                 End If
-                If reader2.NodeType = Xml.XmlNodeType.Element Then
-                    Dim NodeCurrName As String = reader2.Name
+                If reader.NodeType = Xml.XmlNodeType.Element Then
+                    Dim NodeCurrName As String = reader.Name
                     ' This advances to the element's content. Only the field names below use
                     ' currBuff, so container elements such as PD take no value.
-                    reader2.Read()
+                    reader.Read()
                     ' Empty content, or content containing a newline, counts as no value and
                     ' leaves the field unchanged.
-                    If String.IsNullOrEmpty(reader2.Value) OrElse reader2.Value.Contains(Environment.NewLine) Then
+                    If String.IsNullOrEmpty(reader.Value) OrElse reader.Value.Contains(Environment.NewLine) Then
                         currBuff = ""
                     Else
-                        currBuff = reader2.Value
+                        currBuff = reader.Value
                     End If
                     If NodeCurrName = "OffsetX" Then
                         ' IsNumeric gates each field, so a non-numeric value leaves it
@@ -258,7 +250,6 @@ Public Class PtDataTable
                 End If
             End While
         End Using
-        t1 = DateTime.Now - t0
 
         Return PDs
 
@@ -282,8 +273,6 @@ Public Class PtDataTable
             writer.WriteStartElement("PDRecords")
 
             For cRec = 0 To PtDataEntries.Length - 1
-                Dim nfi2 As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
-                nfi2.NumberDecimalDigits = 9
                 writer.WriteStartElement("PD")
                 ' Num is the array index, and ReadXmlPD ignores it and relies on document
                 ' order instead.
@@ -317,7 +306,7 @@ Public Class PtDataTable
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
 
-        Dim PtDataEntries As F4Structs.PtDataTypeExtended()
+        Dim PtDataEntries As F4Structs.PtDataTypeExtended() = Nothing
         Dim currDir As String = Path.GetDirectoryName(fName)
         ' The per-objective folders are looked for in ObjectiveRelatedData beside fName,
         ' whatever DefaultDir is.
@@ -386,8 +375,7 @@ Public Class PtDataTable
         If ReadXml Then
             Saved = WriteXmlPDX(PtDataEntriesNew, fName)
         Else
-            Dim NewFileContent() As Byte = New Byte(0) {}
-            NewFileContent = WriteFalconPDX(PtDataEntriesNew)
+            Dim NewFileContent() As Byte = WriteFalconPDX(PtDataEntriesNew)
             ' Only the binary write is guarded, so exceptions from WriteXmlPDX reach the
             ' caller.
             Try
@@ -421,7 +409,6 @@ Public Class PtDataTable
         Dim PdNbr = BitConverter.ToInt16(fileBytes, counter)
         counter += 2
 
-        ' A count of 0 gives an empty array, not Nothing.
         ReDim Pds(PdNbr - 1)
         For PdIdx = 0 To PdNbr - 1
             ' Binary records carry no heading or runway data, so those fields keep whatever
@@ -457,7 +444,6 @@ Public Class PtDataTable
     Public Function WriteFalconPDX(PD() As F4Structs.PtDataTypeExtended) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(2) {}
         Dim buff As Byte() = BitConverter.GetBytes(PD.Length)
         Array.Resize(PDBytes, 2)
         ' Only the low two bytes of the Int32 count are written, matching the Int16 that
@@ -482,12 +468,6 @@ Public Class PtDataTable
     Public Function WritePDX(PD As F4Structs.PtDataTypeExtended) As Byte()
         Dim PDBytes() As Byte = New Byte(0) {}
         Dim counter As Integer = 0
-        Dim b As Byte() = New Byte(4) {}
-        Dim b2 As Byte() = New Byte(4) {}
-        Dim b3 As Byte() = New Byte(4) {}
-        Dim b4 As Byte() = New Byte(4) {}
-        Dim b5 As Byte() = New Byte(4) {}
-        Dim b6 As Byte() = New Byte(4) {}
 
         Dim buff As Byte() = BitConverter.GetBytes(PD.xOffset)
         Array.Resize(PDBytes, 4)
@@ -541,13 +521,11 @@ Public Class PtDataTable
 
         Dim currBuff As String
         Dim PDxNbr As Integer
-        Dim PDxCount As Integer = 0
+        Dim BranchCount As Integer = 0
         Dim doc As XmlDocument = New XmlDocument()
         ' With no resolver, Load does not fetch external DTDs or entities referenced by the
         ' file.
         doc.XmlResolver = Nothing
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
         doc.Load(fName)
         Dim PDxList As XmlNodeList = doc.SelectNodes("/PDRecords/PD")
         PDxNbr = PDxList.Count
@@ -648,11 +626,11 @@ Public Class PtDataTable
                 ' counter carries over from one PD element to the next, so branchNbr depends on
                 ' the order of records in the file.
                 If element.ChildNodes(cpd).Name = "Flags" AndAlso (PDxs(CInt(RecNumS)).flags And 2) <> 0 Then
-                    PDxCount = 0
+                    BranchCount = 0
                 End If
                 If element.ChildNodes(cpd).Name = "RootIdx" AndAlso PDxs(CInt(RecNumS)).rootIdx <> 0 Then
-                    PDxCount += 1
-                    PDxs(CInt(RecNumS)).branchNbr = PDxCount
+                    BranchCount += 1
+                    PDxs(CInt(RecNumS)).branchNbr = BranchCount
                 End If
                 If element.ChildNodes(cpd).Name = "TaxiwayLetter" Then
                     currBuff = element.ChildNodes.Item(cpd).InnerText
@@ -692,7 +670,6 @@ Public Class PtDataTable
 
 
         Next
-        t1 = DateTime.Now - t0
         Return PDxs
     End Function
 
@@ -707,19 +684,16 @@ Public Class PtDataTable
         Dim BranchCount As Integer = 0
         Dim currBuff As String
         Dim PDxCount As Integer
-        Dim reader2 As System.Xml.XmlReader
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
+        Dim reader As System.Xml.XmlReader
 
-        reader2 = System.Xml.XmlReader.Create(fName)
-        Using (reader2)
+        reader = System.Xml.XmlReader.Create(fName)
+        Using (reader)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
-            While reader2.NodeType = Xml.XmlNodeType.Element OrElse reader2.Read()
-                If reader2.IsStartElement Then
-                    If reader2.Name <> "PDRecords" Then
-                        If reader2.Name = "PD" Then
-                            Dim RecNum As String = reader2.Item("Num")
+            While reader.NodeType = Xml.XmlNodeType.Element OrElse reader.Read()
+                If reader.IsStartElement Then
+                    If reader.Name <> "PDRecords" Then
+                        If reader.Name = "PD" Then
                             ' Records are numbered by document order here too, unlike the DOM
                             ' readers, which place each record by Num.
                             PDxCount += 1
@@ -732,13 +706,13 @@ Public Class PtDataTable
                         End If
                     End If
                 End If
-                If reader2.NodeType = Xml.XmlNodeType.Element Then
-                    Dim NodeCurrName As String = reader2.Name
-                    reader2.Read()
-                    If String.IsNullOrEmpty(reader2.Value) OrElse reader2.Value.Contains(Environment.NewLine) Then
+                If reader.NodeType = Xml.XmlNodeType.Element Then
+                    Dim NodeCurrName As String = reader.Name
+                    reader.Read()
+                    If String.IsNullOrEmpty(reader.Value) OrElse reader.Value.Contains(Environment.NewLine) Then
                         currBuff = ""
                     Else
-                        currBuff = reader2.Value
+                        currBuff = reader.Value
                     End If
 
 
@@ -850,7 +824,6 @@ Public Class PtDataTable
                 End If
             End While
         End Using
-        t1 = DateTime.Now - t0
 
         Return PDxs
     End Function
@@ -864,8 +837,8 @@ Public Class PtDataTable
         Dim TempFile As String = Path.Combine(Path.GetDirectoryName(fName), Path.GetFileNameWithoutExtension(fName) & "_Temp" & ".xml")
 
         ' A culture created with useUserOverride False keeps the en-US decimal point whatever
-        ' the user or thread settings are, so numbers formatted with nfi2 always use a point.
-        Dim nfi2 As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
+        ' the user or thread settings are, so numbers formatted with nfi always use a point.
+        Dim nfi As System.Globalization.NumberFormatInfo = New System.Globalization.CultureInfo("en-US", False).NumberFormat
 
         If File.Exists(TempFile) Then File.Delete(TempFile)
         If Not File.Exists(TempFile) Then
@@ -878,68 +851,67 @@ Public Class PtDataTable
             Dim Multiplier As Double
             Dim buff As Double
             For cRec = 0 To PtDataEntriesNew.Length - 1
-                nfi2.NumberDecimalDigits = 9
                 writer.WriteStartElement("PD")
                 ' Num is the array index, which ReadXmlPDX_DOM and ReadXmlSeparatePDX use to
                 ' put each record back in place.
                 writer.WriteAttributeString("Num", cRec)
-                nfi2.NumberDecimalDigits = 3
+                nfi.NumberDecimalDigits = 3
                 ' Each value is rounded to three decimals away from zero before formatting.
                 ' For example, 12.3456 becomes 12345.6, then 12346, then 12.346. The Single is
                 ' widened to Double first, so 0.1 becomes 0.100000001490116 and still rounds
                 ' to 0.100.
-                Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
+                Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
                 buff = PtDataEntriesNew(cRec).xOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
                 ' "F" with NumberDecimalDigits 3 always prints three decimals, so 1 is written
                 ' as 1.000.
-                writer.WriteElementString("OffsetX", buff.ToString("F", nfi2))
-                nfi2.NumberDecimalDigits = 3
-                Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                buff = CDbl(PtDataEntriesNew(cRec).yOffset)
+                writer.WriteElementString("OffsetX", buff.ToString("F", nfi))
+                nfi.NumberDecimalDigits = 3
+                Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                buff = PtDataEntriesNew(cRec).yOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
-                writer.WriteElementString("OffsetY", buff.ToString("F", nfi2))
-                nfi2.NumberDecimalDigits = 3
-                Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                buff = CDbl(PtDataEntriesNew(cRec).zOffset)
+                writer.WriteElementString("OffsetY", buff.ToString("F", nfi))
+                nfi.NumberDecimalDigits = 3
+                Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                buff = PtDataEntriesNew(cRec).zOffset
                 buff *= Multiplier
                 buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                 buff /= Multiplier
-                writer.WriteElementString("OffsetZ", buff.ToString("F", nfi2))
+                writer.WriteElementString("OffsetZ", buff.ToString("F", nfi))
                 ' Sizes at or above PT_DEFAULT_SIZE are left out, and the DOM readers restore
                 ' PT_DEFAULT_SIZE when the element is missing.
                 If PtDataEntriesNew(cRec).maxheight < PT_DEFAULT_SIZE Then
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).maxheight)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                    buff = PtDataEntriesNew(cRec).maxheight
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("MaxHeight", buff.ToString("F", nfi2))
+                    writer.WriteElementString("MaxHeight", buff.ToString("F", nfi))
                 End If
                 If PtDataEntriesNew(cRec).maxwidth < PT_DEFAULT_SIZE Then
 
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).maxwidth)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                    buff = PtDataEntriesNew(cRec).maxwidth
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("MaxWidth", buff.ToString("F", nfi2))
+                    writer.WriteElementString("MaxWidth", buff.ToString("F", nfi))
                 End If
 
                 If PtDataEntriesNew(cRec).maxlength < PT_DEFAULT_SIZE Then
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).maxlength)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                    buff = PtDataEntriesNew(cRec).maxlength
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("MaxLength", buff.ToString("F", nfi2))
+                    writer.WriteElementString("MaxLength", buff.ToString("F", nfi))
                 End If
 
                 ' Zero-valued byte fields are left out, and the readers leave them at 0.
@@ -960,13 +932,13 @@ Public Class PtDataTable
                 End If
                 ' A heading of 360 or more is treated as unset and left out.
                 If PtDataEntriesNew(cRec).heading < 360 Then
-                    nfi2.NumberDecimalDigits = 3
-                    Multiplier = Math.Pow(10, nfi2.NumberDecimalDigits)
-                    buff = CDbl(PtDataEntriesNew(cRec).heading)
+                    nfi.NumberDecimalDigits = 3
+                    Multiplier = Math.Pow(10, nfi.NumberDecimalDigits)
+                    buff = PtDataEntriesNew(cRec).heading
                     buff *= Multiplier
                     buff = Math.Round(buff, MidpointRounding.AwayFromZero)
                     buff /= Multiplier
-                    writer.WriteElementString("Heading", buff.ToString("F", nfi2))
+                    writer.WriteElementString("Heading", buff.ToString("F", nfi))
                 End If
 
                 ' The three runway fields are written together when any one of them is
@@ -1021,17 +993,14 @@ Public Class PtDataTable
         ReDim PDxs(-1)
         Dim PDxNbr As Integer
         Dim currBuff As String
-        Dim PDxCount As Integer = 0
-
-        Dim t1 As New TimeSpan
-        Dim t0 As System.DateTime = DateTime.Now
+        Dim BranchCount As Integer = 0
 
         Dim di As New IO.DirectoryInfo(NewDirPath)
         Dim diFileSet As IO.DirectoryInfo() = di.GetDirectories()
         Dim fiFile As IO.DirectoryInfo
         Dim NewFilename, ObDataFileName As String
         For Each fiFile In diFileSet
-            NewFilename = fiFile.Name.ToString
+            NewFilename = fiFile.Name
             ' The data file inside each folder takes the folder name with OCD replaced by PDX,
             ' so folder OCD_5 is read from OCD_5\PDX_5.xml.
             NewFilename = NewFilename.Replace("OCD", "PDX")
@@ -1143,14 +1112,14 @@ Public Class PtDataTable
                                 PDxs(PDxIdx).heading = CSng(currBuff)
                             End If
                         End If
-                        ' The same branch counter rule applies here, and PDxCount is not reset
+                        ' The same branch counter rule applies here, and BranchCount is not reset
                         ' between objective files, so numbering continues across folders.
                         If element.ChildNodes(cpd).Name = "Flags" AndAlso (PDxs(PDxIdx).flags And 2) <> 0 Then
-                            PDxCount = 0
+                            BranchCount = 0
                         End If
                         If element.ChildNodes(cpd).Name = "RootIdx" AndAlso PDxs(PDxIdx).rootIdx <> 0 Then
-                            PDxCount += 1
-                            PDxs(PDxIdx).branchNbr = PDxCount
+                            BranchCount += 1
+                            PDxs(PDxIdx).branchNbr = BranchCount
                         End If
                         If element.ChildNodes(cpd).Name = "TaxiwayLetter" Then
                             currBuff = element.ChildNodes.Item(cpd).InnerText
@@ -1192,12 +1161,10 @@ Public Class PtDataTable
                 Next
             End If
         Next
-        t1 = DateTime.Now - t0
         Return PDxs
     End Function
     Public Function ReadXmlPdxItemCount(NewDirPath As String) As F4Structs.ItemCountVec()
         Dim ItemCount() As F4Structs.ItemCountVec
-        Dim element As XmlNode
         Dim ItemCountNum As Integer
         If Not Directory.Exists(NewDirPath) Then
             Return Nothing
@@ -1211,26 +1178,26 @@ Public Class PtDataTable
         ReDim Preserve ItemCount(diFileSet.Length - 1)
         Dim NewFilename, ObDataFileName As String
         For cDir = 0 To diFileSet.Length - 1
-            NewFilename = diFileSet(cDir).Name.ToString
+            NewFilename = diFileSet(cDir).Name
             NewFilename = NewFilename.Replace("OCD", "PDX")
             ObDataFileName = diFileSet(cDir).FullName & "\" & NewFilename & ".xml"
             If File.Exists(ObDataFileName) Then
-                Dim z As Integer
+                Dim PDxNbr As Integer
                 Dim doc As XmlDocument = New XmlDocument()
                 ' The count uses the same /PDRecords/PD selection as ReadXmlSeparatePDX, so
                 ' Count matches the number of records that method appends for this folder.
                 doc.XmlResolver = Nothing
                 doc.Load(ObDataFileName)
                 Dim PDxList As XmlNodeList = doc.SelectNodes("/PDRecords/PD")
-                z = PDxList.Count
+                PDxNbr = PDxList.Count
                 ' First is the running start index of this folder's records in the array
                 ' ReadXmlSeparatePDX builds, because both walk the same folder list with the
                 ' same file naming rule. With counts 3, 5 and 2, First is 0, 3 and 8. A folder
                 ' without a matching file keeps First and Count at 0 and adds nothing to the
                 ' running total.
                 ItemCount(cDir).First = ItemCountNum
-                ItemCount(cDir).Count = z
-                ItemCountNum += z
+                ItemCount(cDir).Count = PDxNbr
+                ItemCountNum += PDxNbr
             End If
         Next
         Return ItemCount

@@ -75,8 +75,7 @@ Public Class RadarTable
         If ReadXml Then
             Written = WriteXmlRCD(RadarDataTable, fName)
         Else
-            Dim RCDfile() As Byte = New Byte(0) {}
-            RCDfile = WriteFalconRCD(RadarDataTable)
+            Dim RCDfile() As Byte = WriteFalconRCD(RadarDataTable)
             ' Write the new .rcd file
             Try
 
@@ -136,8 +135,6 @@ Public Class RadarTable
 
         'First element of the file is a short that defines number of parts
         Dim ptr As Integer = 0
-        ' The count is a signed 16-bit value, and 0 gives an empty table through ReDim(-1). A file
-        ' more than one byte shorter than 2 + 58 x count makes BitConverter throw partway through.
         Dim count As Short = BitConverter.ToInt16(RCDfile, ptr)
         ptr += 2
 
@@ -221,7 +218,7 @@ Public Class RadarTable
         ' These preset sizes do not matter, because each variable is replaced by the array
         ' GetBytes returns, sized by the field's type: 4 bytes for Int32, UInt32 and Single, 2 for
         ' Int16. The copy lengths below must match those widths.
-        Dim FalconByteNames(4) As Byte
+        Dim RwrSoundData(4) As Byte
         Dim RdrCoastTime(2) As Byte
         Dim RdrDataIndex(2) As Byte
         Dim RdrLethlHighAlt(4) As Byte
@@ -236,11 +233,11 @@ Public Class RadarTable
         Dim RdrJammDegr(4) As Byte
         Dim RdrNotchDegr(4) As Byte
         Dim RdrChaffChance(4) As Byte
-        Dim FalconNameFlags(2) As Byte
+        Dim RdrFlags(2) As Byte
 
-        FalconByteNames = BitConverter.GetBytes(RCD.RWRsound)
+        RwrSoundData = BitConverter.GetBytes(RCD.RWRsound)
         Array.Resize(TempArray, 4)
-        Array.Copy(FalconByteNames, 0, TempArray, ptr, 4)
+        Array.Copy(RwrSoundData, 0, TempArray, ptr, 4)
         ptr = ptr + 4
 
         RwrSpecChar = BitConverter.GetBytes(RCD.RWRsymbol)
@@ -313,9 +310,9 @@ Public Class RadarTable
         Array.Copy(RdrChaffChance, 0, TempArray, ptr, 4)
         ptr = ptr + 4
 
-        FalconNameFlags = BitConverter.GetBytes(RCD.flag)
+        RdrFlags = BitConverter.GetBytes(RCD.flag)
         Array.Resize(TempArray, TempArray.Length + 2)
-        Array.Copy(FalconNameFlags, 0, TempArray, ptr, 2)
+        Array.Copy(RdrFlags, 0, TempArray, ptr, 2)
         ptr = ptr + 2
 
         Return TempArray
@@ -358,7 +355,6 @@ Public Class RadarTable
                     ' element overwrites. Lethality is sized here so both lethality indices below
                     ' exist.
                     If reader.Name <> "RCDRecords" AndAlso reader.Name = "RCD" Then
-                        Dim RcdAttri = reader("Num")
                         count += 1
                         Array.Resize(RCD, count)
                         Array.Resize(RCD(count - 1).Lethality, 2)
@@ -475,7 +471,7 @@ Public Class RadarTable
             End While
         Finally
             If reader IsNot Nothing Then
-                DirectCast(reader, IDisposable).Dispose()
+                reader.Dispose()
             End If
         End Try
 

@@ -86,8 +86,7 @@ Public Class SimWeaponTable
         If ReadXml = True Then
             Saved = WriteXmlSWD(SimWeaponDataEntries, fName)
         Else
-            Dim fData() As Byte = New Byte(0) {}
-            fData = WriteFalconSWD(SimWeaponDataEntries)
+            Dim fData() As Byte = WriteFalconSWD(SimWeaponDataEntries)
 
             ' Write errors are reported only through the False return.
             Try
@@ -137,8 +136,6 @@ Public Class SimWeaponTable
         If Not System.IO.File.Exists(SimWpnTableFilePath) Then Return Nothing
 
         Dim tFS As New FileStream(SimWpnTableFilePath, FileMode.Open, FileAccess.Read)
-        ' VB array bounds are inclusive, so the buffer is one byte longer than the file. Only
-        ' Length bytes are filled.
         Dim fData(CInt(tFS.Length)) As Byte
         tFS.Read(fData, 0, CInt(tFS.Length))
         tFS.Close()
@@ -259,7 +256,6 @@ Public Class SimWeaponTable
         Array.Resize(SWD.mnemonic, 8)
         For i2 As Integer = 0 To 7
             Array.Resize(SWDData, (SWDData.Length + 1))
-            ' Convert.ToByte throws OverflowException for a character above 255.
             SWDData(iPos) = Convert.ToByte(SWD.mnemonic(i2))
             iPos += 1
         Next
@@ -290,8 +286,6 @@ Public Class SimWeaponTable
         Dim i As Integer
         Dim v As String
 
-        Dim dt As Date = Now()
-
         Using Reader As XmlReader = XmlReader.Create(SimWpnTableFilePath)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -301,7 +295,6 @@ Public Class SimWeaponTable
                     ' the last one. Records are therefore numbered by their order in the file.
                     If Not Reader.Name = "SWDRecords" Then
                         If Reader.Name = "SWD" Then
-                            Dim anum = Reader("Num")
                             i += 1
                             Array.Resize(tSWDs, i)
                         End If
@@ -340,7 +333,7 @@ Public Class SimWeaponTable
                         ' Names longer than 8 characters are cut to the 8 that the binary
                         ' record holds.
                         If v.Length <= 8 Then
-                            tSWDs(i - 1).mnemonic = CStr(v)
+                            tSWDs(i - 1).mnemonic = v
                         Else
                             tSWDs(i - 1).mnemonic = Mid(v, 1, 8)
                         End If
@@ -361,15 +354,13 @@ Public Class SimWeaponTable
             End While
         End Using
 
-        Dim tt = Now() - dt
-
         Return tSWDs
     End Function
 
     Function ReadXmlSWD_Single(ByVal SimWpnFilePath As String) As F4Structs.SimWeaponDataType
         If Not System.IO.File.Exists(SimWpnFilePath) Then Return Nothing
 
-        Dim tSWDs As New F4Structs.SimWeaponDataType
+        Dim tSWD As New F4Structs.SimWeaponDataType
         Dim i As Integer
         Dim v As String
 
@@ -383,7 +374,6 @@ Public Class SimWeaponTable
                 If Reader.IsStartElement() Then
                     If Not Reader.Name = "SWDRecords" Then
                         If Reader.Name = "SWD" Then
-                            Dim anum = Reader("Num")
                             i += 1
                         End If
                     End If
@@ -395,50 +385,50 @@ Public Class SimWeaponTable
                     v = If(String.IsNullOrEmpty(Reader.Value), "", If(Reader.Value.Contains(Environment.NewLine), "", Reader.Value))
 
                     If elname = "Flags" AndAlso IsNumeric(v) Then
-                        tSWDs.flags = CInt(v)
+                        tSWD.flags = CInt(v)
                     End If
                     If elname = "Drag" AndAlso IsNumeric(v) Then
-                        tSWDs.cd = CSng(v)
+                        tSWD.cd = CSng(v)
                     End If
                     If elname = "Weight" AndAlso IsNumeric(v) Then
-                        tSWDs.weight = CSng(v)
+                        tSWD.weight = CSng(v)
                     End If
                     If elname = "Area" AndAlso IsNumeric(v) Then
-                        tSWDs.area = CSng(v)
+                        tSWD.area = CSng(v)
                     End If
                     If elname = "EjectX" AndAlso IsNumeric(v) Then
-                        tSWDs.xEjection = CSng(v)
+                        tSWD.xEjection = CSng(v)
                     End If
                     If elname = "EjectY" AndAlso IsNumeric(v) Then
-                        tSWDs.yEjection = CSng(v)
+                        tSWD.yEjection = CSng(v)
                     End If
                     If elname = "EjectZ" AndAlso IsNumeric(v) Then
-                        tSWDs.zEjection = CSng(v)
+                        tSWD.zEjection = CSng(v)
                     End If
                     If elname = "WpnName" Then
                         If v.Length <= 8 Then
-                            tSWDs.mnemonic = CStr(v)
+                            tSWD.mnemonic = v
                         Else
-                            tSWDs.mnemonic = Mid(v, 1, 8)
+                            tSWD.mnemonic = Mid(v, 1, 8)
                         End If
                     End If
                     If elname = "WpnClass" AndAlso IsNumeric(v) Then
-                        tSWDs.weaponClass = CInt(v)
+                        tSWD.weaponClass = CInt(v)
                     End If
                     If elname = "Domain" AndAlso IsNumeric(v) Then
-                        tSWDs.domain = CInt(v)
+                        tSWD.domain = CInt(v)
                     End If
                     If elname = "WpnType" AndAlso IsNumeric(v) Then
-                        tSWDs.weaponType = CInt(v)
+                        tSWD.weaponType = CInt(v)
                     End If
                     If elname = "WpnDatIdx" AndAlso IsNumeric(v) Then
-                        tSWDs.dataIdx = CInt(v)
+                        tSWD.dataIdx = CInt(v)
                     End If
                 End If
             End While
         End Using
 
-        Return tSWDs
+        Return tSWD
     End Function
 
     Function WriteXmlSWD(ByVal SimWeaponDataEntries() As F4Structs.SimWeaponDataType,

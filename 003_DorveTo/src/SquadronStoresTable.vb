@@ -85,12 +85,11 @@ Public Class SquadronStoresTable
         If ReadXml Then
             blnSaved = WriteXmlSSD(SquadronStoresDataTable, fName)
         Else
-            Dim bytes() As Byte = New Byte(0) {}
-            bytes = WriteFalconSSD(SquadronStoresDataTable)
+            Dim bytes() As Byte = WriteFalconSSD(SquadronStoresDataTable)
             Try
-                Using x As New System.IO.FileStream(fName, IO.FileMode.Create)
-                    x.Write(bytes, 0, bytes.Length)
-                    x.Close()
+                Using ssdStream As New System.IO.FileStream(fName, IO.FileMode.Create)
+                    ssdStream.Write(bytes, 0, bytes.Length)
+                    ssdStream.Close()
                     blnSaved = True
                 End Using
             Catch ex As Exception
@@ -110,19 +109,17 @@ Public Class SquadronStoresTable
         If Not IO.File.Exists(SquadStoresTableFilePath) Then
             Return Nothing
         End If
-        Dim tempbuffer As IO.FileStream = New IO.FileStream(SquadStoresTableFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-        ' A VB upper bound of Length allocates Length + 1 bytes; the final byte is never read.
-        Dim bytearray(tempbuffer.Length) As Byte
-        tempbuffer.Read(bytearray, 0, tempbuffer.Length)
+        Dim ssdStream As IO.FileStream = New IO.FileStream(SquadStoresTableFilePath, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim bytearray(ssdStream.Length) As Byte
+        ssdStream.Read(bytearray, 0, ssdStream.Length)
 
-        tempbuffer.Close()
+        ssdStream.Close()
         Dim offset As Integer = 0
         Dim i As Integer
         Dim SSDs As Int16
         SSDs = BitConverter.ToInt16(bytearray, offset)
         offset += 2
 
-        ' A count of zero gives an empty array rather than Nothing.
         Dim SSDtable(SSDs - 1) As F4Structs.SquadronStoresDataType
         Dim WeaponCount As Integer = L.MAXIMUM_WEAPTYPES
         If m_MinorPart >= 34 And m_Build >= 17837 Then WeaponCount = L.MAXIMUM_WEAPTYPES_NEW
@@ -152,7 +149,6 @@ Public Class SquadronStoresTable
         Dim bytes As Byte() = New Byte(0) {}
         Dim offset As Integer = 0
         Dim ssdBytes() As Byte
-        Dim extraBytes() As Byte = New Byte(2) {}
 
         ' GetBytes on an Int32 yields 4 little-endian bytes; only the low two are kept. The reader
         ' takes them as a signed Int16, so more than 32767 records would not read back.
@@ -162,8 +158,6 @@ Public Class SquadronStoresTable
         offset += 2
         For x As Integer = 0 To SSD.Length - 1
             ssdBytes = WriteSSD(SSD(x))
-            ' The buffer grows by exactly one record each pass, so offset always equals the used
-            ' length.
             ReDim Preserve bytes(bytes.Length + ssdBytes.Length - 1)
             Array.Copy(ssdBytes, 0, bytes, offset, ssdBytes.Length)
             offset += ssdBytes.Length
@@ -177,7 +171,6 @@ Public Class SquadronStoresTable
     Public Function WriteSSD(ByVal SSD As F4Structs.SquadronStoresDataType) As Byte()
         Dim bytes() As Byte = New Byte(0) {}
         Dim offset As Integer = 0
-        ' Bound -1 gives an empty array; each later ReDim to bytes.Length adds one slot.
         ReDim Preserve bytes(-1)
         For C As Integer = 0 To SSD.Stores.Length - 1
             ReDim Preserve bytes(bytes.Length)
@@ -211,7 +204,6 @@ Public Class SquadronStoresTable
         Dim nList As Xml.XmlNodeList
         Dim nNode As Xml.XmlNode
         Dim doc As New System.Xml.XmlDocument
-        Dim timer As DateTime = DateTime.Now
         doc.Load(fName)
 
         nList = doc.SelectNodes("/SSDRecords/SSD")
@@ -290,8 +282,6 @@ Public Class SquadronStoresTable
                 End If
             Next
         Next
-        Dim TimeTaken As TimeSpan = DateTime.Now - timer
-
 
         Return AllSSD
     End Function
@@ -307,16 +297,14 @@ Public Class SquadronStoresTable
         Dim AllSSD As New F4Structs.SquadronStoresDataType
         AllSSD.Stores = Nothing
         AllSSD.flags = Nothing
-        Dim SSdnum, i As Integer
+        Dim i As Integer
         Dim s As String
         Dim nList As Xml.XmlNodeList
         Dim nNode As Xml.XmlNode
         Dim doc As New System.Xml.XmlDocument
-        Dim timer As DateTime = DateTime.Now
         doc.Load(fName)
 
         nList = doc.SelectNodes("/SSDRecords/SSD")
-        SSdnum = nList.Count
         If m_MinorPart >= 34 And m_Build >= 17837 Then
             ReDim Preserve AllSSD.Stores(L.MAXIMUM_WEAPTYPES_NEW - 1)
             ReDim Preserve AllSSD.flags(L.MAXIMUM_WEAPTYPES_NEW - 1)
@@ -381,7 +369,6 @@ Public Class SquadronStoresTable
                 End If
             Next
         Next
-        Dim TimeTaken As TimeSpan = DateTime.Now - timer
 
         Return AllSSD
     End Function
@@ -398,7 +385,6 @@ Public Class SquadronStoresTable
         Dim SSDCount As Integer
         Dim varName, varValue As String
 
-        Dim timer As DateTime = DateTime.Now
         Using reader As System.Xml.XmlReader = System.Xml.XmlReader.Create(fName)
             ' Where the Read after a start tag already stands on the next element (a file without
             ' whitespace between elements), that element is taken without reading past it.
@@ -407,7 +393,6 @@ Public Class SquadronStoresTable
                     ' Read all branches and process each as required
                     If reader.Name <> "SSDRecords" Then
                         If reader.Name = "SSD" Then
-                            Dim TmpSSDnum As String = reader.Item("Num")
                             SSDCount += 1
                             ReDim Preserve AllSSD(SSDCount - 1)
                             If m_MinorPart >= 34 And m_Build >= 17837 Then
@@ -467,7 +452,6 @@ Public Class SquadronStoresTable
                 End If
             End While
         End Using
-        Dim TimeTaken As TimeSpan = DateTime.Now - timer
 
         Return AllSSD
     End Function
