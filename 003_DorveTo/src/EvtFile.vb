@@ -1,5 +1,4 @@
 Imports System.IO
-Imports F4Structs
 
 Public Class EvtFile
     Public campEvents() As CampEvent

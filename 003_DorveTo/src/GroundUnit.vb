@@ -1,5 +1,3 @@
-Imports System.Math
-
 Public Class GroundUnit
     Inherits Unit
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports F4Structs
 Imports System.Threading
 Imports System.Globalization
 Imports System.Math

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports F4Structs
 
 Public Class PstFile
     Public numPersistantObjects As Integer
