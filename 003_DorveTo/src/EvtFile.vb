@@ -11,7 +11,7 @@ Public Class EvtFile
     Public Sub New(ByVal bytes() As Byte, ByVal version As Integer)
         Dim pos As Integer = 0
 
-        numEvents = CShort(BitConverter.ToInt16(bytes, pos))
+        numEvents = BitConverter.ToInt16(bytes, pos)
         pos += 2
         ' Each event takes 4 bytes (id, flags), so the count is capped by the bytes left. A count
         ' of 0 gives an empty array.

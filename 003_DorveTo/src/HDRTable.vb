@@ -82,7 +82,7 @@ Public Class HDRTable
         For j = 0 To i - 1
             'Modelfiles
             If b64 = True Then
-                hdrData.Textures(j).fileOffset = CType(BitConverter.ToInt64(b, o), Long) : o += 8
+                hdrData.Textures(j).fileOffset = BitConverter.ToInt64(b, o) : o += 8
                 hdrData.Textures(j).fileSize = BitConverter.ToInt64(b, o) : o += 8
                 'F4:BOS
             Else

@@ -47,9 +47,9 @@ Public Class TheaterDotMapFileReader
             ' Each entry packs red in the low byte, then green, then blue, with alpha in the top
             ' byte.
             Dim redValue As Byte = CByte(pallete(c) And &HFF)
-            Dim greenValue As Byte = CByte((pallete(c) >> CInt(8)) And &HFF)
-            Dim blueValue As Byte = CByte((pallete(c) >> CInt(16)) And &HFF)
-            Dim col As Color = Color.FromArgb(CInt(CByte((pallete(c) >> 24) And &HFF)), redValue, greenValue, blueValue)
+            Dim greenValue As Byte = CByte((pallete(c) >> 8) And &HFF)
+            Dim blueValue As Byte = CByte((pallete(c) >> 16) And &HFF)
+            Dim col As Color = Color.FromArgb(CByte((pallete(c) >> 24) And &HFF), redValue, greenValue, blueValue)
             theaterDotMapFile.Pallete(c) = col
 
             Dim dRedValue As Byte = 0
@@ -57,7 +57,7 @@ Public Class TheaterDotMapFileReader
             ' (200,100,40) gives 50+50+10 = 110 green. Red and blue are zero and alpha is kept.
             Dim dGreenValue As Byte = CByte(col.R * 0.25F + col.G * 0.5F + col.B * 0.25F)
             Dim dBlueValue As Byte = 0
-            Dim dCol As Color = Color.FromArgb(CInt(CByte((pallete(c) >> 24) And &HFF)), dRedValue, dGreenValue, dBlueValue)
+            Dim dCol As Color = Color.FromArgb(CByte((pallete(c) >> 24) And &HFF), dRedValue, dGreenValue, dBlueValue)
             theaterDotMapFile.GreenPallete(c) = dCol
 
         Next
