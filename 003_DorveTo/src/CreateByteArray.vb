@@ -231,12 +231,6 @@ Public Class CreateByteArray
         Array.Resize(CmpArray, CmpArray.Length + 2)
         Array.Copy(TmpArr, 0, CmpArray, Position, 2)
         Position = Position + 2
-        Dim TmpArray3(2) As Byte
-        Dim TmpArray32(2) As Byte
-        Dim TmpArray321(4) As Byte
-        Dim TmpArray322(4) As Byte
-        Dim TmpArray323(4) As Byte
-        Dim TmpArray324(2) As Byte
         For x As Integer = 0 To CampaignTable(0).NumRecentEventEntries - 1
             TmpArr = System.BitConverter.GetBytes(CampaignTable(0).RecentEventEntries(x).x)
             Array.Resize(CmpArray, CmpArray.Length + 2)
@@ -350,18 +344,10 @@ Public Class CreateByteArray
         End If
 
         Dim TmpArray4(4) As Byte
-        Dim TmpArray41(4) As Byte
-        Dim TmpArray42(4) As Byte
-        Dim TmpArray43(4) As Byte
         Dim TmpArray44(2) As Byte
         Dim TmpArray45(2) As Byte
-        Dim TmpArray46(2) As Byte
-        Dim TmpArray47(2) As Byte
         Dim TmpArray48(MaxNameLength) As Byte
 
-        Dim TmpArray34(4) As Byte
-        Dim TmpArray31(2) As Byte
-        Dim TmpArray35(2) As Byte
         Dim TmpArray33(MaxNameLength) As Byte
 
         For x As Integer = 0 To CampaignTable(0).SquadInfo.Length - 1
@@ -478,14 +464,6 @@ Public Class CreateByteArray
         Array.Resize(CampArr, 2)
         Array.Copy(Buffer, 0, CampArr, Position, 2)
         Position = Position + 2
-        Dim TmpArray4(4) As Byte
-        Dim TmpArray41(4) As Byte
-        Dim TmpArray42(4) As Byte
-        Dim TmpArray43(4) As Byte
-        Dim TmpArray44(2) As Byte
-        Dim TmpArray45(2) As Byte
-        Dim TmpArray46(2) As Byte
-        Dim TmpArray47(2) As Byte
         Buffer = BitConverter.GetBytes(thisCampBase.id.num_)
         Array.Resize(CampArr, CampArr.Length + 4)
         Array.Copy(Buffer, 0, CampArr, Position, 4)
@@ -570,12 +548,7 @@ Public Class CreateByteArray
         Dim TmpArray43(2) As Byte
         Dim TmpArray44(2) As Byte
         Dim TmpArray5(4) As Byte
-        Dim TmpArray51(4) As Byte
-        Dim TmpArray52(2) As Byte
-        Dim TmpArray53(2) As Byte
-        Dim TmpArray54(2) As Byte
         Dim TmpArray55(4) As Byte
-        Dim TmpArray551(4) As Byte
         Dim TmpArray56(2) As Byte
         Dim TmpArray57(4) As Byte
         Dim TmpArray571(4) As Byte
@@ -936,8 +909,6 @@ Public Class CreateByteArray
         Array.Copy(TmpArray474, 0, Buffer, Position, 2)
         Position = Position + 2
 
-        Dim Pad1(2) As Byte
-
         Dim TmpArray49(4) As Byte
         Dim TmpArray491(4) As Byte
         Dim TmpArray492(4) As Byte
@@ -1069,7 +1040,6 @@ Public Class CreateByteArray
     'airunit.pilot_losses
     'airunit.squadron_patch
     Public Function Squadron(ByVal thisSquadron As Squadron, ByVal Version As Integer, ByVal Export As Boolean) As Byte()
-        Dim mycamplib As New CampLib
         Dim Buffer() As Byte = AirUnit(thisSquadron, Version)
         Dim Position As Integer = Buffer.Length
         Dim TmpArray4(4) As Byte
@@ -1077,23 +1047,13 @@ Public Class CreateByteArray
         Dim TmpArray42(4) As Byte
         Dim TmpArray43(4) As Byte
         Dim TmpArray44(2) As Byte
-        Dim TmpArray45(2) As Byte
-        Dim TmpArray46(2) As Byte
-        Dim TmpArray47(2) As Byte
         Dim TmpArray471(2) As Byte
         Dim TmpArray472(2) As Byte
         Dim TmpArray473(2) As Byte
         Dim TmpArray474(4) As Byte
-        Dim Pad(16) As Byte
-        Dim TmpArray5(4) As Byte
-        Dim TmpArray51(4) As Byte
         Dim TmpArray52(2) As Byte
         Dim TmpArray53(2) As Byte
         Dim TmpArray54(2) As Byte
-        Dim TmpArray55(2) As Byte
-        Dim TmpArray56(2) As Byte
-        Dim TmpArray57(2) As Byte
-        Dim TmpArray58(2) As Byte
         Dim TmpArray59(4) As Byte
         Dim NameTable(80) As Byte
 
@@ -1318,16 +1278,6 @@ Public Class CreateByteArray
         Dim TmpArray476(4) As Byte
         Dim TmpArray477(4) As Byte
         Dim TmpArray478(2) As Byte
-        Dim TmpArray479(2) As Byte
-        Dim TmpArray4711(2) As Byte
-        Dim TmpArray4712(2) As Byte
-        Dim TmpArray4713(2) As Byte
-        Dim TmpArray4714(2) As Byte
-        Dim TmpArray4715(2) As Byte
-        Dim TmpArray4716(2) As Byte
-        Dim TmpArray4717(4) As Byte
-        Dim TmpArray4718(4) As Byte
-        Dim TmpArray4719(4) As Byte
         Dim TmpArray4720(2) As Byte
         Dim TmpArray4721(2) As Byte
         Dim TmpArray4722(2) As Byte
@@ -1859,7 +1809,6 @@ Public Class CreateByteArray
         Dim TmpArray41(4) As Byte
         Dim TmpArray42(4) As Byte
         Dim TmpArray47(2) As Byte
-        Dim TmpArray43(4) As Byte
         Dim TmpArray44(4) As Byte
         Dim TmpArray45(4) As Byte
         Dim TmpArray46(4) As Byte
@@ -1873,7 +1822,6 @@ Public Class CreateByteArray
         Dim TmpArray55(4) As Byte
         Dim TmpArray56(4) As Byte
         Dim TmpArray57(2) As Byte
-        Dim TmpArray58(4) As Byte
 
         TmpArray4 = BitConverter.GetBytes(thisFlight.z)
         Array.Resize(Buffer, Buffer.Length + 4)
@@ -2125,10 +2073,6 @@ Public Class CreateByteArray
         Dim TmpArray43(4) As Byte
         Dim TmpArray44(4) As Byte
         Dim TmpArray45(4) As Byte
-        Dim TmpArray47(2) As Byte
-        Dim TmpArray48(2) As Byte
-        Dim TmpArray49(2) As Byte
-        Dim TmpArray410(2) As Byte
 
         TmpArray4 = BitConverter.GetBytes(thisBattalion.last_move)
         Array.Resize(Buffer, Buffer.Length + 4)
@@ -2200,7 +2144,6 @@ Public Class CreateByteArray
         Array.Resize(Buffer, Buffer.Length + 1)
         Buffer(Position) = thisBrigade.elements
         Position = Position + 1
-        Dim Elements As Integer = thisBrigade.elements
         For x As Integer = 0 To thisBrigade.elements - 1
             TmpArray42 = BitConverter.GetBytes(thisBrigade.element(x).num_)
             Array.Resize(Buffer, Buffer.Length + 4)
@@ -2245,36 +2188,13 @@ Public Class CreateByteArray
     Public Function Team(ByVal TeamTable() As Team, ByVal Version As Integer, ByVal AirTaskMan() As AirTaskingManager, ByVal GroundTaskMan() As GroundTaskingManager, ByVal NavalTaskMan() As NavalTaskingManager) As Byte()
         Dim RetBuffer() As Byte = {}
         Dim Position As Integer = 0
-        Dim Pad(2) As Byte
         Dim Buffer() As Byte = System.BitConverter.GetBytes(CType(TeamTable.Length, Short))
         Array.Resize(RetBuffer, RetBuffer.Length + Buffer.Length)
         Array.Copy(Buffer, 0, RetBuffer, Position, Buffer.Length)
         Position = Position + Buffer.Length
 
-        Dim AircraftBuffer(4) As Byte
-        Dim Temp_Flags(4) As Byte
-        Dim ZeroShorts(2) As Byte
         Dim Buffer2(2) As Byte
-        Dim Buffer21(2) As Byte
-        Dim Buffer22(2) As Byte
-        Dim Buffer5(2) As Byte
-        Dim Buffer51(2) As Byte
-        Dim Buffer52(2) As Byte
-        Dim Buffer53(2) As Byte
-        Dim AwardBuffer(4) As Byte
-        Dim Temp_Flags2(4) As Byte
-        Dim Pad3(2) As Byte
-        Dim TmpArray68(2) As Byte
-        Dim TmpArray69(2) As Byte
-        Dim TmpArray70(2) As Byte
-        Dim TmpArray71(2) As Byte
-        Dim TmpArray72(2) As Byte
         Dim Buffer7(4) As Byte
-        Dim TmpArray81(4) As Byte
-
-        Dim Buffer8(2) As Byte
-        Dim Buffer9(20) As Byte
-        Dim Buffer10(200) As Byte
 
         For x As Integer = 0 To TeamTable.Length - 1
             'NOTE: Team's CampaignBase only consists of creator/num nothing further.
@@ -2548,11 +2468,6 @@ Public Class CreateByteArray
                 End If
 
                 Dim TmpArray95(4) As Byte
-                Dim TmpArray96(4) As Byte
-                Dim TmpArray97(4) As Byte
-                Dim TmpArray98(4) As Byte
-                Dim TmpArray99(4) As Byte
-                Dim TmpArray910(4) As Byte
 
                 TmpArray91 = BitConverter.GetBytes(TeamTable(x).defensiveAirAction.actionStartTime)
                 Array.Resize(RetBuffer, RetBuffer.Length + 4)
@@ -2910,8 +2825,6 @@ Public Class CreateByteArray
     Public Function PoliticalFile(ByVal Political() As F4Structs.PrimaryObjective, ByVal Teams As Byte) As Byte()
         Dim PolArr(0) As Byte
         Dim Position As Integer = 0
-        Dim Pad(2) As Byte
-        Dim TmpTotalMask(4) As Byte
         Dim Buffer3(2) As Byte
         Dim Buffer4(4) As Byte
         Dim TotalMask As Byte
@@ -2994,7 +2907,6 @@ Public Class CreateByteArray
         Dim PilotArr() As Byte = Nothing
         Dim Buffer() As Byte
         Dim Counter As Integer
-        Dim TmpArray(2) As Byte
         Buffer = BitConverter.GetBytes(PilotsTable.Length)
         Array.Resize(PilotArr, 2)
         Array.Copy(Buffer, 0, PilotArr, 0, 2)
@@ -3020,7 +2932,6 @@ Public Class CreateByteArray
         Dim CallsignArr() As Byte = Nothing
         Dim Buffer() As Byte
         Dim Counter As Integer
-        Dim TmpArray(2) As Byte
         Buffer = BitConverter.GetBytes(CallsignTable.Length)
         Array.Resize(CallsignArr, 2)
         Array.Copy(Buffer, 0, CallsignArr, 0, 2)
@@ -3044,7 +2955,6 @@ Public Class CreateByteArray
     Public Function Persistance(ByVal PstTable() As F4Structs.PersistantObject, ByVal Version As Integer) As Byte()
         Dim PSTArr() As Byte = {}
         Dim Position As Integer = 0
-        Dim Pad(2) As Byte
         Dim Buffer3(4) As Byte
         Dim Buffer2(2) As Byte
         Buffer3 = BitConverter.GetBytes(PstTable.Length)
@@ -3054,8 +2964,6 @@ Public Class CreateByteArray
 
         Dim TmpArray4(4) As Byte
         Dim TmpArray41(4) As Byte
-        Dim TmpArray42(4) As Byte
-        Dim TmpArray43(4) As Byte
         For x As Integer = 0 To PstTable.Length - 1
             TmpArray4 = BitConverter.GetBytes(PstTable(x).x)
             Array.Resize(PSTArr, PSTArr.Length + 4)

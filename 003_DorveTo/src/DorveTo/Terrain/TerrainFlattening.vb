@@ -125,16 +125,11 @@ Public Class TerrainFlattening
     ''' </summary>
     Public Function WriteElevationFlat(ByVal fName As String, ByVal FlatData() As Flattening, ByVal FileVer As Short) As Boolean
 
-        Dim OverallBuffer() As Byte
         Dim TempBuffer(0) As Byte
 
         Dim Success As Boolean
 
         Dim Offset As Integer
-
-        Dim Data(2) As Byte
-        Dim Footer(2) As Byte
-        Dim numFooterLines As Short
 
         Success = False
 
@@ -182,15 +177,11 @@ Public Class TerrainFlattening
         Dim FlatBuffer(0) As Byte
         Dim fOffset As Integer
 
-        Dim nums(2) As Byte
         Dim Name(80) As Byte
         Dim numLocData(4) As Byte
         Dim numSoft1Data() As Byte
-        Dim Soft1N1(4) As Byte, Soft1N2(4) As Byte
         Dim numSoft2Data() As Byte
-        Dim Soft2N1(4) As Byte, Soft2N2(4) As Byte
         Dim numSoft3Data() As Byte
-        Dim Soft3N1(4) As Byte, Soft3N2(4) As Byte
         fOffset = 0
 
         Dim TempElev(), TempCamp() As Byte
