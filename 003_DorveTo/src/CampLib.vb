@@ -1868,7 +1868,7 @@ Public Class CampLib
         ' is cut, then the ends are trimmed. Example: "Alpha  " followed by NULs and leftover
         ' characters becomes "Alpha".
         Dim tmpname As String = uName
-        Dim champ As Integer
+        Dim nulIndex As Integer
         Dim FName As String
 
         ' In VB an empty string compares equal to Nothing, so both Nothing and "" return Nothing,
@@ -1878,11 +1878,11 @@ Public Class CampLib
             Return FName
         End If
 
-        champ = uName.IndexOf(Chr(0)) 'found, trim at this point
-        If champ <> -1 Then
-            ' champ is the 0-based index of the NUL and Mid is 1-based, so this keeps exactly the
-            ' champ characters in front of it. A NUL in first place gives "".
-            tmpname = Mid(uName, 1, champ)
+        nulIndex = uName.IndexOf(Chr(0)) 'found, trim at this point
+        If nulIndex <> -1 Then
+            ' nulIndex is the 0-based index of the NUL and Mid is 1-based, so this keeps exactly the
+            ' nulIndex characters in front of it. A NUL in first place gives "".
+            tmpname = Mid(uName, 1, nulIndex)
             uName = tmpname
         End If
         FName = Trim(tmpname)

@@ -2023,25 +2023,25 @@ Public Class CreateByteArray
     'groundunit.orders+.padding
     'groundunit.division
     'groundunit.aobj.num_+.creator_
-    Private Function GroundUnit(ByVal thisGoundUnit As GroundUnit, ByVal Version As Integer) As Byte()
-        Dim Buffer() As Byte = Unit(thisGoundUnit, Version)
+    Private Function GroundUnit(ByVal thisGroundUnit As GroundUnit, ByVal Version As Integer) As Byte()
+        Dim Buffer() As Byte = Unit(thisGroundUnit, Version)
         Dim Position As Integer = Buffer.Length
         Dim TmpArray47(2) As Byte
         Dim TmpArray41(4) As Byte
         Dim TmpArray42(4) As Byte
         Array.Resize(Buffer, Buffer.Length + 1)
-        Buffer(Position) = thisGoundUnit.orders
+        Buffer(Position) = thisGroundUnit.orders
         Position = Position + 1
 
-        TmpArray47 = BitConverter.GetBytes(thisGoundUnit.division)
+        TmpArray47 = BitConverter.GetBytes(thisGroundUnit.division)
         Array.Resize(Buffer, Buffer.Length + 2)
         Array.Copy(TmpArray47, 0, Buffer, Position, 2)
         Position = Position + 2
-        TmpArray41 = BitConverter.GetBytes(thisGoundUnit.aobj.num_)
+        TmpArray41 = BitConverter.GetBytes(thisGroundUnit.aobj.num_)
         Array.Resize(Buffer, Buffer.Length + 4)
         Array.Copy(TmpArray41, 0, Buffer, Position, 4)
         Position = Position + 4
-        TmpArray42 = BitConverter.GetBytes(thisGoundUnit.aobj.creator_)
+        TmpArray42 = BitConverter.GetBytes(thisGroundUnit.aobj.creator_)
         Array.Resize(Buffer, Buffer.Length + 4)
         Array.Copy(TmpArray42, 0, Buffer, Position, 4)
         Position = Position + 4
@@ -2531,7 +2531,7 @@ Public Class CreateByteArray
                 Array.Resize(RetBuffer, RetBuffer.Length + 3)
                 Position = Position + 3
             End If
-            Dim AirTaskBuffer() As Byte = AirTaskingMananger(AirTaskMan(x), Version)
+            Dim AirTaskBuffer() As Byte = AirTaskingManager(AirTaskMan(x), Version)
             Array.Resize(RetBuffer, RetBuffer.Length + AirTaskBuffer.Length)
             Array.Copy(AirTaskBuffer, 0, RetBuffer, Position, AirTaskBuffer.Length)
             Position = Position + AirTaskBuffer.Length
@@ -2608,7 +2608,7 @@ Public Class CreateByteArray
     'missionrequest.roe_check+.delayed+.start_block+.final_block
     'missionrequest.slots(3)
     'missionrequest.min_to+.max_to+.padding*3
-    Private Function AirTaskingMananger(ByVal ThisAirTaskManager As AirTaskingManager, ByVal Version As Integer) As Byte()
+    Private Function AirTaskingManager(ByVal ThisAirTaskManager As AirTaskingManager, ByVal Version As Integer) As Byte()
         Dim ReturnArr() As Byte = CampaignManager(ThisAirTaskManager)
         Dim Position As Integer = ReturnArr.Length
         Dim Buffer5() As Byte
@@ -2802,10 +2802,10 @@ Public Class CreateByteArray
     Private Function GroundTaskingManager(ByVal ThisGroundTaskManager As GroundTaskingManager) As Byte()
         Dim ReturnArr() As Byte = CampaignManager(ThisGroundTaskManager)
         Dim Position As Integer = ReturnArr.Length
-        Dim templags() As Byte
-        templags = BitConverter.GetBytes(ThisGroundTaskManager.flags)
+        Dim tempFlags() As Byte
+        tempFlags = BitConverter.GetBytes(ThisGroundTaskManager.flags)
         Array.Resize(ReturnArr, ReturnArr.Length + 2)
-        Array.Copy(templags, 0, ReturnArr, Position, 2)
+        Array.Copy(tempFlags, 0, ReturnArr, Position, 2)
         Position = Position + 2
         Return ReturnArr
 
@@ -2814,10 +2814,10 @@ Public Class CreateByteArray
     Private Function NavalTaskingManager(ByVal ThisNavalTaskingManager As NavalTaskingManager) As Byte()
         Dim ReturnArr() As Byte = CampaignManager(ThisNavalTaskingManager)
         Dim Position As Integer = ReturnArr.Length
-        Dim templags() As Byte
-        templags = BitConverter.GetBytes(ThisNavalTaskingManager.flags)
+        Dim tempFlags() As Byte
+        tempFlags = BitConverter.GetBytes(ThisNavalTaskingManager.flags)
         Array.Resize(ReturnArr, ReturnArr.Length + 2)
-        Array.Copy(templags, 0, ReturnArr, Position, 2)
+        Array.Copy(tempFlags, 0, ReturnArr, Position, 2)
         Position = Position + 2
         Return ReturnArr
     End Function
