@@ -1963,7 +1963,6 @@ Public Class CampLib
             Case Else
                 aString = Action
         End Select
-        aString = aString
         Return aString
     End Function
 
@@ -2230,7 +2229,6 @@ Public Class CampLib
             Case Else
                 iAction = -1
         End Select
-        iAction = iAction
         Return iAction
     End Function
 
@@ -2540,13 +2538,6 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
-        Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((frac - M) * 60))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
-
         Return iDay
 
     End Function 'GetTimeText
@@ -2573,12 +2564,7 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
-        Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((frac - M) * 60))
         Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
 
         Return sHour
 
@@ -2608,10 +2594,7 @@ Public Class CampLib
 
         Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
-        Dim sHour As String = Format(iHour, "00")
         Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
 
         Return sMin
 
@@ -2638,11 +2621,7 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (intTime Mod CampaignHours) / 60000
-        Dim M As Integer = CInt(Fix(frac))
         Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
         Dim sSec As String = Format(S, "00")
 
         Return sSec
@@ -2669,14 +2648,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (intTime Mod CampaignHours) / 60000
-        Dim M As Integer = CInt(Fix(frac))
         Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim Msec As Integer = CInt(Math.Round((newFrac - S) * 1000, 0))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
         Dim sMSec As String = Format(Msec, "000")
 
         Return sMSec
@@ -2867,7 +2841,6 @@ Public Class CampLib
             Case Else
                 string2 = ""
         End Select
-        string2 = string2
         Return string2
     End Function
 
@@ -2914,7 +2887,6 @@ Public Class CampLib
             Case Else
                 string2 = -1
         End Select
-        string2 = string2
 
         Return string2
     End Function
@@ -3515,7 +3487,6 @@ Public Class CampLib
     Public Function GetBearingFeet(ByVal BeginN As Single, ByVal BeginE As Single, ByVal EndN As Single, ByVal EndE As Single)
         Dim degrees As Single
         Dim rad2deg As Single = 180 / Math.PI
-        Dim deg2rad As Single = Math.PI / 180
         Dim DistX As Double
         Dim DistY As Double
 
