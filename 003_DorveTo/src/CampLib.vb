@@ -18,18 +18,11 @@ Public Class CampLib
     Public TOD_NIGHT As Integer = 1
     Public TOD_DAWNDUSK As Integer = 2
     Public TOD_DAY As Integer = 3
-    ''' <summary>
-    ''' &amp;HFFFFFFFFL is 4,294,967,295, equal to UInt32.MaxValue, the top of the range the UInt32
-    ''' time arguments accept.
-    ''' </summary>
     Public INFINITE_TIME As Long = &HFFFFFFFFL
     Public VEHICLES_PER_UNIT As Integer = 16
     Public FEATURES_PER_OBJ As Integer = 32
     Public MAXIMUM_ROLES As Integer = 16
     Public MAXIMUM_OBJTYPES As Integer = 32
-    ''' <summary>
-    ''' &amp;H258 is 600.
-    ''' </summary>
     Public MAXIMUM_WEAPTYPES As Integer = &H258
     Public MAXIMUM_WEAPTYPES_NEW As Integer = 1000
     Public MAX_UNIT_CHILDREN As Integer = 5
@@ -39,25 +32,15 @@ Public Class CampLib
     Public MAX_NUMBER_OF_OBJECTIVES As Integer = 8000  'for F4
     Public MAX_NUMBER_OF_UNITS As Integer = 4000       'for F4
     Public MAX_NUMBER_OF_VOLITILE_UNITS As Integer = 16000 'for F4
-    ''' <summary>
-    ''' 8,000 + 4,000 + 16,000 = 28,000. Instance field initializers run in declaration order, so
-    ''' this line must stay below the three fields it adds; moved above them, it would read zeros.
-    ''' </summary>
     Public MAX_CAMP_ENTITIES As Integer = MAX_NUMBER_OF_OBJECTIVES + MAX_NUMBER_OF_UNITS + MAX_NUMBER_OF_VOLITILE_UNITS
     Public MONOMODE_OFF As Integer = 0
     Public MONOMODE_TEXT As Integer = 1
     Public MONOMODE_MAP As Integer = 2
     Public HARDPOINT_MAX As Integer = 16
     Public MAX_WEAPONS_IN_LIST As Integer = 64
-    ''' <summary>
-    ''' 57.29578 is 180 / π and 0.01745329 is π / 180, so RTD * DTR is about 1.
-    ''' </summary>
     Public RTD As Single = 57.29578F
     Public DTR As Single = 0.01745329F
     Public VIS_RANGE As Single = 50000.0F
-    ''' <summary>
-    ''' &amp;H7FFF is 32,767, held here as a Single.
-    ''' </summary>
     Public BIGGEST_RANDOM_NUMBER As Single = &H7FFF
     Public BOLTZ As Single = 0.0000000000000000000000138!
 
@@ -71,10 +54,6 @@ Public Class CampLib
     Public FT_TO_NM As Single = 0.0001646F
     Public FT_TO_KM As Single = 0.0003048F
     Public NM_TO_FT As Single = 6076.211F
-    ''' <summary>
-    ''' Copies FEET_PER_KM when the instance is built, so FEET_PER_KM must be declared first. A
-    ''' later change to FEET_PER_KM on an instance is not followed here.
-    ''' </summary>
     Public KM_TO_FT As Single = FEET_PER_KM
     Public NM_TO_KM As Single = 1.8522474F
     Public KM_TO_NM As Single = 0.5398847F
@@ -89,18 +68,11 @@ Public Class CampLib
     Public AASLK As Single = 661.48F
 
     Public GRAVITY As Single = 32.177F
-    ''' <summary>
-    ''' 0.592474 * 1.687836 is about 1.000003, so the two knot factors invert each other.
-    ''' </summary>
     Public FTPSEC_TO_KNOTS As Single = 0.592474F
     Public KNOTS_TO_FTPSEC As Single = 1.687836F
 
     'UNIT CONVERSION CONSTANTS
     Public MILS_TO_DEGREES As Single = 0.057296F
-    ''' <summary>
-    ''' 17.45 is about 1,000 * DTR and 0.057296 is about RTD / 1,000, so the milliradian pairs
-    ''' follow from the degree and radian pair.
-    ''' </summary>
     Public DTMR As Single = 17.45F
     Public MRTD As Single = 0.057296F
     Public RTMR As Single = 1000.0F
@@ -112,17 +84,9 @@ Public Class CampLib
     Public MINUTE_PER_NM As Single = 0.9982F
     Public FT_PER_MINUTE As Single = 6087.0312F
     Public MINUTE_PER_FT As Single = 0.000164283F
-    ''' <summary>
-    ''' 6,087.0312 * 60 = 365,221.87 feet per degree. This is computed at construction, so
-    ''' FT_PER_MINUTE must stay declared above it.
-    ''' </summary>
     Public FT_PER_DEGREE As Single = FT_PER_MINUTE * 60.0F
     Public DEG_TO_MIN As Single = 60.0F
     Public MIN_TO_DEG As Single = 0.01666666F
-    ''' <summary>
-    ''' Copies DEG_TO_MIN, and the next line MIN_TO_DEG, at construction. The same 60 and about 1/60
-    ''' serve both degrees to minutes and minutes to seconds.
-    ''' </summary>
     Public MIN_TO_SEC As Single = DEG_TO_MIN
     Public SEC_TO_MIN As Single = MIN_TO_DEG
     Public DEG_TO_SEC As Single = 3600.0F
@@ -1871,8 +1835,6 @@ Public Class CampLib
         Dim nulIndex As Integer
         Dim FName As String
 
-        ' In VB an empty string compares equal to Nothing, so both Nothing and "" return Nothing,
-        ' not an empty string.
         If uName = Nothing Then
             FName = Nothing
             Return FName
@@ -2346,7 +2308,7 @@ Public Class CampLib
         Return timeText
 
 
-    End Function 'GetTime
+    End Function 'GetTimeDayNoSec
 
     ''' <summary>
     ''' Writes "d, hh:mm:ss:mmm"; for example, 1,500 ms prints as "1, 00:00:01:500". TimeToInteger
@@ -2410,7 +2372,7 @@ Public Class CampLib
         Return timeText
 
 
-    End Function 'GetTime
+    End Function 'GetTimeDaySolderaSec
     ''' <summary>
     ''' Writes only the time of day, "hh:mm:ss". The day count is computed but not written, so
     ''' 97,650,000 and 11,250,000 both give "03:07:30".
@@ -2513,7 +2475,7 @@ Public Class CampLib
         Return timeText
 
 
-    End Function 'GetTime
+    End Function 'GetTimeNoHour
 
 
     'Get Days from time
@@ -2540,7 +2502,7 @@ Public Class CampLib
 
         Return iDay
 
-    End Function 'GetTimeText
+    End Function 'GetDay
 
     ''' <summary>
     ''' Returns the hour of the day as two digits, "00" to "23".
@@ -2568,7 +2530,7 @@ Public Class CampLib
 
         Return sHour
 
-    End Function 'GetTimeText
+    End Function 'GetHour
 
     ''' <summary>
     ''' Returns the minute of the hour as two digits; the hour loop does not reach the result.
@@ -2598,7 +2560,7 @@ Public Class CampLib
 
         Return sMin
 
-    End Function 'GetTimeText
+    End Function 'GetMin
 
     ''' <summary>
     ''' Returns the seconds of the minute as two digits, truncated rather than rounded.
@@ -3456,7 +3418,6 @@ Public Class CampLib
         temp = EndY - BeginY
         DistY = Math.Abs(temp)
 
-        ' ^ works in Double, so squaring a large difference does not overflow Integer.
         dist = Math.Sqrt(DistX ^ 2 + DistY ^ 2)
         Return dist
     End Function
@@ -3546,10 +3507,6 @@ Public Class CampLib
 
 #Region "Structures"
 
-    ''' <summary>
-    ''' Value type: assigning or passing it copies all three Doubles, and a new one starts at (0, 0,
-    ''' 0).
-    ''' </summary>
     Public Structure Dvector3
         Dim x As Double
         Dim y As Double
