@@ -1836,8 +1836,7 @@ Public Class CampLib
         Dim FName As String
 
         If uName = Nothing Then
-            FName = Nothing
-            Return FName
+            Return Nothing
         End If
 
         nulIndex = uName.IndexOf(Chr(0)) 'found, trim at this point
@@ -2248,8 +2247,7 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = iDay & ", " & sHour & ":" & sMin & ":" & sSec
-        Return timeText
+        Return iDay & ", " & sHour & ":" & sMin & ":" & sSec
 
 
     End Function 'GetTimeDay
@@ -2304,8 +2302,7 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = iDay & ", " & sHour & ":" & sMin
-        Return timeText
+        Return iDay & ", " & sHour & ":" & sMin
 
 
     End Function 'GetTimeDayNoSec
@@ -2368,8 +2365,7 @@ Public Class CampLib
             sMSec = MS
         End If
 
-        Dim timeText As String = iDay & ", " & sHour & ":" & sMin & ":" & sSec & ":" & sMSec
-        Return timeText
+        Return iDay & ", " & sHour & ":" & sMin & ":" & sSec & ":" & sMSec
 
 
     End Function 'GetTimeDaySolderaSec
@@ -2419,8 +2415,7 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = sHour & ":" & sMin & ":" & sSec
-        Return timeText
+        Return sHour & ":" & sMin & ":" & sSec
 
 
     End Function 'GetTime
@@ -2471,8 +2466,7 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = sMin & ":" & sSec
-        Return timeText
+        Return sMin & ":" & sSec
 
 
     End Function 'GetTimeNoHour
@@ -2526,9 +2520,7 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim sHour As String = Format(iHour, "00")
-
-        Return sHour
+        Return Format(iHour, "00")
 
     End Function 'GetHour
 
@@ -2556,9 +2548,7 @@ Public Class CampLib
 
         Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim sMin As String = Format(M, "00")
-
-        Return sMin
+        Return Format(M, "00")
 
     End Function 'GetMin
 
@@ -2584,9 +2574,7 @@ Public Class CampLib
         End While
 
         Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
-        Dim sSec As String = Format(S, "00")
-
-        Return sSec
+        Return Format(S, "00")
     End Function
 
     ''' <summary>
@@ -2613,9 +2601,7 @@ Public Class CampLib
         Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim Msec As Integer = CInt(Math.Round((newFrac - S) * 1000, 0))
-        Dim sMSec As String = Format(Msec, "000")
-
-        Return sMSec
+        Return Format(Msec, "000")
     End Function
 
     ''' <summary>
@@ -2736,8 +2722,7 @@ Public Class CampLib
         Dim uHour As UInteger = Hour * CampaignHours
         Dim uMin As UInteger = Min * CampaignMinutes
         Dim uSec As UInteger = Sec * CampaignSeconds
-        Dim SolderaSec As UInteger = uDay + uHour + uMin + uSec
-        Return SolderaSec
+        Return uDay + uHour + uMin + uSec
     End Function
     ''This does reflect the milisecond value changes that the game makes
     Public Function TimesToInteger(ByVal Day As String, ByVal Hour As String, ByVal Min As String, ByVal Sec As String, ByVal Milsec As String) As UInteger
@@ -3411,15 +3396,13 @@ Public Class CampLib
         Dim temp As Integer
         Dim DistX As Integer
         Dim DistY As Integer
-        Dim dist As Double
 
         temp = EndX - BeginX
         DistX = Math.Abs(temp)
         temp = EndY - BeginY
         DistY = Math.Abs(temp)
 
-        dist = Math.Sqrt(DistX ^ 2 + DistY ^ 2)
-        Return dist
+        Return Math.Sqrt(DistX ^ 2 + DistY ^ 2)
     End Function
 
     ''' <summary>
@@ -3429,15 +3412,13 @@ Public Class CampLib
         Dim temp As Single
         Dim DistX As Single
         Dim DistY As Single
-        Dim dist As Single
 
         temp = EndX - BeginX
         DistX = Math.Abs(temp)
         temp = EndY - BeginY
         DistY = Math.Abs(temp)
 
-        dist = Math.Sqrt(DistX ^ 2 + DistY ^ 2)
-        Return dist
+        Return Math.Sqrt(DistX ^ 2 + DistY ^ 2)
     End Function
     ''' <summary>
     ''' Compass bearing in degrees from Begin to End, with N and E as north and east offsets: 0 is

@@ -25,12 +25,10 @@ Public Class ObdFile
     Protected Sub Decode(ByVal bytes() As Byte, ByVal version As Integer, ByVal numObjectiveDeltas As Short)
         ReDim Me.deltas(numObjectiveDeltas - 1)
         Dim offset As Integer = 0
-        Dim delta As ObjectiveDeltas
         ' offset is never advanced here, so each record starts wherever the ObjectiveDeltas
         ' constructor left it.
         For index As Integer = 0 To numObjectiveDeltas - 1
-            delta = New ObjectiveDeltas(bytes, offset, version)
-            Me.deltas(index) = delta
+            Me.deltas(index) = New ObjectiveDeltas(bytes, offset, version)
         Next index
     End Sub
 
