@@ -197,8 +197,6 @@ Public Class TerrainFlattening
         Dim NameLen As Integer = 80
         If FileVer <= 3 Then NameLen = 40
         ReDim Preserve Name(NameLen - 1)
-        ' Each "+ n" on Length adds n+1 elements, because ReDim takes an upper bound. For example,
-        ' length 2 becomes upper bound 81, which is length 82, giving 80 new bytes.
         ReDim Preserve FlatBuffer(FlatBuffer.Length + NameLen - 1)
         Array.Copy(Name, 0, FlatBuffer, fOffset, NameLen) : fOffset += NameLen
 
