@@ -2750,45 +2750,45 @@ Public Class CampLib
     Public Function FormationString(ByVal Formation As Integer) As String
         ' Codes 0 to 14 have names. -1 and any unlisted code give "", and FormationInteger maps ""
         ' back to -1.
-        Dim string2 As String
+        Dim formationName As String
 
         Select Case Formation
             Case -1
-                string2 = ""
+                formationName = ""
             Case 0
-                string2 = "Spread"
+                formationName = "Spread"
             Case 1
-                string2 = "Wedge"
+                formationName = "Wedge"
             Case 2
-                string2 = "Trail"
+                formationName = "Trail"
             Case 3
-                string2 = "Ladder"
+                formationName = "Ladder"
             Case 4
-                string2 = "Stack"
+                formationName = "Stack"
             Case 5
-                string2 = "ResCell"
+                formationName = "ResCell"
             Case 6
-                string2 = "Box"
+                formationName = "Box"
             Case 7
-                string2 = "Arrowhead"
+                formationName = "Arrowhead"
             Case 8
-                string2 = "Fluid"
+                formationName = "Fluid"
             Case 9
-                string2 = "Vic"
+                formationName = "Vic"
             Case 10
-                string2 = "EchelonRight"
+                formationName = "EchelonRight"
             Case 11
-                string2 = "Finger 4"
+                formationName = "Finger 4"
             Case 12
-                string2 = "LineAbreast"
+                formationName = "LineAbreast"
             Case 13
-                string2 = "EchelonLeft"
+                formationName = "EchelonLeft"
             Case 14
-                string2 = "Diamond"
+                formationName = "Diamond"
             Case Else
-                string2 = ""
+                formationName = ""
         End Select
-        Return string2
+        Return formationName
     End Function
 
     ''' <summary>
@@ -2796,91 +2796,91 @@ Public Class CampLib
     ''' -1.
     ''' </summary>
     Public Function FormationInteger(ByVal Formation As String) As Integer
-        Dim string2 As Integer
+        Dim formationCode As Integer
 
         Select Case Formation
             Case ""
-                string2 = -1
+                formationCode = -1
             Case "Spread"
-                string2 = 0
+                formationCode = 0
             Case "Wedge"
-                string2 = 1
+                formationCode = 1
             Case "Trail"
-                string2 = 2
+                formationCode = 2
             Case "Ladder"
-                string2 = 3
+                formationCode = 3
             Case "Stack"
-                string2 = 4
+                formationCode = 4
             Case "ResCell"
-                string2 = 5
+                formationCode = 5
             Case "Box"
-                string2 = 6
+                formationCode = 6
             Case "Arrowhead"
-                string2 = 7
+                formationCode = 7
             Case "Fluid"
-                string2 = 8
+                formationCode = 8
             Case "Vic"
-                string2 = 9
+                formationCode = 9
             Case "EchelonRight"
-                string2 = 10
+                formationCode = 10
             Case "Finger 4"
-                string2 = 11
+                formationCode = 11
             Case "LineAbreast"
-                string2 = 12
+                formationCode = 12
             Case "EchelonLeft"
-                string2 = 13
+                formationCode = 13
             Case "Diamond"
-                string2 = 14
+                formationCode = 14
             Case Else
-                string2 = -1
+                formationCode = -1
         End Select
 
-        Return string2
+        Return formationCode
     End Function
 
     Public Function GroundFormationString(ByVal Formation As Integer) As String
         ' Code 2 has no name and gives "", as do all unlisted codes.
-        Dim string2 As String = ""
+        Dim formationName As String = ""
 
         Select Case Formation
             Case 0
-                string2 = "DISPERSED"
+                formationName = "DISPERSED"
             Case 1
-                string2 = "COLUMN"
+                formationName = "COLUMN"
             Case 3
-                string2 = "OVERWATCH"
+                formationName = "OVERWATCH"
             Case 4
-                string2 = "WEDGE"
+                formationName = "WEDGE"
             Case 5
-                string2 = "ECHELON"
+                formationName = "ECHELON"
             Case 6
-                string2 = "LINE"
+                formationName = "LINE"
         End Select
-        Return string2
+        Return formationName
     End Function
     ''' <summary>
     ''' Declared As String, so the code is returned as text and unknown names give "-1", not the
     ''' number -1.
     ''' </summary>
     Public Function GroundFormationInteger(ByVal Formation As String) As String
-        Dim string2 As Integer = -1
+        Dim formationCode As Integer = -1
 
         Select Case Formation
             Case "DISPERSED"
-                string2 = 0
+                formationCode = 0
             Case "COLUMN"
-                string2 = 1
+                formationCode = 1
             Case "OVERWATCH"
-                string2 = 3
+                formationCode = 3
             Case "WEDGE"
-                string2 = 4
+                formationCode = 4
             Case "ECHELON"
-                string2 = 5
+                formationCode = 5
             Case "LINE"
-                string2 = 6
+                formationCode = 6
         End Select
 
-        Return string2
+        Return formationCode
     End Function
 
     Public Function SpacingString(ByVal Spacing As Integer) As String
