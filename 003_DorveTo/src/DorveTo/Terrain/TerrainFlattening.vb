@@ -21,8 +21,6 @@ Public Class TerrainFlattening
         End Set
     End Property
 
-    Private ElevationRows As Integer
-
     ''' <summary>
     ''' Returns Nothing if the file is missing, cannot be read, or is one byte or shorter. FileVer
     ''' is set from the file's first two bytes even when there are no flats.
