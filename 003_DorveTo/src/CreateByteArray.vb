@@ -1,7 +1,6 @@
 Imports System.Text
 
 Public Class CreateByteArray
-    Private RTD As Single = 180 / Math.PI  'Radians to Degrees
     Private DTR As Single = Math.PI / 180  'Degrees to Radians
     Public Const U_FINAL As Integer = &H100000
     Private Position As Integer  'For v1.02
