@@ -18,18 +18,11 @@ Public Class CampLib
     Public TOD_NIGHT As Integer = 1
     Public TOD_DAWNDUSK As Integer = 2
     Public TOD_DAY As Integer = 3
-    ''' <summary>
-    ''' &amp;HFFFFFFFFL is 4,294,967,295, equal to UInt32.MaxValue, the top of the range the UInt32
-    ''' time arguments accept.
-    ''' </summary>
     Public INFINITE_TIME As Long = &HFFFFFFFFL
     Public VEHICLES_PER_UNIT As Integer = 16
     Public FEATURES_PER_OBJ As Integer = 32
     Public MAXIMUM_ROLES As Integer = 16
     Public MAXIMUM_OBJTYPES As Integer = 32
-    ''' <summary>
-    ''' &amp;H258 is 600.
-    ''' </summary>
     Public MAXIMUM_WEAPTYPES As Integer = &H258
     Public MAXIMUM_WEAPTYPES_NEW As Integer = 1000
     Public MAX_UNIT_CHILDREN As Integer = 5
@@ -39,25 +32,15 @@ Public Class CampLib
     Public MAX_NUMBER_OF_OBJECTIVES As Integer = 8000  'for F4
     Public MAX_NUMBER_OF_UNITS As Integer = 4000       'for F4
     Public MAX_NUMBER_OF_VOLITILE_UNITS As Integer = 16000 'for F4
-    ''' <summary>
-    ''' 8,000 + 4,000 + 16,000 = 28,000. Instance field initializers run in declaration order, so
-    ''' this line must stay below the three fields it adds; moved above them, it would read zeros.
-    ''' </summary>
     Public MAX_CAMP_ENTITIES As Integer = MAX_NUMBER_OF_OBJECTIVES + MAX_NUMBER_OF_UNITS + MAX_NUMBER_OF_VOLITILE_UNITS
     Public MONOMODE_OFF As Integer = 0
     Public MONOMODE_TEXT As Integer = 1
     Public MONOMODE_MAP As Integer = 2
     Public HARDPOINT_MAX As Integer = 16
     Public MAX_WEAPONS_IN_LIST As Integer = 64
-    ''' <summary>
-    ''' 57.29578 is 180 / π and 0.01745329 is π / 180, so RTD * DTR is about 1.
-    ''' </summary>
     Public RTD As Single = 57.29578F
     Public DTR As Single = 0.01745329F
     Public VIS_RANGE As Single = 50000.0F
-    ''' <summary>
-    ''' &amp;H7FFF is 32,767, held here as a Single.
-    ''' </summary>
     Public BIGGEST_RANDOM_NUMBER As Single = &H7FFF
     Public BOLTZ As Single = 0.0000000000000000000000138!
 
@@ -71,10 +54,6 @@ Public Class CampLib
     Public FT_TO_NM As Single = 0.0001646F
     Public FT_TO_KM As Single = 0.0003048F
     Public NM_TO_FT As Single = 6076.211F
-    ''' <summary>
-    ''' Copies FEET_PER_KM when the instance is built, so FEET_PER_KM must be declared first. A
-    ''' later change to FEET_PER_KM on an instance is not followed here.
-    ''' </summary>
     Public KM_TO_FT As Single = FEET_PER_KM
     Public NM_TO_KM As Single = 1.8522474F
     Public KM_TO_NM As Single = 0.5398847F
@@ -89,18 +68,11 @@ Public Class CampLib
     Public AASLK As Single = 661.48F
 
     Public GRAVITY As Single = 32.177F
-    ''' <summary>
-    ''' 0.592474 * 1.687836 is about 1.000003, so the two knot factors invert each other.
-    ''' </summary>
     Public FTPSEC_TO_KNOTS As Single = 0.592474F
     Public KNOTS_TO_FTPSEC As Single = 1.687836F
 
     'UNIT CONVERSION CONSTANTS
     Public MILS_TO_DEGREES As Single = 0.057296F
-    ''' <summary>
-    ''' 17.45 is about 1,000 * DTR and 0.057296 is about RTD / 1,000, so the milliradian pairs
-    ''' follow from the degree and radian pair.
-    ''' </summary>
     Public DTMR As Single = 17.45F
     Public MRTD As Single = 0.057296F
     Public RTMR As Single = 1000.0F
@@ -112,17 +84,9 @@ Public Class CampLib
     Public MINUTE_PER_NM As Single = 0.9982F
     Public FT_PER_MINUTE As Single = 6087.0312F
     Public MINUTE_PER_FT As Single = 0.000164283F
-    ''' <summary>
-    ''' 6,087.0312 * 60 = 365,221.87 feet per degree. This is computed at construction, so
-    ''' FT_PER_MINUTE must stay declared above it.
-    ''' </summary>
     Public FT_PER_DEGREE As Single = FT_PER_MINUTE * 60.0F
     Public DEG_TO_MIN As Single = 60.0F
     Public MIN_TO_DEG As Single = 0.01666666F
-    ''' <summary>
-    ''' Copies DEG_TO_MIN, and the next line MIN_TO_DEG, at construction. The same 60 and about 1/60
-    ''' serve both degrees to minutes and minutes to seconds.
-    ''' </summary>
     Public MIN_TO_SEC As Single = DEG_TO_MIN
     Public SEC_TO_MIN As Single = MIN_TO_DEG
     Public DEG_TO_SEC As Single = 3600.0F
@@ -1868,21 +1832,18 @@ Public Class CampLib
         ' is cut, then the ends are trimmed. Example: "Alpha  " followed by NULs and leftover
         ' characters becomes "Alpha".
         Dim tmpname As String = uName
-        Dim champ As Integer
+        Dim nulIndex As Integer
         Dim FName As String
 
-        ' In VB an empty string compares equal to Nothing, so both Nothing and "" return Nothing,
-        ' not an empty string.
         If uName = Nothing Then
-            FName = Nothing
-            Return FName
+            Return Nothing
         End If
 
-        champ = uName.IndexOf(Chr(0)) 'found, trim at this point
-        If champ <> -1 Then
-            ' champ is the 0-based index of the NUL and Mid is 1-based, so this keeps exactly the
-            ' champ characters in front of it. A NUL in first place gives "".
-            tmpname = Mid(uName, 1, champ)
+        nulIndex = uName.IndexOf(Chr(0)) 'found, trim at this point
+        If nulIndex <> -1 Then
+            ' nulIndex is the 0-based index of the NUL and Mid is 1-based, so this keeps exactly the
+            ' nulIndex characters in front of it. A NUL in first place gives "".
+            tmpname = Mid(uName, 1, nulIndex)
             uName = tmpname
         End If
         FName = Trim(tmpname)
@@ -1963,7 +1924,6 @@ Public Class CampLib
             Case Else
                 aString = Action
         End Select
-        aString = aString
         Return aString
     End Function
 
@@ -2230,7 +2190,6 @@ Public Class CampLib
             Case Else
                 iAction = -1
         End Select
-        iAction = iAction
         Return iAction
     End Function
 
@@ -2288,8 +2247,7 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = iDay & ", " & sHour & ":" & sMin & ":" & sSec
-        Return timeText
+        Return iDay & ", " & sHour & ":" & sMin & ":" & sSec
 
 
     End Function 'GetTimeDay
@@ -2344,11 +2302,10 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = iDay & ", " & sHour & ":" & sMin
-        Return timeText
+        Return iDay & ", " & sHour & ":" & sMin
 
 
-    End Function 'GetTime
+    End Function 'GetTimeDayNoSec
 
     ''' <summary>
     ''' Writes "d, hh:mm:ss:mmm"; for example, 1,500 ms prints as "1, 00:00:01:500". TimeToInteger
@@ -2408,11 +2365,10 @@ Public Class CampLib
             sMSec = MS
         End If
 
-        Dim timeText As String = iDay & ", " & sHour & ":" & sMin & ":" & sSec & ":" & sMSec
-        Return timeText
+        Return iDay & ", " & sHour & ":" & sMin & ":" & sSec & ":" & sMSec
 
 
-    End Function 'GetTime
+    End Function 'GetTimeDaySolderaSec
     ''' <summary>
     ''' Writes only the time of day, "hh:mm:ss". The day count is computed but not written, so
     ''' 97,650,000 and 11,250,000 both give "03:07:30".
@@ -2459,8 +2415,7 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = sHour & ":" & sMin & ":" & sSec
-        Return timeText
+        Return sHour & ":" & sMin & ":" & sSec
 
 
     End Function 'GetTime
@@ -2511,11 +2466,10 @@ Public Class CampLib
             sSec = S
         End If
 
-        Dim timeText As String = sMin & ":" & sSec
-        Return timeText
+        Return sMin & ":" & sSec
 
 
-    End Function 'GetTime
+    End Function 'GetTimeNoHour
 
 
     'Get Days from time
@@ -2540,16 +2494,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
-        Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((frac - M) * 60))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
-
         Return iDay
 
-    End Function 'GetTimeText
+    End Function 'GetDay
 
     ''' <summary>
     ''' Returns the hour of the day as two digits, "00" to "23".
@@ -2573,16 +2520,9 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (rec - H) * 60
-        Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((frac - M) * 60))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
+        Return Format(iHour, "00")
 
-        Return sHour
-
-    End Function 'GetTimeText
+    End Function 'GetHour
 
     ''' <summary>
     ''' Returns the minute of the hour as two digits; the hour loop does not reach the result.
@@ -2608,14 +2548,9 @@ Public Class CampLib
 
         Dim frac As Double = (intTime Mod CampaignHours) / 60000
         Dim M As Integer = CInt(Fix(frac))
-        Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
+        Return Format(M, "00")
 
-        Return sMin
-
-    End Function 'GetTimeText
+    End Function 'GetMin
 
     ''' <summary>
     ''' Returns the seconds of the minute as two digits, truncated rather than rounded.
@@ -2638,14 +2573,8 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (intTime Mod CampaignHours) / 60000
-        Dim M As Integer = CInt(Fix(frac))
         Dim S As Integer = CInt(Fix((intTime Mod 60000) / 1000))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
-
-        Return sSec
+        Return Format(S, "00")
     End Function
 
     ''' <summary>
@@ -2669,17 +2598,10 @@ Public Class CampLib
             iDay = iDay + 1
         End While
 
-        Dim frac As Double = (intTime Mod CampaignHours) / 60000
-        Dim M As Integer = CInt(Fix(frac))
         Dim newFrac As Double = (intTime Mod 60000) / 1000
         Dim S As Integer = CInt(Fix(newFrac))
         Dim Msec As Integer = CInt(Math.Round((newFrac - S) * 1000, 0))
-        Dim sHour As String = Format(iHour, "00")
-        Dim sMin As String = Format(M, "00")
-        Dim sSec As String = Format(S, "00")
-        Dim sMSec As String = Format(Msec, "000")
-
-        Return sMSec
+        Return Format(Msec, "000")
     End Function
 
     ''' <summary>
@@ -2800,8 +2722,7 @@ Public Class CampLib
         Dim uHour As UInteger = Hour * CampaignHours
         Dim uMin As UInteger = Min * CampaignMinutes
         Dim uSec As UInteger = Sec * CampaignSeconds
-        Dim SolderaSec As UInteger = uDay + uHour + uMin + uSec
-        Return SolderaSec
+        Return uDay + uHour + uMin + uSec
     End Function
     ''This does reflect the milisecond value changes that the game makes
     Public Function TimesToInteger(ByVal Day As String, ByVal Hour As String, ByVal Min As String, ByVal Sec As String, ByVal Milsec As String) As UInteger
@@ -2829,46 +2750,45 @@ Public Class CampLib
     Public Function FormationString(ByVal Formation As Integer) As String
         ' Codes 0 to 14 have names. -1 and any unlisted code give "", and FormationInteger maps ""
         ' back to -1.
-        Dim string2 As String
+        Dim formationName As String
 
         Select Case Formation
             Case -1
-                string2 = ""
+                formationName = ""
             Case 0
-                string2 = "Spread"
+                formationName = "Spread"
             Case 1
-                string2 = "Wedge"
+                formationName = "Wedge"
             Case 2
-                string2 = "Trail"
+                formationName = "Trail"
             Case 3
-                string2 = "Ladder"
+                formationName = "Ladder"
             Case 4
-                string2 = "Stack"
+                formationName = "Stack"
             Case 5
-                string2 = "ResCell"
+                formationName = "ResCell"
             Case 6
-                string2 = "Box"
+                formationName = "Box"
             Case 7
-                string2 = "Arrowhead"
+                formationName = "Arrowhead"
             Case 8
-                string2 = "Fluid"
+                formationName = "Fluid"
             Case 9
-                string2 = "Vic"
+                formationName = "Vic"
             Case 10
-                string2 = "EchelonRight"
+                formationName = "EchelonRight"
             Case 11
-                string2 = "Finger 4"
+                formationName = "Finger 4"
             Case 12
-                string2 = "LineAbreast"
+                formationName = "LineAbreast"
             Case 13
-                string2 = "EchelonLeft"
+                formationName = "EchelonLeft"
             Case 14
-                string2 = "Diamond"
+                formationName = "Diamond"
             Case Else
-                string2 = ""
+                formationName = ""
         End Select
-        string2 = string2
-        Return string2
+        Return formationName
     End Function
 
     ''' <summary>
@@ -2876,92 +2796,91 @@ Public Class CampLib
     ''' -1.
     ''' </summary>
     Public Function FormationInteger(ByVal Formation As String) As Integer
-        Dim string2 As Integer
+        Dim formationCode As Integer
 
         Select Case Formation
             Case ""
-                string2 = -1
+                formationCode = -1
             Case "Spread"
-                string2 = 0
+                formationCode = 0
             Case "Wedge"
-                string2 = 1
+                formationCode = 1
             Case "Trail"
-                string2 = 2
+                formationCode = 2
             Case "Ladder"
-                string2 = 3
+                formationCode = 3
             Case "Stack"
-                string2 = 4
+                formationCode = 4
             Case "ResCell"
-                string2 = 5
+                formationCode = 5
             Case "Box"
-                string2 = 6
+                formationCode = 6
             Case "Arrowhead"
-                string2 = 7
+                formationCode = 7
             Case "Fluid"
-                string2 = 8
+                formationCode = 8
             Case "Vic"
-                string2 = 9
+                formationCode = 9
             Case "EchelonRight"
-                string2 = 10
+                formationCode = 10
             Case "Finger 4"
-                string2 = 11
+                formationCode = 11
             Case "LineAbreast"
-                string2 = 12
+                formationCode = 12
             Case "EchelonLeft"
-                string2 = 13
+                formationCode = 13
             Case "Diamond"
-                string2 = 14
+                formationCode = 14
             Case Else
-                string2 = -1
+                formationCode = -1
         End Select
-        string2 = string2
 
-        Return string2
+        Return formationCode
     End Function
 
     Public Function GroundFormationString(ByVal Formation As Integer) As String
         ' Code 2 has no name and gives "", as do all unlisted codes.
-        Dim string2 As String = ""
+        Dim formationName As String = ""
 
         Select Case Formation
             Case 0
-                string2 = "DISPERSED"
+                formationName = "DISPERSED"
             Case 1
-                string2 = "COLUMN"
+                formationName = "COLUMN"
             Case 3
-                string2 = "OVERWATCH"
+                formationName = "OVERWATCH"
             Case 4
-                string2 = "WEDGE"
+                formationName = "WEDGE"
             Case 5
-                string2 = "ECHELON"
+                formationName = "ECHELON"
             Case 6
-                string2 = "LINE"
+                formationName = "LINE"
         End Select
-        Return string2
+        Return formationName
     End Function
     ''' <summary>
     ''' Declared As String, so the code is returned as text and unknown names give "-1", not the
     ''' number -1.
     ''' </summary>
     Public Function GroundFormationInteger(ByVal Formation As String) As String
-        Dim string2 As Integer = -1
+        Dim formationCode As Integer = -1
 
         Select Case Formation
             Case "DISPERSED"
-                string2 = 0
+                formationCode = 0
             Case "COLUMN"
-                string2 = 1
+                formationCode = 1
             Case "OVERWATCH"
-                string2 = 3
+                formationCode = 3
             Case "WEDGE"
-                string2 = 4
+                formationCode = 4
             Case "ECHELON"
-                string2 = 5
+                formationCode = 5
             Case "LINE"
-                string2 = 6
+                formationCode = 6
         End Select
 
-        Return string2
+        Return formationCode
     End Function
 
     Public Function SpacingString(ByVal Spacing As Integer) As String
@@ -3477,16 +3396,13 @@ Public Class CampLib
         Dim temp As Integer
         Dim DistX As Integer
         Dim DistY As Integer
-        Dim dist As Double
 
         temp = EndX - BeginX
         DistX = Math.Abs(temp)
         temp = EndY - BeginY
         DistY = Math.Abs(temp)
 
-        ' ^ works in Double, so squaring a large difference does not overflow Integer.
-        dist = Math.Sqrt(DistX ^ 2 + DistY ^ 2)
-        Return dist
+        Return Math.Sqrt(DistX ^ 2 + DistY ^ 2)
     End Function
 
     ''' <summary>
@@ -3496,15 +3412,13 @@ Public Class CampLib
         Dim temp As Single
         Dim DistX As Single
         Dim DistY As Single
-        Dim dist As Single
 
         temp = EndX - BeginX
         DistX = Math.Abs(temp)
         temp = EndY - BeginY
         DistY = Math.Abs(temp)
 
-        dist = Math.Sqrt(DistX ^ 2 + DistY ^ 2)
-        Return dist
+        Return Math.Sqrt(DistX ^ 2 + DistY ^ 2)
     End Function
     ''' <summary>
     ''' Compass bearing in degrees from Begin to End, with N and E as north and east offsets: 0 is
@@ -3515,7 +3429,6 @@ Public Class CampLib
     Public Function GetBearingFeet(ByVal BeginN As Single, ByVal BeginE As Single, ByVal EndN As Single, ByVal EndE As Single)
         Dim degrees As Single
         Dim rad2deg As Single = 180 / Math.PI
-        Dim deg2rad As Single = Math.PI / 180
         Dim DistX As Double
         Dim DistY As Double
 
@@ -3575,10 +3488,6 @@ Public Class CampLib
 
 #Region "Structures"
 
-    ''' <summary>
-    ''' Value type: assigning or passing it copies all three Doubles, and a new one starts at (0, 0,
-    ''' 0).
-    ''' </summary>
     Public Structure Dvector3
         Dim x As Double
         Dim y As Double

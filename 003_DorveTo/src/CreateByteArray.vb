@@ -1,7 +1,6 @@
 Imports System.Text
 
 Public Class CreateByteArray
-    Private RTD As Single = 180 / Math.PI  'Radians to Degrees
     Private DTR As Single = Math.PI / 180  'Degrees to Radians
     Public Const U_FINAL As Integer = &H100000
     Private Position As Integer  'For v1.02
@@ -231,12 +230,6 @@ Public Class CreateByteArray
         Array.Resize(CmpArray, CmpArray.Length + 2)
         Array.Copy(TmpArr, 0, CmpArray, Position, 2)
         Position = Position + 2
-        Dim TmpArray3(2) As Byte
-        Dim TmpArray32(2) As Byte
-        Dim TmpArray321(4) As Byte
-        Dim TmpArray322(4) As Byte
-        Dim TmpArray323(4) As Byte
-        Dim TmpArray324(2) As Byte
         For x As Integer = 0 To CampaignTable(0).NumRecentEventEntries - 1
             TmpArr = System.BitConverter.GetBytes(CampaignTable(0).RecentEventEntries(x).x)
             Array.Resize(CmpArray, CmpArray.Length + 2)
@@ -350,18 +343,10 @@ Public Class CreateByteArray
         End If
 
         Dim TmpArray4(4) As Byte
-        Dim TmpArray41(4) As Byte
-        Dim TmpArray42(4) As Byte
-        Dim TmpArray43(4) As Byte
         Dim TmpArray44(2) As Byte
         Dim TmpArray45(2) As Byte
-        Dim TmpArray46(2) As Byte
-        Dim TmpArray47(2) As Byte
         Dim TmpArray48(MaxNameLength) As Byte
 
-        Dim TmpArray34(4) As Byte
-        Dim TmpArray31(2) As Byte
-        Dim TmpArray35(2) As Byte
         Dim TmpArray33(MaxNameLength) As Byte
 
         For x As Integer = 0 To CampaignTable(0).SquadInfo.Length - 1
@@ -478,14 +463,6 @@ Public Class CreateByteArray
         Array.Resize(CampArr, 2)
         Array.Copy(Buffer, 0, CampArr, Position, 2)
         Position = Position + 2
-        Dim TmpArray4(4) As Byte
-        Dim TmpArray41(4) As Byte
-        Dim TmpArray42(4) As Byte
-        Dim TmpArray43(4) As Byte
-        Dim TmpArray44(2) As Byte
-        Dim TmpArray45(2) As Byte
-        Dim TmpArray46(2) As Byte
-        Dim TmpArray47(2) As Byte
         Buffer = BitConverter.GetBytes(thisCampBase.id.num_)
         Array.Resize(CampArr, CampArr.Length + 4)
         Array.Copy(Buffer, 0, CampArr, Position, 4)
@@ -570,12 +547,7 @@ Public Class CreateByteArray
         Dim TmpArray43(2) As Byte
         Dim TmpArray44(2) As Byte
         Dim TmpArray5(4) As Byte
-        Dim TmpArray51(4) As Byte
-        Dim TmpArray52(2) As Byte
-        Dim TmpArray53(2) As Byte
-        Dim TmpArray54(2) As Byte
         Dim TmpArray55(4) As Byte
-        Dim TmpArray551(4) As Byte
         Dim TmpArray56(2) As Byte
         Dim TmpArray57(4) As Byte
         Dim TmpArray571(4) As Byte
@@ -936,8 +908,6 @@ Public Class CreateByteArray
         Array.Copy(TmpArray474, 0, Buffer, Position, 2)
         Position = Position + 2
 
-        Dim Pad1(2) As Byte
-
         Dim TmpArray49(4) As Byte
         Dim TmpArray491(4) As Byte
         Dim TmpArray492(4) As Byte
@@ -1069,7 +1039,6 @@ Public Class CreateByteArray
     'airunit.pilot_losses
     'airunit.squadron_patch
     Public Function Squadron(ByVal thisSquadron As Squadron, ByVal Version As Integer, ByVal Export As Boolean) As Byte()
-        Dim mycamplib As New CampLib
         Dim Buffer() As Byte = AirUnit(thisSquadron, Version)
         Dim Position As Integer = Buffer.Length
         Dim TmpArray4(4) As Byte
@@ -1077,23 +1046,13 @@ Public Class CreateByteArray
         Dim TmpArray42(4) As Byte
         Dim TmpArray43(4) As Byte
         Dim TmpArray44(2) As Byte
-        Dim TmpArray45(2) As Byte
-        Dim TmpArray46(2) As Byte
-        Dim TmpArray47(2) As Byte
         Dim TmpArray471(2) As Byte
         Dim TmpArray472(2) As Byte
         Dim TmpArray473(2) As Byte
         Dim TmpArray474(4) As Byte
-        Dim Pad(16) As Byte
-        Dim TmpArray5(4) As Byte
-        Dim TmpArray51(4) As Byte
         Dim TmpArray52(2) As Byte
         Dim TmpArray53(2) As Byte
         Dim TmpArray54(2) As Byte
-        Dim TmpArray55(2) As Byte
-        Dim TmpArray56(2) As Byte
-        Dim TmpArray57(2) As Byte
-        Dim TmpArray58(2) As Byte
         Dim TmpArray59(4) As Byte
         Dim NameTable(80) As Byte
 
@@ -1318,16 +1277,6 @@ Public Class CreateByteArray
         Dim TmpArray476(4) As Byte
         Dim TmpArray477(4) As Byte
         Dim TmpArray478(2) As Byte
-        Dim TmpArray479(2) As Byte
-        Dim TmpArray4711(2) As Byte
-        Dim TmpArray4712(2) As Byte
-        Dim TmpArray4713(2) As Byte
-        Dim TmpArray4714(2) As Byte
-        Dim TmpArray4715(2) As Byte
-        Dim TmpArray4716(2) As Byte
-        Dim TmpArray4717(4) As Byte
-        Dim TmpArray4718(4) As Byte
-        Dim TmpArray4719(4) As Byte
         Dim TmpArray4720(2) As Byte
         Dim TmpArray4721(2) As Byte
         Dim TmpArray4722(2) As Byte
@@ -1859,7 +1808,6 @@ Public Class CreateByteArray
         Dim TmpArray41(4) As Byte
         Dim TmpArray42(4) As Byte
         Dim TmpArray47(2) As Byte
-        Dim TmpArray43(4) As Byte
         Dim TmpArray44(4) As Byte
         Dim TmpArray45(4) As Byte
         Dim TmpArray46(4) As Byte
@@ -1873,7 +1821,6 @@ Public Class CreateByteArray
         Dim TmpArray55(4) As Byte
         Dim TmpArray56(4) As Byte
         Dim TmpArray57(2) As Byte
-        Dim TmpArray58(4) As Byte
 
         TmpArray4 = BitConverter.GetBytes(thisFlight.z)
         Array.Resize(Buffer, Buffer.Length + 4)
@@ -2075,25 +2022,25 @@ Public Class CreateByteArray
     'groundunit.orders+.padding
     'groundunit.division
     'groundunit.aobj.num_+.creator_
-    Private Function GroundUnit(ByVal thisGoundUnit As GroundUnit, ByVal Version As Integer) As Byte()
-        Dim Buffer() As Byte = Unit(thisGoundUnit, Version)
+    Private Function GroundUnit(ByVal thisGroundUnit As GroundUnit, ByVal Version As Integer) As Byte()
+        Dim Buffer() As Byte = Unit(thisGroundUnit, Version)
         Dim Position As Integer = Buffer.Length
         Dim TmpArray47(2) As Byte
         Dim TmpArray41(4) As Byte
         Dim TmpArray42(4) As Byte
         Array.Resize(Buffer, Buffer.Length + 1)
-        Buffer(Position) = thisGoundUnit.orders
+        Buffer(Position) = thisGroundUnit.orders
         Position = Position + 1
 
-        TmpArray47 = BitConverter.GetBytes(thisGoundUnit.division)
+        TmpArray47 = BitConverter.GetBytes(thisGroundUnit.division)
         Array.Resize(Buffer, Buffer.Length + 2)
         Array.Copy(TmpArray47, 0, Buffer, Position, 2)
         Position = Position + 2
-        TmpArray41 = BitConverter.GetBytes(thisGoundUnit.aobj.num_)
+        TmpArray41 = BitConverter.GetBytes(thisGroundUnit.aobj.num_)
         Array.Resize(Buffer, Buffer.Length + 4)
         Array.Copy(TmpArray41, 0, Buffer, Position, 4)
         Position = Position + 4
-        TmpArray42 = BitConverter.GetBytes(thisGoundUnit.aobj.creator_)
+        TmpArray42 = BitConverter.GetBytes(thisGroundUnit.aobj.creator_)
         Array.Resize(Buffer, Buffer.Length + 4)
         Array.Copy(TmpArray42, 0, Buffer, Position, 4)
         Position = Position + 4
@@ -2125,10 +2072,6 @@ Public Class CreateByteArray
         Dim TmpArray43(4) As Byte
         Dim TmpArray44(4) As Byte
         Dim TmpArray45(4) As Byte
-        Dim TmpArray47(2) As Byte
-        Dim TmpArray48(2) As Byte
-        Dim TmpArray49(2) As Byte
-        Dim TmpArray410(2) As Byte
 
         TmpArray4 = BitConverter.GetBytes(thisBattalion.last_move)
         Array.Resize(Buffer, Buffer.Length + 4)
@@ -2200,7 +2143,6 @@ Public Class CreateByteArray
         Array.Resize(Buffer, Buffer.Length + 1)
         Buffer(Position) = thisBrigade.elements
         Position = Position + 1
-        Dim Elements As Integer = thisBrigade.elements
         For x As Integer = 0 To thisBrigade.elements - 1
             TmpArray42 = BitConverter.GetBytes(thisBrigade.element(x).num_)
             Array.Resize(Buffer, Buffer.Length + 4)
@@ -2245,36 +2187,13 @@ Public Class CreateByteArray
     Public Function Team(ByVal TeamTable() As Team, ByVal Version As Integer, ByVal AirTaskMan() As AirTaskingManager, ByVal GroundTaskMan() As GroundTaskingManager, ByVal NavalTaskMan() As NavalTaskingManager) As Byte()
         Dim RetBuffer() As Byte = {}
         Dim Position As Integer = 0
-        Dim Pad(2) As Byte
         Dim Buffer() As Byte = System.BitConverter.GetBytes(CType(TeamTable.Length, Short))
         Array.Resize(RetBuffer, RetBuffer.Length + Buffer.Length)
         Array.Copy(Buffer, 0, RetBuffer, Position, Buffer.Length)
         Position = Position + Buffer.Length
 
-        Dim AircraftBuffer(4) As Byte
-        Dim Temp_Flags(4) As Byte
-        Dim ZeroShorts(2) As Byte
         Dim Buffer2(2) As Byte
-        Dim Buffer21(2) As Byte
-        Dim Buffer22(2) As Byte
-        Dim Buffer5(2) As Byte
-        Dim Buffer51(2) As Byte
-        Dim Buffer52(2) As Byte
-        Dim Buffer53(2) As Byte
-        Dim AwardBuffer(4) As Byte
-        Dim Temp_Flags2(4) As Byte
-        Dim Pad3(2) As Byte
-        Dim TmpArray68(2) As Byte
-        Dim TmpArray69(2) As Byte
-        Dim TmpArray70(2) As Byte
-        Dim TmpArray71(2) As Byte
-        Dim TmpArray72(2) As Byte
         Dim Buffer7(4) As Byte
-        Dim TmpArray81(4) As Byte
-
-        Dim Buffer8(2) As Byte
-        Dim Buffer9(20) As Byte
-        Dim Buffer10(200) As Byte
 
         For x As Integer = 0 To TeamTable.Length - 1
             'NOTE: Team's CampaignBase only consists of creator/num nothing further.
@@ -2548,11 +2467,6 @@ Public Class CreateByteArray
                 End If
 
                 Dim TmpArray95(4) As Byte
-                Dim TmpArray96(4) As Byte
-                Dim TmpArray97(4) As Byte
-                Dim TmpArray98(4) As Byte
-                Dim TmpArray99(4) As Byte
-                Dim TmpArray910(4) As Byte
 
                 TmpArray91 = BitConverter.GetBytes(TeamTable(x).defensiveAirAction.actionStartTime)
                 Array.Resize(RetBuffer, RetBuffer.Length + 4)
@@ -2616,7 +2530,7 @@ Public Class CreateByteArray
                 Array.Resize(RetBuffer, RetBuffer.Length + 3)
                 Position = Position + 3
             End If
-            Dim AirTaskBuffer() As Byte = AirTaskingMananger(AirTaskMan(x), Version)
+            Dim AirTaskBuffer() As Byte = AirTaskingManager(AirTaskMan(x), Version)
             Array.Resize(RetBuffer, RetBuffer.Length + AirTaskBuffer.Length)
             Array.Copy(AirTaskBuffer, 0, RetBuffer, Position, AirTaskBuffer.Length)
             Position = Position + AirTaskBuffer.Length
@@ -2693,7 +2607,7 @@ Public Class CreateByteArray
     'missionrequest.roe_check+.delayed+.start_block+.final_block
     'missionrequest.slots(3)
     'missionrequest.min_to+.max_to+.padding*3
-    Private Function AirTaskingMananger(ByVal ThisAirTaskManager As AirTaskingManager, ByVal Version As Integer) As Byte()
+    Private Function AirTaskingManager(ByVal ThisAirTaskManager As AirTaskingManager, ByVal Version As Integer) As Byte()
         Dim ReturnArr() As Byte = CampaignManager(ThisAirTaskManager)
         Dim Position As Integer = ReturnArr.Length
         Dim Buffer5() As Byte
@@ -2887,10 +2801,10 @@ Public Class CreateByteArray
     Private Function GroundTaskingManager(ByVal ThisGroundTaskManager As GroundTaskingManager) As Byte()
         Dim ReturnArr() As Byte = CampaignManager(ThisGroundTaskManager)
         Dim Position As Integer = ReturnArr.Length
-        Dim templags() As Byte
-        templags = BitConverter.GetBytes(ThisGroundTaskManager.flags)
+        Dim tempFlags() As Byte
+        tempFlags = BitConverter.GetBytes(ThisGroundTaskManager.flags)
         Array.Resize(ReturnArr, ReturnArr.Length + 2)
-        Array.Copy(templags, 0, ReturnArr, Position, 2)
+        Array.Copy(tempFlags, 0, ReturnArr, Position, 2)
         Position = Position + 2
         Return ReturnArr
 
@@ -2899,10 +2813,10 @@ Public Class CreateByteArray
     Private Function NavalTaskingManager(ByVal ThisNavalTaskingManager As NavalTaskingManager) As Byte()
         Dim ReturnArr() As Byte = CampaignManager(ThisNavalTaskingManager)
         Dim Position As Integer = ReturnArr.Length
-        Dim templags() As Byte
-        templags = BitConverter.GetBytes(ThisNavalTaskingManager.flags)
+        Dim tempFlags() As Byte
+        tempFlags = BitConverter.GetBytes(ThisNavalTaskingManager.flags)
         Array.Resize(ReturnArr, ReturnArr.Length + 2)
-        Array.Copy(templags, 0, ReturnArr, Position, 2)
+        Array.Copy(tempFlags, 0, ReturnArr, Position, 2)
         Position = Position + 2
         Return ReturnArr
     End Function
@@ -2910,8 +2824,6 @@ Public Class CreateByteArray
     Public Function PoliticalFile(ByVal Political() As F4Structs.PrimaryObjective, ByVal Teams As Byte) As Byte()
         Dim PolArr(0) As Byte
         Dim Position As Integer = 0
-        Dim Pad(2) As Byte
-        Dim TmpTotalMask(4) As Byte
         Dim Buffer3(2) As Byte
         Dim Buffer4(4) As Byte
         Dim TotalMask As Byte
@@ -2994,7 +2906,6 @@ Public Class CreateByteArray
         Dim PilotArr() As Byte = Nothing
         Dim Buffer() As Byte
         Dim Counter As Integer
-        Dim TmpArray(2) As Byte
         Buffer = BitConverter.GetBytes(PilotsTable.Length)
         Array.Resize(PilotArr, 2)
         Array.Copy(Buffer, 0, PilotArr, 0, 2)
@@ -3020,7 +2931,6 @@ Public Class CreateByteArray
         Dim CallsignArr() As Byte = Nothing
         Dim Buffer() As Byte
         Dim Counter As Integer
-        Dim TmpArray(2) As Byte
         Buffer = BitConverter.GetBytes(CallsignTable.Length)
         Array.Resize(CallsignArr, 2)
         Array.Copy(Buffer, 0, CallsignArr, 0, 2)
@@ -3044,7 +2954,6 @@ Public Class CreateByteArray
     Public Function Persistance(ByVal PstTable() As F4Structs.PersistantObject, ByVal Version As Integer) As Byte()
         Dim PSTArr() As Byte = {}
         Dim Position As Integer = 0
-        Dim Pad(2) As Byte
         Dim Buffer3(4) As Byte
         Dim Buffer2(2) As Byte
         Buffer3 = BitConverter.GetBytes(PstTable.Length)
@@ -3054,8 +2963,6 @@ Public Class CreateByteArray
 
         Dim TmpArray4(4) As Byte
         Dim TmpArray41(4) As Byte
-        Dim TmpArray42(4) As Byte
-        Dim TmpArray43(4) As Byte
         For x As Integer = 0 To PstTable.Length - 1
             TmpArray4 = BitConverter.GetBytes(PstTable(x).x)
             Array.Resize(PSTArr, PSTArr.Length + 4)

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports F4Structs
 Imports System.Threading
 Imports System.Globalization
 Imports System.Math
@@ -83,7 +82,7 @@ Public Class HDRTable
         For j = 0 To i - 1
             'Modelfiles
             If b64 = True Then
-                hdrData.Textures(j).fileOffset = CType(BitConverter.ToInt64(b, o), Long) : o += 8
+                hdrData.Textures(j).fileOffset = BitConverter.ToInt64(b, o) : o += 8
                 hdrData.Textures(j).fileSize = BitConverter.ToInt64(b, o) : o += 8
                 'F4:BOS
             Else

@@ -21,8 +21,6 @@ Public Class TerrainFlattening
         End Set
     End Property
 
-    Private ElevationRows As Integer
-
     ''' <summary>
     ''' Returns Nothing if the file is missing, cannot be read, or is one byte or shorter. FileVer
     ''' is set from the file's first two bytes even when there are no flats.
@@ -125,16 +123,11 @@ Public Class TerrainFlattening
     ''' </summary>
     Public Function WriteElevationFlat(ByVal fName As String, ByVal FlatData() As Flattening, ByVal FileVer As Short) As Boolean
 
-        Dim OverallBuffer() As Byte
         Dim TempBuffer(0) As Byte
 
         Dim Success As Boolean
 
         Dim Offset As Integer
-
-        Dim Data(2) As Byte
-        Dim Footer(2) As Byte
-        Dim numFooterLines As Short
 
         Success = False
 
@@ -182,15 +175,11 @@ Public Class TerrainFlattening
         Dim FlatBuffer(0) As Byte
         Dim fOffset As Integer
 
-        Dim nums(2) As Byte
         Dim Name(80) As Byte
         Dim numLocData(4) As Byte
         Dim numSoft1Data() As Byte
-        Dim Soft1N1(4) As Byte, Soft1N2(4) As Byte
         Dim numSoft2Data() As Byte
-        Dim Soft2N1(4) As Byte, Soft2N2(4) As Byte
         Dim numSoft3Data() As Byte
-        Dim Soft3N1(4) As Byte, Soft3N2(4) As Byte
         fOffset = 0
 
         Dim TempElev(), TempCamp() As Byte
@@ -206,8 +195,6 @@ Public Class TerrainFlattening
         Dim NameLen As Integer = 80
         If FileVer <= 3 Then NameLen = 40
         ReDim Preserve Name(NameLen - 1)
-        ' Each "+ n" on Length adds n+1 elements, because ReDim takes an upper bound. For example,
-        ' length 2 becomes upper bound 81, which is length 82, giving 80 new bytes.
         ReDim Preserve FlatBuffer(FlatBuffer.Length + NameLen - 1)
         Array.Copy(Name, 0, FlatBuffer, fOffset, NameLen) : fOffset += NameLen
 
