@@ -7,8 +7,6 @@ Option Infer Off
 
 #Region "Imports Statements"
 
-Imports WeatherCommander.Utility
-Imports WeatherCommander.Core
 Imports System.IO
 
 #End Region

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports SOLDERADial.clsDialWind
 Imports MapControl
 
 Partial Public Class fclsMain
