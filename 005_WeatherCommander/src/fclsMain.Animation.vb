@@ -382,7 +382,6 @@ Partial Public Class fclsMain
         For i As UInteger = 0 To max
             If blnRun = False Then Exit For
             TimeNow += 1 * CampaignLib.CampaignMinutes
-            Dim tn = CampaignLib.GetTimeDayNoSec(TimeNow)
             Me.Invoke(New VoidCallback(Sub()
                                        End Sub))
             Me.Invoke(New VoidCallback(Sub()

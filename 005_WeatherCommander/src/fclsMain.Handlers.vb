@@ -48,7 +48,6 @@ Partial Public Class fclsMain
         Dim i As Integer
 
         If Line.Length = 0 Then Return ""
-        i = 1
 
         Line = Replace(Line, vbTab, " ") 'Remove tabs
         Line = Trim(Line)
@@ -82,8 +81,7 @@ Partial Public Class fclsMain
         i = FirstSpace(Line)
 
         If i = -1 Then 'No more spaces, nothing to cut
-            temp = ""
-            Return temp
+            Return ""
         End If
 
         ' Mid starts at the space itself, so the Trim is what removes it, along with any run of
@@ -769,7 +767,6 @@ Partial Public Class fclsMain
 
                 Try
                     strFalconDir = Mid(FalconLocation, 1, pos)
-                    Call Mid(FalconLocation, pos + 1, FalconLocation.Length)
                 Catch
                     strFalconDir = ""
                 End Try

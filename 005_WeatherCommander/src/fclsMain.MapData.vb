@@ -529,18 +529,6 @@ Partial Public Class fclsMain
         lblXcells.Text = "Cells X: " & XCELLS & ExtraSpace
         lblYCells.Text = "Cells Y: " & YCELLS & ExtraSpace
 
-        Dim FrmSize As Integer
-        If (MinorPart >= 34) And (Build > 17665) Then
-            FrmSize = (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + ((XCELLS * YCELLS * 4) * 10) + ((XCELLS * YCELLS * 4) * 10)
-            If FileVersion >= 5 Then
-                FrmSize = FrmSize + 7 * 4
-                FrmSize = FrmSize + 4 * 4
-                FrmSize = FrmSize + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4)
-            End If
-        Else
-            FrmSize = (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4) + (XCELLS * YCELLS * 4)
-        End If
-
         ReDim WeatherType(YCELLS, XCELLS)
         Array.Clear(WeatherType, 0, WeatherType.Length)
         For X As Integer = 0 To XCELLS - 1

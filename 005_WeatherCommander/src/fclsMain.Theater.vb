@@ -118,13 +118,6 @@ Partial Public Class fclsMain
       MinorPart = CInt(tmpMinorVer)
     End If
 
-    Dim blnAlpha4 As Object
-    blnAlpha4 = False
-
-    If Build = 0 And MajorPart = CDbl("1") Then
-      blnAlpha4 = True
-    End If
-
   End Sub
 
   Private Sub FalconCurTheater()
@@ -144,11 +137,8 @@ Partial Public Class fclsMain
 
   Private Sub SetTheater()
 
-    Dim tdf As Object
-    tdf = strFalconDir & "\Data\Terrdata\theaterdefinition\theater.lst"
-    ReadTdf(tdf)
+    ReadTdf(strFalconDir & "\Data\Terrdata\theaterdefinition\theater.lst")
 
-    Dim SelectedTheater As Object
     Dim intTheater As Integer
     For intTheater = 0 To arrTheaters.Length - 1
       ' Case-insensitive substring match, and the first match wins. An empty CurTheater matches
@@ -159,7 +149,6 @@ Partial Public Class fclsMain
         campaigndir = arrTheaters(intTheater).campaigndir
         artdir = arrTheaters(intTheater).artdir
         terraindir = arrTheaters(intTheater).terraindir
-        SelectedTheater = intTheater
         Exit For
       End If
     Next
@@ -379,8 +368,7 @@ Partial Public Class fclsMain
       offset += 20
 
       ' Team Motto.
-      Dim Temp As String = System.Text.Encoding.Default.GetString(uncompressedCampFile, offset, 200)
-      TeamBasicInfoTable(teamIter).teamMotto = Trim(Temp)
+      TeamBasicInfoTable(teamIter).teamMotto = Trim(System.Text.Encoding.Default.GetString(uncompressedCampFile, offset, 200))
       offset += 200
     Next
 
@@ -558,8 +546,7 @@ Partial Public Class fclsMain
       theCampaign.SquadInfo(i).country = Buffer.GetByte(uncompressedCampFile, offset)
       offset += 1
       Array.Resize(theCampaign.SquadInfo(i).airbaseName, 40)
-      Dim s As String = System.Text.Encoding.Default.GetString(uncompressedCampFile, offset, 40)
-      theCampaign.SquadInfo(i).airbaseName = s.ToCharArray
+      theCampaign.SquadInfo(i).airbaseName = System.Text.Encoding.Default.GetString(uncompressedCampFile, offset, 40).ToCharArray
       offset += 40
       theCampaign.SquadInfo(i).padding = Buffer.GetByte(uncompressedCampFile, offset)
       offset += 1
@@ -648,7 +635,6 @@ Partial Public Class fclsMain
 #Region " Find if theater is included in function ReadMapData"
 
     Dim force As Boolean = False
-    retval = False
     ' Return codes: 1 client error, 2 size mismatch, 3 wrong version, 4 file too short, 5 file
     ' missing or locked, any other value success. Only code 2 repeats the read, and only once,
     ' with force set after the user agrees.
@@ -669,8 +655,7 @@ Partial Public Class fclsMain
           Exit While
         Else
           Dim strMessage As String = "MAP size is not correct for this theater." & vbCrLf & "Do you want to continue anyway?"
-          Dim result As Object = MessageBox.Show(strMessage, "Caution", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-          If result = DialogResult.Yes Then
+          If MessageBox.Show(strMessage, "Caution", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             force = True
           Else
             MessageBox.Show("MAP size incorrect", "Map Load error", MessageBoxButtons.OK, MessageBoxIcon.Error)
