@@ -8,11 +8,7 @@ Partial Public Class fclsMain
     Inherits System.Windows.Forms.Form
 
     Private Sub trayIcon_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles trayicon.DoubleClick
-        Dim winstate As Integer
-
-        winstate = CInt(Me.WindowState)
-        ' A value of 0 is FormWindowState.Normal.
-        If winstate = 0 And Me.Visible Then
+        If Me.WindowState = FormWindowState.Normal And Me.Visible Then
             'If the window state is normal and it is shown then hiding it from visibility.
             Me.Hide()
             Me.WindowState = FormWindowState.Minimized
