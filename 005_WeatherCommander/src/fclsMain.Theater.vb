@@ -62,7 +62,7 @@ Partial Public Class fclsMain
   End Sub
 
   Private Sub GetFalconVer()
-    Dim fbms = New TORSATRALocation.clsTorsatraLocation
+    Dim TORSATRALoc = New TORSATRALocation.clsTorsatraLocation
     Dim tmpMajorVer As String
     Dim tmpMinorVer As String
     Ver = "4.???"
@@ -71,7 +71,7 @@ Partial Public Class fclsMain
     tmpMinorVer = "4.32"
     WriteBuild = ""
     Dim app As String
-    Dim blnErr As Boolean
+    Dim blnVerFound As Boolean
 
     If FalconVer = TORSATRALocation.clsTorsatraLocation.FalconType.TORSATRA Then
       app = strFalconDir & "\Bin\x64\Falcon TORSATRA.exe"
@@ -83,10 +83,9 @@ Partial Public Class fclsMain
       app = strFalconDir & "\Bin\x64\Falcon TORSATRA.exe"
     End If
 
-    Dim blnDataDir As String
-    ' The returned value is named blnErr, but the checks below treat False as failure.
-    blnErr = fbms.GetFalconVer(FalconVer, strFalconDir, Ver, tmpMajorVer, tmpMinorVer, Build, WriteBuild, blnDataDir)
-    If Not blnErr Then
+    Dim BuildString As String
+    blnVerFound = TORSATRALoc.GetFalconVer(FalconVer, strFalconDir, Ver, tmpMajorVer, tmpMinorVer, Build, WriteBuild, BuildString)
+    If Not blnVerFound Then
       MessageBox.Show("Unable to determine the Version of your install." & vbNewLine & _
                       "File: " & app & vbNewLine & _
                       "FalconVer: " & FalconVer & vbNewLine & _
@@ -98,13 +97,13 @@ Partial Public Class fclsMain
     Dim TestMinorVersion As String = ""
     Dim TestBuild As Integer
     ' A test build number replaces Build only when it is higher, so Build never decreases here.
-    If fbms.GetFalconTestVer(FalconVer, strFalconDir, TestVerString, TestMajorVersion, TestMinorVersion, TestBuild, WriteBuild) Then
+    If TORSATRALoc.GetFalconTestVer(FalconVer, strFalconDir, TestVerString, TestMajorVersion, TestMinorVersion, TestBuild, WriteBuild) Then
       If TestBuild > Build Then
         Build = TestBuild
       End If
     End If
 
-    If Not blnErr Then
+    If Not blnVerFound Then
       MessageBox.Show("Unable to determine the Version of your install.")
     End If
 
@@ -121,9 +120,9 @@ Partial Public Class fclsMain
   End Sub
 
   Private Sub FalconCurTheater()
-    Dim fbms = New TORSATRALocation.clsTorsatraLocation
+    Dim TORSATRALoc = New TORSATRALocation.clsTorsatraLocation
     ' An empty result still updates the status label, showing a blank theater name.
-    CurTheater = fbms.FalconCurTheater(FoundKeyName)
+    CurTheater = TORSATRALoc.FalconCurTheater(FoundKeyName)
     If CurTheater = "" Then
       MessageBox.Show("Unable to determine the theater of your install.", "Caution", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End If
@@ -234,7 +233,7 @@ Partial Public Class fclsMain
       Dim numFiles As Integer
       Dim fname As String
       Dim fts1, fts2 As UInteger
-      Dim fileType As Integer
+      Dim dataOffset As Integer
       Dim compressedSize As Integer
       Dim uncompressedSize As Integer
 
@@ -274,14 +273,14 @@ Partial Public Class fclsMain
         If fi2.Extension.ToUpperInvariant = ".CMP" Then
           ' The data block is a 4-byte compressed size, a 4-byte uncompressed size, then the
           ' compressed bytes, so the payload starts 8 bytes after fts1.
-          fileType = CInt(fts1)
-          compressedSize = BitConverter.ToInt32(fdata, fileType)
-          fileType += 4
-          uncompressedSize = BitConverter.ToInt32(fdata, fileType)
-          fileType += 4
+          dataOffset = CInt(fts1)
+          compressedSize = BitConverter.ToInt32(fdata, dataOffset)
+          dataOffset += 4
+          uncompressedSize = BitConverter.ToInt32(fdata, dataOffset)
+          dataOffset += 4
           Dim szCompressed() As Byte
           ReDim szCompressed(compressedSize)
-          Array.Copy(fdata, fileType, szCompressed, 0, compressedSize)
+          Array.Copy(fdata, dataOffset, szCompressed, 0, compressedSize)
           campaign = Lzss.Codec.Decompress(szCompressed, uncompressedSize)
           ' A campaign that fails to parse ends the whole directory scan; theCampaign keeps
           ' whatever fields were read before the exception.
@@ -715,22 +714,22 @@ Partial Public Class fclsMain
     WindSpeedOrg = New Single(YCELLS, XCELLS) {}
     WindHeadingOrg = New Single(YCELLS, XCELLS) {}
 
-    For y As Integer = 0 To (XCELLS - 1)
-      For x As Integer = 0 To (YCELLS - 1)
-        WeatherTypeOrg(x, y) = WeatherType(x, y)
-        PressureOrg(x, y) = Pressure(x, y)
-        TemperatureOrg(x, y) = Temperature(x, y)
+    For x As Integer = 0 To (XCELLS - 1)
+      For y As Integer = 0 To (YCELLS - 1)
+        WeatherTypeOrg(y, x) = WeatherType(y, x)
+        PressureOrg(y, x) = Pressure(y, x)
+        TemperatureOrg(y, x) = Temperature(y, x)
         ' Only one wind format is copied: ten layered values per cell when MinorPart is at least
         ' 34 and Build is above 17665, otherwise a single value. The other pair of arrays stays
         ' all zero.
         If (MinorPart >= 34 And Build > 17665) Then
           For i As Integer = 0 To 9
-            WindHeadingOrgNew(x, y, i) = WindHeadingNew(x, y, i)
-            WindSpeedOrgNew(x, y, i) = WindSpeedNew(x, y, i)
+            WindHeadingOrgNew(y, x, i) = WindHeadingNew(y, x, i)
+            WindSpeedOrgNew(y, x, i) = WindSpeedNew(y, x, i)
           Next
         Else
-          WindHeadingOrg(x, y) = WindHeading(x, y)
-          WindSpeedOrg(x, y) = WindSpeed(x, y)
+          WindHeadingOrg(y, x) = WindHeading(y, x)
+          WindSpeedOrg(y, x) = WindSpeed(y, x)
         End If
       Next
     Next
