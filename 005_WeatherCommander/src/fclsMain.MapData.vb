@@ -152,39 +152,39 @@ Partial Public Class fclsMain
         ' height. Reordering these blocks shifts ptr and misreads every later grid.
         ReDim WeatherType(YCELLS, XCELLS)
         Array.Clear(WeatherType, 0, WeatherType.Length)
-        For Y As Integer = 0 To XCELLS - 1
-            For X As Integer = 0 To YCELLS - 1
-                WeatherType(X, Y) = BitConverter.ToInt32(filedata, ptr)
+        For X As Integer = 0 To XCELLS - 1
+            For Y As Integer = 0 To YCELLS - 1
+                WeatherType(Y, X) = BitConverter.ToInt32(filedata, ptr)
                 ptr = ptr + 4
-            Next X
-        Next Y
+            Next Y
+        Next X
 
         ReDim Pressure(YCELLS, XCELLS)
         Array.Clear(Pressure, 0, Pressure.Length)
-        For Y As Integer = 0 To XCELLS - 1
-            For X As Integer = 0 To YCELLS - 1
+        For X As Integer = 0 To XCELLS - 1
+            For Y As Integer = 0 To YCELLS - 1
                 ' Pressure is an Integer grid, so the stored Single is rounded half to even on
                 ' assignment. For example, 1013.5 becomes 1014.
-                Pressure(X, Y) = BitConverter.ToSingle(filedata, ptr)
+                Pressure(Y, X) = BitConverter.ToSingle(filedata, ptr)
                 ptr = ptr + 4
-            Next X
-        Next Y
+            Next Y
+        Next X
 
         ReDim Temperature(YCELLS, XCELLS)
         Array.Clear(Temperature, 0, Temperature.Length)
-        For Y As Integer = 0 To XCELLS - 1
-            For X As Integer = 0 To YCELLS - 1
-                Temperature(X, Y) = BitConverter.ToSingle(filedata, ptr)
+        For X As Integer = 0 To XCELLS - 1
+            For Y As Integer = 0 To YCELLS - 1
+                Temperature(Y, X) = BitConverter.ToSingle(filedata, ptr)
                 ptr = ptr + 4
-            Next X
-        Next Y
+            Next Y
+        Next X
 
 
         ReDim WindSpeedNew(YCELLS, XCELLS, 9)
         Array.Clear(WindSpeedNew, 0, WindSpeedNew.Length)
         If (MinorPart >= 34) And (Build > 17665) Then
-            For Y As Integer = 0 To XCELLS - 1
-                For X As Integer = 0 To YCELLS - 1
+            For X As Integer = 0 To XCELLS - 1
+                For Y As Integer = 0 To YCELLS - 1
                     ' Files before version 3 hold one speed per cell. It is fanned out to ten
                     ' altitude levels, rising 2.5 per level, so a stored 5 gives 5, 7.5, 10 and so
                     ' on up to 27.5.
@@ -193,51 +193,51 @@ Partial Public Class fclsMain
 
                         ptr = ptr + 4
 
-                        WindSpeedNew(X, Y, 0) = tmp
+                        WindSpeedNew(Y, X, 0) = tmp
                         tmp = tmp + 2.5F
 
-                        WindSpeedNew(X, Y, 1) = tmp
+                        WindSpeedNew(Y, X, 1) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 2) = tmp
+                        WindSpeedNew(Y, X, 2) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 3) = tmp
+                        WindSpeedNew(Y, X, 3) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 4) = tmp
+                        WindSpeedNew(Y, X, 4) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 5) = tmp
+                        WindSpeedNew(Y, X, 5) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 6) = tmp
+                        WindSpeedNew(Y, X, 6) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 7) = tmp
+                        WindSpeedNew(Y, X, 7) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 8) = tmp
+                        WindSpeedNew(Y, X, 8) = tmp
                         tmp = tmp + 2.5F
-                        WindSpeedNew(X, Y, 9) = tmp
+                        WindSpeedNew(Y, X, 9) = tmp
                     Else
-                        For X2 As Integer = 0 To 10 - 1
-                            WindSpeedNew(X, Y, X2) = BitConverter.ToSingle(filedata, ptr)
+                        For layer As Integer = 0 To 10 - 1
+                            WindSpeedNew(Y, X, layer) = BitConverter.ToSingle(filedata, ptr)
                             ptr = ptr + 4
-                        Next X2
+                        Next layer
                     End If
-                Next X
-            Next Y
+                Next Y
+            Next X
         Else
             ReDim WindSpeed(YCELLS, XCELLS)
             Array.Clear(WindSpeed, 0, WindSpeed.Length)
-            For Y As Integer = 0 To XCELLS - 1
-                For X As Integer = 0 To YCELLS - 1
-                    WindSpeed(X, Y) = BitConverter.ToSingle(filedata, ptr)
+            For X As Integer = 0 To XCELLS - 1
+                For Y As Integer = 0 To YCELLS - 1
+                    WindSpeed(Y, X) = BitConverter.ToSingle(filedata, ptr)
                     ptr = ptr + 4
-                Next X
-            Next Y
+                Next Y
+            Next X
         End If
 
         ReDim WindHeadingNew(YCELLS, XCELLS, 9)
         Array.Clear(WindHeadingNew, 0, WindHeadingNew.Length)
 
         If (MinorPart >= 34 And Build > 17665) Then
-            For Y As Integer = 0 To XCELLS - 1
-                For X As Integer = 0 To YCELLS - 1
+            For X As Integer = 0 To XCELLS - 1
+                For Y As Integer = 0 To YCELLS - 1
                     ' Same fan-out for headings at 4 degrees per level: a stored 30 gives 30, 34
                     ' and so on up to 66.
                     If (FileVersion < 3) Then
@@ -245,42 +245,42 @@ Partial Public Class fclsMain
 
                         ptr = ptr + 4
 
-                        WindHeadingNew(X, Y, 0) = tmp
+                        WindHeadingNew(Y, X, 0) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 1) = tmp
+                        WindHeadingNew(Y, X, 1) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 2) = tmp
+                        WindHeadingNew(Y, X, 2) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 3) = tmp
+                        WindHeadingNew(Y, X, 3) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 4) = tmp
+                        WindHeadingNew(Y, X, 4) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 5) = tmp
+                        WindHeadingNew(Y, X, 5) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 6) = tmp
+                        WindHeadingNew(Y, X, 6) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 7) = tmp
+                        WindHeadingNew(Y, X, 7) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 8) = tmp
+                        WindHeadingNew(Y, X, 8) = tmp
                         tmp = tmp + 4.0F
-                        WindHeadingNew(X, Y, 9) = tmp
+                        WindHeadingNew(Y, X, 9) = tmp
                     Else
-                        For X1 As Integer = 0 To 10 - 1
-                            WindHeadingNew(X, Y, X1) = BitConverter.ToSingle(filedata, ptr)
+                        For layer As Integer = 0 To 10 - 1
+                            WindHeadingNew(Y, X, layer) = BitConverter.ToSingle(filedata, ptr)
                             ptr = ptr + 4
-                        Next X1
+                        Next layer
                     End If
-                Next X
-            Next Y
+                Next Y
+            Next X
         Else
             ReDim WindHeading(YCELLS, XCELLS)
             Array.Clear(WindHeading, 0, WindHeading.Length)
-            For Y As Integer = 0 To XCELLS - 1
-                For X As Integer = 0 To YCELLS - 1
-                    WindHeading(X, Y) = BitConverter.ToSingle(filedata, ptr)
+            For X As Integer = 0 To XCELLS - 1
+                For Y As Integer = 0 To YCELLS - 1
+                    WindHeading(Y, X) = BitConverter.ToSingle(filedata, ptr)
                     ptr = ptr + 4
-                Next X
-            Next Y
+                Next Y
+            Next X
         End If
 
 
