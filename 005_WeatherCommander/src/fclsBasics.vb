@@ -81,15 +81,15 @@ Public Class fclsBasics
         Me.Width = btnOK.Location.X + btnOK.Width + 40
         Me.Height = btnOK.Location.Y + btnOK.Height + 50
 
-        Dim Parent As New Point()
-        Parent.X = CInt(My.Forms.fclsMain.Location.X + My.Forms.fclsMain.Width / 2)
-        Parent.Y = CInt(My.Forms.fclsMain.Location.Y + My.Forms.fclsMain.Height / 2)
+        Dim centreParent As New Point()
+        centreParent.X = CInt(My.Forms.fclsMain.Location.X + My.Forms.fclsMain.Width / 2)
+        centreParent.Y = CInt(My.Forms.fclsMain.Location.Y + My.Forms.fclsMain.Height / 2)
 
-        Dim Point As New Point()
-        Point.X = CInt(Parent.X - Me.Width / 2)
-        Point.Y = CInt(Parent.Y - Me.Height / 2)
+        Dim posForm As New Point()
+        posForm.X = CInt(centreParent.X - Me.Width / 2)
+        posForm.Y = CInt(centreParent.Y - Me.Height / 2)
 
-        Me.Location = Point
+        Me.Location = posForm
     End Sub
 
     Private Sub btnClayerDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClayerDefault.Click

@@ -26,7 +26,7 @@ Partial Class fclsRegistryKey
         Me.btnOk = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
         Me.lblKey = New System.Windows.Forms.Label
-        Me.lblFaclonLoc = New System.Windows.Forms.Label
+        Me.lblFalconLoc = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
         'txtKey
@@ -65,19 +65,19 @@ Partial Class fclsRegistryKey
         Me.lblKey.TabIndex = 3
         Me.lblKey.Text = "Example: ""4.33 U1"""
         '
-        'lblFaclonLoc
+        'lblFalconLoc
         '
-        Me.lblFaclonLoc.Location = New System.Drawing.Point(7, 8)
-        Me.lblFaclonLoc.Name = "lblFaclonLoc"
-        Me.lblFaclonLoc.Size = New System.Drawing.Size(461, 13)
-        Me.lblFaclonLoc.TabIndex = 4
+        Me.lblFalconLoc.Location = New System.Drawing.Point(7, 8)
+        Me.lblFalconLoc.Name = "lblFalconLoc"
+        Me.lblFalconLoc.Size = New System.Drawing.Size(461, 13)
+        Me.lblFalconLoc.TabIndex = 4
         '
         'fclsRegistryKey
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(480, 109)
-        Me.Controls.Add(Me.lblFaclonLoc)
+        Me.Controls.Add(Me.lblFalconLoc)
         Me.Controls.Add(Me.lblKey)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOk)
@@ -99,5 +99,5 @@ Partial Class fclsRegistryKey
     Friend WithEvents btnOk As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents lblKey As System.Windows.Forms.Label
-    Friend WithEvents lblFaclonLoc As System.Windows.Forms.Label
+    Friend WithEvents lblFalconLoc As System.Windows.Forms.Label
 End Class

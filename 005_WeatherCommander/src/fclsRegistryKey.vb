@@ -66,7 +66,7 @@ Public Class fclsRegistryKey
     ''' </summary>
     Private Sub fclsRegistryKey_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         txtKey.Text = m_RegKey
-        lblFaclonLoc.Text = m_FalconLoc
+        lblFalconLoc.Text = m_FalconLoc
     End Sub
 
     ''' <summary>
