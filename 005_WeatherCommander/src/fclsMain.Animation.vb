@@ -9,26 +9,26 @@ Partial Public Class fclsMain
 
     ''' <summary>
     ''' Fair preset. The value goes into both the model array and the Cell, with its colour at
-    ''' TransP. WeatherType and TypeColour are left unchanged, and the poor and inclement presets do
+    ''' Alpha. WeatherType and TypeColour are left unchanged, and the poor and inclement presets do
     ''' the same.
     ''' </summary>
     Private Sub SetCellDefaultFair(ByRef c As Cell)
         Dim iPress As Integer = 1010
         Pressure(c.X, c.Y) = iPress
         c.pressure = iPress
-        c.PressureColour = Colors.GetPressColor(iPress, TransP)
+        c.PressureColour = Colors.GetPressColor(iPress, Alpha)
 
         Dim iTemp As Integer = 18
         Temperature(c.X, c.Y) = iTemp
         c.temperature = iTemp
-        c.TemperatureColour = Colors.GetTempColor(iTemp, TransP)
+        c.TemperatureColour = Colors.GetTempColor(iTemp, Alpha)
 
         Dim index As Integer = 0
         Dim WindDir As Single = 270.0
         Dim WindSpd As Single = 8.0
         c.windDirection = WindDir
         c.windSpeed = WindSpd
-        c.WindSpeedColour = Colors.GetWindColor(WindSpd, TransP)
+        c.WindSpeedColour = Colors.GetWindColor(WindSpd, Alpha)
 
         ' The per-level wind arrays are used only when MinorPart is at least 34 and Build is above
         ' 17665. Otherwise the single-level WindHeading and WindSpeed arrays hold the wind, and
@@ -66,36 +66,36 @@ Partial Public Class fclsMain
         Dim iBase As Integer = 5000
         CumulusBase(c.X, c.Y) = iBase
         c.cbase = iBase
-        c.CBaseColour = Colors.GetCBaseColor(iBase, TransP)
+        c.CBaseColour = Colors.GetCBaseColor(iBase, Alpha)
 
         Dim iCloudDensity As Integer = 6
         CumulusDensity(c.X, c.Y) = iCloudDensity
         c.cdensity = iCloudDensity
-        c.CDensityColour = Colors.GetCDensityColor(iCloudDensity, TransP)
+        c.CDensityColour = Colors.GetCDensityColor(iCloudDensity, Alpha)
 
         Dim iSize As Integer = 3
         CumulusSize(c.X, c.Y) = iSize
         c.csize = iSize
-        c.CSizeColour = Colors.GetCSizeColor(iSize, TransP)
+        c.CSizeColour = Colors.GetCSizeColor(iSize, Alpha)
 
         Dim ihasTower As Integer = 0
         HasTowerCumulus(c.X, c.Y) = ihasTower
         c.hastower = ihasTower
-        c.HasTowerColour = Colors.GetHasTowerColor(ihasTower, TransP)
+        c.HasTowerColour = Colors.GetHasTowerColor(ihasTower, Alpha)
         Dim ihasShower As Integer = 0
         HasShowerCumulus(c.X, c.Y) = ihasShower
         c.hasshower = ihasShower
-        c.HasShowerColour = Colors.GetHasTowerColor(ihasShower, TransP)
+        c.HasShowerColour = Colors.GetHasTowerColor(ihasShower, Alpha)
 
         Dim iFogEnd As Integer = 20
         FogEndBelowLayerMapData(c.X, c.Y) = iFogEnd
         c.fogend = iFogEnd
-        c.FogEndColour = Colors.GetFogEndColor(iFogEnd, TransP)
+        c.FogEndColour = Colors.GetFogEndColor(iFogEnd, Alpha)
 
         Dim iFogZ = 0
         FogLayerZ(c.X, c.Y) = iFogZ
         c.fogz = iFogZ
-        c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+        c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
     End Sub
 
     ''' <summary>
@@ -105,19 +105,19 @@ Partial Public Class fclsMain
         Dim iPress As Integer = 995
         Pressure(c.X, c.Y) = iPress
         c.pressure = iPress
-        c.PressureColour = Colors.GetPressColor(iPress, TransP)
+        c.PressureColour = Colors.GetPressColor(iPress, Alpha)
 
         Dim iTemp As Integer = 15
         Temperature(c.X, c.Y) = iTemp
         c.temperature = iTemp
-        c.TemperatureColour = Colors.GetTempColor(iTemp, TransP)
+        c.TemperatureColour = Colors.GetTempColor(iTemp, Alpha)
 
         Dim index As Integer = 0
         Dim WindDir As Single = 270.0
         Dim WindSpd As Single = 14.0
         c.windDirection = WindDir
         c.windSpeed = WindSpd
-        c.WindSpeedColour = Colors.GetWindColor(WindSpd, TransP)
+        c.WindSpeedColour = Colors.GetWindColor(WindSpd, Alpha)
 
         If MinorPart >= 34 And build > 17665 Then
             WindHeadingNew(c.X, c.Y, index) = WindDir
@@ -145,37 +145,37 @@ Partial Public Class fclsMain
         Dim iBase As Integer = 4000
         CumulusBase(c.X, c.Y) = iBase
         c.cbase = iBase
-        c.CBaseColour = Colors.GetCBaseColor(iBase, TransP)
+        c.CBaseColour = Colors.GetCBaseColor(iBase, Alpha)
 
         Dim iCloudDensity As Integer = 9
         CumulusDensity(c.X, c.Y) = iCloudDensity
         c.cdensity = iCloudDensity
-        c.CDensityColour = Colors.GetCDensityColor(iCloudDensity, TransP)
+        c.CDensityColour = Colors.GetCDensityColor(iCloudDensity, Alpha)
 
         Dim iSize As Integer = 3
         CumulusSize(c.X, c.Y) = iSize
         c.csize = iSize
-        c.CSizeColour = Colors.GetCSizeColor(iSize, TransP)
+        c.CSizeColour = Colors.GetCSizeColor(iSize, Alpha)
 
         Dim ihasTower As Integer = 1
         HasTowerCumulus(c.X, c.Y) = ihasTower
         c.hastower = ihasTower
-        c.HasTowerColour = Colors.GetHasTowerColor(ihasTower, TransP)
+        c.HasTowerColour = Colors.GetHasTowerColor(ihasTower, Alpha)
 
         Dim ihasShower As Integer = 0
         HasShowerCumulus(c.X, c.Y) = ihasShower
         c.hasshower = ihasShower
-        c.HasShowerColour = Colors.GetHasTowerColor(ihasShower, TransP)
+        c.HasShowerColour = Colors.GetHasTowerColor(ihasShower, Alpha)
 
         Dim iFogEnd As Integer = 10
         FogEndBelowLayerMapData(c.X, c.Y) = iFogEnd
         c.fogend = iFogEnd
-        c.FogEndColour = Colors.GetFogEndColor(iFogEnd, TransP)
+        c.FogEndColour = Colors.GetFogEndColor(iFogEnd, Alpha)
 
         Dim iFogZ = 0
         FogLayerZ(c.X, c.Y) = iFogZ
         c.fogz = iFogZ
-        c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+        c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
     End Sub
 
     ''' <summary>
@@ -186,19 +186,19 @@ Partial Public Class fclsMain
         Dim iPress As Integer = 990
         Pressure(c.X, c.Y) = iPress
         c.pressure = iPress
-        c.PressureColour = Colors.GetPressColor(iPress, TransP)
+        c.PressureColour = Colors.GetPressColor(iPress, Alpha)
 
         Dim iTemp As Integer = 10
         Temperature(c.X, c.Y) = iTemp
         c.temperature = iTemp
-        c.TemperatureColour = Colors.GetTempColor(iTemp, TransP)
+        c.TemperatureColour = Colors.GetTempColor(iTemp, Alpha)
 
         Dim index As Integer = 0
         Dim WindDir As Single = 270.0
         Dim WindSpd As Single = 18.0
         c.windDirection = WindDir
         c.windSpeed = WindSpd
-        c.WindSpeedColour = Colors.GetWindColor(WindSpd, TransP)
+        c.WindSpeedColour = Colors.GetWindColor(WindSpd, Alpha)
 
         If MinorPart >= 34 And build > 17665 Then
             WindHeadingNew(c.X, c.Y, index) = WindDir
@@ -226,42 +226,42 @@ Partial Public Class fclsMain
         Dim iBase As Integer = 3000
         CumulusBase(c.X, c.Y) = iBase
         c.cbase = iBase
-        c.CBaseColour = Colors.GetCBaseColor(iBase, TransP)
+        c.CBaseColour = Colors.GetCBaseColor(iBase, Alpha)
 
         Dim iCloudDensity As Integer = 13
         CumulusDensity(c.X, c.Y) = iCloudDensity
         c.cdensity = iCloudDensity
-        c.CDensityColour = Colors.GetCDensityColor(iCloudDensity, TransP)
+        c.CDensityColour = Colors.GetCDensityColor(iCloudDensity, Alpha)
 
         Dim iSize As Integer = 3
         CumulusSize(c.X, c.Y) = iSize
         c.csize = iSize
-        c.CSizeColour = Colors.GetCSizeColor(iSize, TransP)
+        c.CSizeColour = Colors.GetCSizeColor(iSize, Alpha)
 
         Dim ihasTower As Integer = 1
         HasTowerCumulus(c.X, c.Y) = ihasTower
         c.hastower = ihasTower
-        c.HasTowerColour = Colors.GetHasTowerColor(ihasTower, TransP)
+        c.HasTowerColour = Colors.GetHasTowerColor(ihasTower, Alpha)
 
         Dim ihasShower As Integer = 1
         HasShowerCumulus(c.X, c.Y) = ihasShower
         c.hasshower = ihasShower
-        c.HasShowerColour = Colors.GetHasTowerColor(ihasShower, TransP)
+        c.HasShowerColour = Colors.GetHasTowerColor(ihasShower, Alpha)
 
         Dim iFogEnd As Integer = 5
         FogEndBelowLayerMapData(c.X, c.Y) = iFogEnd
         c.fogend = iFogEnd
-        c.FogEndColour = Colors.GetFogEndColor(iFogEnd, TransP)
+        c.FogEndColour = Colors.GetFogEndColor(iFogEnd, Alpha)
 
         Dim iFogZ = 0
         FogLayerZ(c.X, c.Y) = iFogZ
         c.fogz = iFogZ
-        c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+        c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
     End Sub
 
     ''' <summary>
     ''' Copies the model arrays into each Cell the map supplies and recomputes every colour with
-    ''' transparency 50, whatever TransP is.
+    ''' alpha 50, whatever Alpha is.
     ''' </summary>
     Public Sub GridInitialise(ByVal sender As Object, ByVal e As MapControl.Map.GridInitialiseArgs)
         Dim iFogEnd As Single

@@ -542,12 +542,12 @@ Partial Public Class fclsMain
         ' The opacity is an alpha value from 0 to 255, shown as a percent. Example: 128 shows
         ' "50%".
         lblFillPerc.Text = Math.Round(trbOpacity.Value / 255 * 100, 0) & "%"
-        ' TransP is shared with the other slider handlers, and they reset it to 255. The chosen
+        ' Alpha is shared with the other slider handlers, and they reset it to 255. The chosen
         ' opacity therefore colors the labels only until another of those sliders moves. trbFogEnd
-        ' then uses whatever value TransP last held.
-        TransP = trbOpacity.Value
-        lblTempCVal.BackColor = Colors.GetTempColor(trbTemp.Value, TransP)
-        lblWindSpd.BackColor = Colors.GetWindColor(trbWindSpeed.Value, TransP)
+        ' then uses whatever value Alpha last held.
+        Alpha = trbOpacity.Value
+        lblTempCVal.BackColor = Colors.GetTempColor(trbTemp.Value, Alpha)
+        lblWindSpd.BackColor = Colors.GetWindColor(trbWindSpeed.Value, Alpha)
         Map1.opacity = trbOpacity.Value
 
     End Sub
@@ -612,9 +612,9 @@ Partial Public Class fclsMain
     Private Sub trbPressure_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles trbPressure.ValueChanged
         lblPressHpaVal.Text = trbPressure.Value
         lblPressInVal.Text = Format(HpaToInHg(trbPressure.Value), "#0.00")
-        TransP = 255
-        lblPressHpaVal.BackColor = Colors.GetPressColor(trbPressure.Value, TransP)
-        lblPressInVal.BackColor = Colors.GetPressColor(trbPressure.Value, TransP)
+        Alpha = 255
+        lblPressHpaVal.BackColor = Colors.GetPressColor(trbPressure.Value, Alpha)
+        lblPressInVal.BackColor = Colors.GetPressColor(trbPressure.Value, Alpha)
         ' The pressure labels slide alongside the bar. 950 hPa sits at the bottom and 950 + PRange
         ' = 1060 hPa at the top. Example: with 220 px between top and bottom, the scale is 2 px
         ' per hPa, so 1005 hPa places the labels 110 px above the bottom.
@@ -633,9 +633,9 @@ Partial Public Class fclsMain
         lblTempCVal.Text = trbTemp.Value & " C"
         ' The Fahrenheit value is rounded down, not to nearest.
         lblTempFVal.Text = Math.Floor(CtoF(trbTemp.Value)) & " F"
-        TransP = 255
-        lblTempCVal.BackColor = Colors.GetTempColor(trbTemp.Value, TransP)
-        lblTempFVal.BackColor = Colors.GetTempColor(trbTemp.Value, TransP)
+        Alpha = 255
+        lblTempCVal.BackColor = Colors.GetTempColor(trbTemp.Value, Alpha)
+        lblTempFVal.BackColor = Colors.GetTempColor(trbTemp.Value, Alpha)
         ' The temperature labels slide alongside the bar. -20 C sits at the bottom and 40 C at the
         ' top, which makes TRange 60. Example: 10 C is 30 of 60 steps, so the labels sit halfway
         ' up.
@@ -648,14 +648,14 @@ Partial Public Class fclsMain
         lblTempCVal.Location = New Point(TempX, TempY)
         TempX = trbTemp.Location.X + 66
         lblTempFVal.Location = New Point(TempX, TempY)
-        lblTempCVal.BackColor = Colors.GetTempColor(trbTemp.Value, TransP)
-        lblTempFVal.BackColor = Colors.GetTempColor(trbTemp.Value, TransP)
+        lblTempCVal.BackColor = Colors.GetTempColor(trbTemp.Value, Alpha)
+        lblTempFVal.BackColor = Colors.GetTempColor(trbTemp.Value, Alpha)
     End Sub
 
     Private Sub trbWindSpeed_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles trbWindSpeed.ValueChanged
         lblWindSpd.Text = trbWindSpeed.Value & " kts"
-        TransP = 255
-        lblWindSpd.BackColor = Colors.GetWindColor(trbWindSpeed.Value, TransP)
+        Alpha = 255
+        lblWindSpd.BackColor = Colors.GetWindColor(trbWindSpeed.Value, Alpha)
     End Sub
     Private Sub trbCumulusBase_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles trbCumulusBase.ValueChanged
         ' Each slider step shows as 100 in the label. Example: 45 shows 4500.
@@ -708,7 +708,7 @@ Partial Public Class fclsMain
             TempVal = Math.Round(TempVal, 0)
         End If
         lblFogEndValue.Text = TempVal
-        lblFogEndValue.BackColor = Colors.GetFogEndColor(trbFogEnd.Value / 10, TransP)
+        lblFogEndValue.BackColor = Colors.GetFogEndColor(trbFogEnd.Value / 10, Alpha)
     End Sub
 
     Private Sub trbFogZ_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles trbFogZ.ValueChanged

@@ -331,12 +331,12 @@ Partial Public Class fclsMain
                             Case 1
                                 Pressure(c.X, c.Y) = trbPressure.Value
                                 c.pressure = CSng(trbPressure.Value)
-                                c.PressureColour = Colors.GetPressColor(trbPressure.Value, TransP)
+                                c.PressureColour = Colors.GetPressColor(trbPressure.Value, Alpha)
 
                             Case 2
                                 Temperature(c.X, c.Y) = trbTemp.Value
                                 c.temperature = CSng(trbTemp.Value)
-                                c.TemperatureColour = Colors.GetTempColor(trbTemp.Value, TransP)
+                                c.TemperatureColour = Colors.GetTempColor(trbTemp.Value, Alpha)
 
                             Case 3
                                 ' With this check true, wind is kept per cell and per level in
@@ -378,7 +378,7 @@ Partial Public Class fclsMain
 
                                 c.windDirection = CSng(Val(lblWindHdg.Text))
                                 c.windSpeed = CSng(trbWindSpeed.Value)
-                                c.WindSpeedColour = Colors.GetWindColor(trbWindSpeed.Value, TransP)
+                                c.WindSpeedColour = Colors.GetWindColor(trbWindSpeed.Value, Alpha)
 
                             Case 4
                                 ' The trackbar counts hundreds of feet. For example, 35 is stored
@@ -386,7 +386,7 @@ Partial Public Class fclsMain
                                 iCbase = trbCumulusBase.Value * 100
                                 CumulusBase(c.X, c.Y) = iCbase
                                 c.cbase = iCbase
-                                c.CBaseColour = Colors.GetCBaseColor(iCbase, TransP)
+                                c.CBaseColour = Colors.GetCBaseColor(iCbase, Alpha)
 
                             Case 5
                                 ' The density trackbar runs 1..4 and is stored as 1, 5, 9 or 13
@@ -413,12 +413,12 @@ Partial Public Class fclsMain
 
                                 CumulusDensity(c.X, c.Y) = iCDensity
                                 c.cdensity = iCDensity
-                                c.CDensityColour = Colors.GetCDensityColor(iCDensity, TransP)
+                                c.CDensityColour = Colors.GetCDensityColor(iCDensity, Alpha)
 
                             Case 6
                                 CumulusSize(c.X, c.Y) = trbCumulusSize.Value
                                 c.csize = CSng(trbCumulusSize.Value)
-                                c.CSizeColour = Colors.GetCSizeColor(trbCumulusSize.Value, TransP)
+                                c.CSizeColour = Colors.GetCSizeColor(trbCumulusSize.Value, Alpha)
 
                             Case 7
                                 If lblHasTower.Text = "YES" Then
@@ -428,7 +428,7 @@ Partial Public Class fclsMain
                                 End If
                                 HasTowerCumulus(c.X, c.Y) = iHasTower
                                 c.hastower = iHasTower
-                                c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, TransP)
+                                c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, Alpha)
 
                             Case 8
                                 If lblHasShower.Text = "YES" Then
@@ -438,14 +438,14 @@ Partial Public Class fclsMain
                                 End If
                                 HasShowerCumulus(c.X, c.Y) = iHasShower
                                 c.hasshower = iHasShower
-                                c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, TransP)
+                                c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, Alpha)
 
                             Case 9
                                 ' The trackbar counts tenths. For example, 55 is stored as 5.5,
                                 ' shown as "5.5 km". The picker multiplies by 10 to go back.
                                 FogEndBelowLayerMapData(c.X, c.Y) = trbFogEnd.Value / 10
                                 c.fogend = trbFogEnd.Value / 10
-                                c.FogEndColour = Colors.GetFogEndColor(trbFogEnd.Value / 10, TransP)
+                                c.FogEndColour = Colors.GetFogEndColor(trbFogEnd.Value / 10, Alpha)
 
                             Case 10
                                 ' Same hundreds scale as the cloud base. For example, trackbar 12
@@ -453,7 +453,7 @@ Partial Public Class fclsMain
                                 iFogZ = trbFogZ.Value * 100
                                 FogLayerZ(c.X, c.Y) = iFogZ
                                 c.fogz = iFogZ
-                                c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+                                c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
 
                         End Select
 
@@ -740,18 +740,18 @@ Partial Public Class fclsMain
         iPress = 1035
         Pressure(c.X, c.Y) = iPress
         c.pressure = iPress
-        c.PressureColour = Colors.GetPressColor(iPress, TransP)
+        c.PressureColour = Colors.GetPressColor(iPress, Alpha)
 
         iTemp = 18
         Temperature(c.X, c.Y) = iTemp
         c.temperature = iTemp
-        c.TemperatureColour = Colors.GetTempColor(iTemp, TransP)
+        c.TemperatureColour = Colors.GetTempColor(iTemp, Alpha)
 
         iWindHdg = 270
         iWindVel = 5
         c.windDirection = iWindHdg
         c.windSpeed = iWindVel
-        c.WindSpeedColour = Colors.GetWindColor(iWindVel, TransP)
+        c.WindSpeedColour = Colors.GetWindColor(iWindVel, Alpha)
 
         ' Same wind rule as painting. The defaults go to level 0, and levels 1..9 are derived only
         ' when ground level is the selected one.
@@ -779,39 +779,39 @@ Partial Public Class fclsMain
         iCbase = 8000
         CumulusBase(c.X, c.Y) = iCbase
         c.cbase = iCbase
-        c.CBaseColour = Colors.GetCBaseColor(iCbase, TransP)
+        c.CBaseColour = Colors.GetCBaseColor(iCbase, Alpha)
 
         iCDensity = 5
         CumulusDensity(c.X, c.Y) = iCDensity
         c.cdensity = iCDensity
-        c.CDensityColour = Colors.GetCDensityColor(iCDensity, TransP)
+        c.CDensityColour = Colors.GetCDensityColor(iCDensity, Alpha)
 
         iCSize = 5
         CumulusSize(c.X, c.Y) = iCSize
         c.csize = iCSize
-        c.CSizeColour = Colors.GetCSizeColor(iCSize, TransP)
+        c.CSizeColour = Colors.GetCSizeColor(iCSize, Alpha)
 
         iHasTower = 0
         HasTowerCumulus(c.X, c.Y) = iHasTower
         c.hastower = iHasTower
-        c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, TransP)
+        c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, Alpha)
 
         iHasShower = 0
         HasShowerCumulus(c.X, c.Y) = iHasShower
         c.hasshower = iHasShower
-        c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, TransP)
+        c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, Alpha)
 
         ' Stored directly in kilometres, unlike painting, which divides the trackbar by 10. 60 is
         ' the top of the highest fog-end legend band.
         iFogEndBelow = 60
         FogEndBelowLayerMapData(c.X, c.Y) = iFogEndBelow
         c.fogend = iFogEndBelow
-        c.FogEndColour = Colors.GetFogEndColor(iFogEndBelow, TransP)
+        c.FogEndColour = Colors.GetFogEndColor(iFogEndBelow, Alpha)
 
         iFogZ = 0
         FogLayerZ(c.X, c.Y) = iFogZ
         c.fogz = iFogZ
-        c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+        c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
 
     End Sub
 

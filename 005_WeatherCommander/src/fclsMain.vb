@@ -76,7 +76,7 @@ Partial Public Class fclsMain
 
     Private Colors As clsColors 'Color objects for weather types.
 
-    Dim TransP As Integer 'Transparency for color objects.
+    Dim Alpha As Integer 'Alpha (opacity) for color objects.
 
     Dim MapFileName As String
 
