@@ -252,8 +252,6 @@ Public Class clsColors
     Public Function GetCBaseColor(ByVal Value As Integer, ByVal Alpha As Integer) As Color
         Dim ColorA As Color
 
-        ' Math.Abs throws OverflowException for Integer.MinValue, the one value with no positive
-        ' counterpart.
         Value = Math.Abs(Value)
 
         If Value > 9500 And Value <= 10000 Then
@@ -411,8 +409,7 @@ Public Class clsColors
 
         Dim ColorA As Color
 
-        ' The sign is dropped so negative altitudes take the same colour as positive ones. As in
-        ' GetCBaseColor, Integer.MinValue makes Math.Abs throw OverflowException.
+        ' The sign is dropped so negative altitudes take the same colour as positive ones.
         Value = Math.Abs(Value)
 
         If Value > 9500 And Value <= 10000 Then

@@ -282,7 +282,6 @@ Partial Public Class fclsMain
             c.hasshower = HasShowerCumulus(c.X, c.Y)
             iFogEnd = FogEndBelowLayerMapData(c.X, c.Y)
             ' Fog end below 10 keeps one decimal and larger values are rounded to whole numbers.
-            ' Round goes half to even, so 7.46 becomes 7.5 and 12.5 becomes 12.
             If iFogEnd < 10 Then
                 iFogEnd = Round(iFogEnd, 1)
             Else
@@ -410,8 +409,6 @@ Partial Public Class fclsMain
                 End If
             Loop
 
-            ' Passing the Single to an Integer parameter rounds half to even, so 2.5 becomes 2 and
-            ' 3.5 becomes 4.
             ShiftAllCells(cellx, celly)
 
             ' The redraw is skipped until a bitmap exists. Invoke throws once the form is closing,
@@ -554,7 +551,6 @@ Partial Public Class fclsMain
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' The Finally block still disposes the base form if disposing the components throws.
         Try
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()

@@ -167,8 +167,6 @@ Partial Public Class fclsMain
             Month = CInt(numMonth.Value)
             Day = CInt(numDay.Value)
 
-            ' BitConverter uses the machine's byte order, which is little-endian on x86 and x64
-            ' Windows.
             Dim bytYear() As Byte = BitConverter.GetBytes(Me.Year)
             Array.Resize(OutArray, OutArray.Length + 4)
             Array.Copy(bytYear, 0, OutArray, n, 4)
@@ -667,8 +665,6 @@ Partial Public Class fclsMain
             If Mid(s, 1, 1) <> "#" Then
                 Dim TmpS As String = FirstWord(s)
                 If IsNumeric(TmpS) Then
-                    ' CInt rounds a fractional value to the nearest even integer. For example,
-                    ' "2.5" becomes 2.
                     XCELLS = CInt(TmpS)
                     CellsLine = n
                     Exit For
@@ -771,8 +767,6 @@ Partial Public Class fclsMain
                 For k As Integer = 0 To YCELLS - 1
                     Tmp = FirstWord(s)
                     s = CutFirstWord(s)
-                    ' CInt rounds to the nearest even integer. For example, "1013.6" becomes 1014,
-                    ' which the binary save then writes as 1014.0.
                     If IsNumeric(Tmp) Then Pressure(k, n) = CInt(Tmp)
                 Next
             End If

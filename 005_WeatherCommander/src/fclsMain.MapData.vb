@@ -163,8 +163,6 @@ Partial Public Class fclsMain
         Array.Clear(Pressure, 0, Pressure.Length)
         For X As Integer = 0 To XCELLS - 1
             For Y As Integer = 0 To YCELLS - 1
-                ' Pressure is an Integer grid, so the stored Single is rounded half to even on
-                ' assignment. For example, 1013.5 becomes 1014.
                 Pressure(Y, X) = BitConverter.ToSingle(filedata, ptr)
                 ptr = ptr + 4
             Next Y

@@ -485,8 +485,6 @@ Partial Public Class fclsMain
     ''' 0 or is no .fmap; SetRecentFile still runs to refresh the menu.
     ''' </summary>
     Private Sub UpdateRecent()
-        ' VB array bounds are upper indexes, so these hold 13 slots, one more than the twelve
-        ' recent entries.
         Dim arrTmpRecent(12) As String
         Dim arrExt(12) As String
         Array.Clear(arrExt, 0, arrExt.Length)
@@ -525,8 +523,6 @@ Partial Public Class fclsMain
         SetRecentFile()
     End Sub
     Private Sub MakeTrayIcon()
-        ' The fields are declared WithEvents, so any Handles clauses attach when these are
-        ' assigned.
         mnuTrayDisplayForm = New ToolStripMenuItem("Show")
         mnuTrayLoc = New ToolStripMenuItem("Reset")
         mnuTraySep1 = New ToolStripSeparator

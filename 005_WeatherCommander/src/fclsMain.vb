@@ -18,18 +18,10 @@ Partial Public Class fclsMain
     Private strFalconDir As String 'String to store local falcon location.
 
     Private MissionPath As String 'Folder path for mission files.
-    ''' <summary>
-    ''' String fields start as Nothing, and in Visual Basic Nothing = "" is True, so an unset path
-    ''' and an empty path compare alike.
-    ''' </summary>
     Private strLastFile As String 'Last opened file (backup purposes).
     Private strLastTheatre As String 'Last theatre opened (backup purposes).
 
     Private strThrMap As String
-    ''' <summary>
-    ''' Dim in a class declares a Private field, so CurTheater and the other Dim fields are as
-    ''' private as those marked Private.
-    ''' </summary>
     Dim CurTheater As String 'Currently loaded theatre.
     'File locations.
     Private arrTheaters() As Theaters
@@ -47,10 +39,6 @@ Partial Public Class fclsMain
 
     Private FalconVer As FalconType
 
-    ''' <summary>
-    ''' Public fields can be read and written by any code holding this form, with no check on the
-    ''' values set.
-    ''' </summary>
     Public Ver As String
     Public MajorPart As Integer
     Public MinorPart As Integer
@@ -68,10 +56,6 @@ Partial Public Class fclsMain
     Private objectdir As String
     Private sounddir As String
 
-    ''' <summary>
-    ''' A Bitmap holds unmanaged GDI+ memory until Dispose is called, so a replaced bitmap keeps
-    ''' that memory until the garbage collector finalizes it.
-    ''' </summary>
     Private bitThrMap As Bitmap 'Theater terrain bitmap.
 
     Private Colors As clsColors 'Color objects for weather types.
@@ -85,10 +69,6 @@ Partial Public Class fclsMain
     Dim LatestFileVersion As Integer
     Dim arrLines() As String
 
-    ''' <summary>
-    ''' This list is Nothing until assigned, so UBound or For Each on it before then throws an
-    ''' exception.
-    ''' </summary>
     Dim arrRecentList() As String
 
     Dim TheaterSizeX As Integer
@@ -103,11 +83,6 @@ Partial Public Class fclsMain
     Dim XCELLSLarge As Integer
     Dim YCELLSLarge As Integer
 
-    ''' <summary>
-    ''' Inside this class the fields Year, Month and Day hide the Visual Basic runtime functions of
-    ''' the same names. A call such as Year(someDate) here binds to the field and does not compile,
-    ''' so use DateAndTime.Year or the Date properties instead.
-    ''' </summary>
     Dim Year As Integer
     Dim Month As Integer
     Dim Day As Integer
@@ -119,11 +94,6 @@ Partial Public Class fclsMain
     Dim Map_ContrailLayer() As Integer 'Unknown what this is supposed to represent.
 
 
-    ''' <summary>
-    ''' Each grid is declared without bounds and stays Nothing until a ReDim sizes it, so reading a
-    ''' cell first throws NullReferenceException. ReDim Preserve can only change the last dimension,
-    ''' so resizing the first bound needs a fresh array and a copy.
-    ''' </summary>
     Dim WeatherType(,) As Integer
     Dim Pressure(,) As Integer
     Dim Temperature(,) As Single
@@ -144,11 +114,6 @@ Partial Public Class fclsMain
 
     'Temp arrays prior to AddWeatherInfo():
     Dim WeatherTypeOrg(,) As Integer
-    ''' <summary>
-    ''' Assigning one array variable to another shares a single array rather than copying its cells.
-    ''' These Org grids hold a separate snapshot only if they are filled by Clone, Array.Copy or a
-    ''' loop.
-    ''' </summary>
     Dim PressureOrg(,) As Integer
     Dim TemperatureOrg(,) As Single
     Dim WindSpeedOrgNew(,,) As Single
@@ -157,11 +122,6 @@ Partial Public Class fclsMain
     Dim WindHeadingOrg(,) As Single
 
 
-    ''' <summary>
-    ''' These Large grids are Single even where the matching grids, WeatherType and Pressure, are
-    ''' Integer. A value moved back is converted with rounding to the nearest even integer on a tie,
-    ''' so 2.5 becomes 2 and 3.5 becomes 4.
-    ''' </summary>
     Dim WeatherTypeLarge(,) As Single
     Dim PressureLarge(,) As Single
     Dim TemperatureLarge(,) As Single
@@ -189,10 +149,6 @@ Partial Public Class fclsMain
     Dim g_fWxFogEndFair As Single
     Dim g_fWxFogStartFair As Single
 
-    ''' <summary>
-    ''' These hold zero until assigned. Integer division by zero with \ or Mod throws
-    ''' DivideByZeroException, while / gives Infinity or NaN without an error.
-    ''' </summary>
     Dim NUMCELLS As Integer
     Dim CELLSIZE As Integer
     Dim HALFCELLSIZE As Single
