@@ -91,7 +91,7 @@ Partial Public Class fclsMain
     Dim Map_Wind_Speed As Single
     Dim Map_StratusZ_Fair As Integer
     Dim Map_StratusZ_Incl As Integer
-    Dim Map_ContrailLayer() As Integer 'Unknown what this is supposed to represent.
+    Dim Map_ContrailLayer() As Integer 'Contrail altitudes in feet: sunny, fair, poor, inclement.
 
 
     Dim WeatherType(,) As Integer
