@@ -64,12 +64,12 @@ Public Class fclsBasics
     Private Sub fclsBasics_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The dial shows the opposite of the stored heading, wrapped into 0..359. For example, 90
         ' shows as 270 and 0 shows as 180.
-        Dim m_Map_Wind_Heading_Show As Integer = m_Map_Wind_Heading - 180
-        If m_Map_Wind_Heading_Show < 0 Then
-            m_Map_Wind_Heading_Show = 360 + m_Map_Wind_Heading_Show
+        Dim DialLevel As Integer = m_Map_Wind_Heading - 180
+        If DialLevel < 0 Then
+            DialLevel = 360 + DialLevel
         End If
 
-        dlcMoveDir.Level = m_Map_Wind_Heading_Show
+        dlcMoveDir.Level = DialLevel
         ' Speed must lie in 0..50 or the trackbar throws; CInt rounds any fraction.
         trbMoveSpd.Value = CInt(m_Map_Wind_Speed)
         setClayers()
@@ -105,7 +105,7 @@ Public Class fclsBasics
     End Sub
 
 #End Region
-#Region "Contrial Layer scrolling"
+#Region "Contrail Layer scrolling"
 
     Private Sub trbSunny_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles trbSunny.Scroll
         setSunnyScroll()
@@ -125,49 +125,49 @@ Public Class fclsBasics
 
     Private Sub setClayers()
         ' Trackbars work in hundreds of feet, so 34000 becomes 340.
-        Dim m_Sunny As Integer = CInt(m_Map_ContrailLayer(0) / 100)
-        Dim m_Fair As Integer = CInt(m_Map_ContrailLayer(1) / 100)
-        Dim m_Poor As Integer = CInt(m_Map_ContrailLayer(2) / 100)
-        Dim m_Incl As Integer = CInt(m_Map_ContrailLayer(3) / 100)
+        Dim Sunny As Integer = CInt(m_Map_ContrailLayer(0) / 100)
+        Dim Fair As Integer = CInt(m_Map_ContrailLayer(1) / 100)
+        Dim Poor As Integer = CInt(m_Map_ContrailLayer(2) / 100)
+        Dim Incl As Integer = CInt(m_Map_ContrailLayer(3) / 100)
 
         ' Zero means unset and takes this type's default. Other values are clamped to the trackbar
         ' range 200..400, since a value outside it would throw.
-        If m_Sunny = 0 Then
-            m_Sunny = 340
-        ElseIf m_Sunny > 0 And m_Sunny < 200 Then
-            m_Sunny = 200
-        ElseIf m_Sunny > 400 Then
-            m_Sunny = 400
+        If Sunny = 0 Then
+            Sunny = 340
+        ElseIf Sunny > 0 And Sunny < 200 Then
+            Sunny = 200
+        ElseIf Sunny > 400 Then
+            Sunny = 400
         End If
 
-        If m_Fair = 0 Then
-            m_Fair = 280
-        ElseIf m_Fair > 0 And m_Fair < 200 Then
-            m_Fair = 200
-        ElseIf m_Fair > 400 Then
-            m_Fair = 400
+        If Fair = 0 Then
+            Fair = 280
+        ElseIf Fair > 0 And Fair < 200 Then
+            Fair = 200
+        ElseIf Fair > 400 Then
+            Fair = 400
         End If
 
-        If m_Poor = 0 Then
-            m_Poor = 250
-        ElseIf m_Poor > 0 And m_Poor < 200 Then
-            m_Poor = 200
-        ElseIf m_Poor > 400 Then
-            m_Poor = 400
+        If Poor = 0 Then
+            Poor = 250
+        ElseIf Poor > 0 And Poor < 200 Then
+            Poor = 200
+        ElseIf Poor > 400 Then
+            Poor = 400
         End If
 
-        If m_Incl = 0 Then
-            m_Incl = 200
-        ElseIf m_Incl > 0 And m_Incl < 200 Then
-            m_Incl = 200
-        ElseIf m_Incl > 400 Then
-            m_Incl = 400
+        If Incl = 0 Then
+            Incl = 200
+        ElseIf Incl > 0 And Incl < 200 Then
+            Incl = 200
+        ElseIf Incl > 400 Then
+            Incl = 400
         End If
 
-        trbSunny.Value = m_Sunny
-        trbFair.Value = m_Fair
-        trbPoor.Value = m_Poor
-        trbIncl.Value = m_Incl
+        trbSunny.Value = Sunny
+        trbFair.Value = Fair
+        trbPoor.Value = Poor
+        trbIncl.Value = Incl
 
         ' Setting Value does not raise Scroll, so labels and the array are refreshed here.
         setSunnyScroll()
@@ -187,16 +187,16 @@ Public Class fclsBasics
     End Sub
 
 #End Region
-#Region "Dircetion"
+#Region "Direction"
 
     Private Sub dlcMoveDir_Changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles dlcMoveDir.Changed
         ' Inverse of the Load conversion: a dial level of 270 stores heading 90.
-        Dim m_Map_Wind_Heading_Show As Single = dlcMoveDir.Level - 180
-        If m_Map_Wind_Heading_Show < 0 Then
-            m_Map_Wind_Heading_Show = m_Map_Wind_Heading_Show + 360
+        Dim Heading As Single = dlcMoveDir.Level - 180
+        If Heading < 0 Then
+            Heading = Heading + 360
         End If
 
-        m_Map_Wind_Heading = CInt(m_Map_Wind_Heading_Show)
+        m_Map_Wind_Heading = CInt(Heading)
         lblMoveDir.Text = CStr(m_Map_Wind_Heading)
     End Sub
 
@@ -205,35 +205,35 @@ Public Class fclsBasics
 
     Private Sub setSunnyScroll()
         ' Splits hundreds of feet into thousands and hundreds, so 345 shows as "34.500".
-        Dim m_Sunny As Integer = CInt(Math.Floor(trbSunny.Value / 10))
-        Dim m_Sunny_KOMA As Integer = trbSunny.Value - m_Sunny * 10
+        Dim Thousands As Integer = CInt(Math.Floor(trbSunny.Value / 10))
+        Dim Hundreds As Integer = trbSunny.Value - Thousands * 10
 
-        lblSunnyFull.Text = CStr(m_Sunny) + "." + CStr(m_Sunny_KOMA) + "00"
+        lblSunnyFull.Text = CStr(Thousands) + "." + CStr(Hundreds) + "00"
         m_Map_ContrailLayer(0) = trbSunny.Value * 100
     End Sub
 
     Private Sub setFairScroll()
-        Dim m_Fair As Integer = CInt(Math.Floor(trbFair.Value / 10))
-        Dim m_Fair_KOMA As Integer = trbFair.Value - m_Fair * 10
+        Dim Thousands As Integer = CInt(Math.Floor(trbFair.Value / 10))
+        Dim Hundreds As Integer = trbFair.Value - Thousands * 10
 
-        lblFairFull.Text = CStr(m_Fair) + "." + CStr(m_Fair_KOMA) + "00"
+        lblFairFull.Text = CStr(Thousands) + "." + CStr(Hundreds) + "00"
         m_Map_ContrailLayer(1) = trbFair.Value * 100
     End Sub
 
     Private Sub setPoorScroll()
-        Dim m_Poor As Integer = CInt(Math.Floor(trbPoor.Value / 10))
-        Dim m_Poor_KOMA As Integer = trbPoor.Value - m_Poor * 10
+        Dim Thousands As Integer = CInt(Math.Floor(trbPoor.Value / 10))
+        Dim Hundreds As Integer = trbPoor.Value - Thousands * 10
 
-        lblPoorFull.Text = CStr(m_Poor) + "." + CStr(m_Poor_KOMA) + "00"
+        lblPoorFull.Text = CStr(Thousands) + "." + CStr(Hundreds) + "00"
         m_Map_ContrailLayer(2) = trbPoor.Value * 100
     End Sub
 
     Private Sub setInclScroll()
 
-        Dim m_Incl As Integer = CInt(Math.Floor(trbIncl.Value / 10))
-        Dim m_Incl_KOMA As Integer = trbIncl.Value - m_Incl * 10
+        Dim Thousands As Integer = CInt(Math.Floor(trbIncl.Value / 10))
+        Dim Hundreds As Integer = trbIncl.Value - Thousands * 10
 
-        lblInclFull.Text = CStr(m_Incl) + "." + CStr(m_Incl_KOMA) + "00"
+        lblInclFull.Text = CStr(Thousands) + "." + CStr(Hundreds) + "00"
         m_Map_ContrailLayer(3) = trbIncl.Value * 100
     End Sub
 
