@@ -295,7 +295,7 @@ Partial Public Class fclsMain
                 Dim iHasShower As Integer
                 Dim iFogZ As Integer
                 Dim altitudeDirection As Single
-                Dim windSpeedDelta As Single
+                Dim altitudeSpeed As Single
 
                 For Each c As Cell In e.cell
                     lblCursorValue.Text = "Cursor Value at X: " & c.X & " Y: " & c.Y
@@ -364,10 +364,10 @@ Partial Public Class fclsMain
                                             WindHeadingNew(c.X, c.Y, i) = altitudeDirection
                                             altitudeDirection += 4
                                         Next i
-                                        windSpeedDelta = WindSpeedNew(c.X, c.Y, SelectedAlt) + 2.5
+                                        altitudeSpeed = WindSpeedNew(c.X, c.Y, SelectedAlt) + 2.5
                                         For i As Integer = 1 To 9
-                                            WindSpeedNew(c.X, c.Y, i) = windSpeedDelta
-                                            windSpeedDelta += 2.5
+                                            WindSpeedNew(c.X, c.Y, i) = altitudeSpeed
+                                            altitudeSpeed += 2.5
                                         Next i
                                     End If
 
@@ -724,8 +724,8 @@ Partial Public Class fclsMain
         Dim iPress As Integer
         Dim iTemp As Integer
         Dim iAlt As Integer = 0
-        Dim iWindHdg As Single
-        Dim iWindVel As Single
+        Dim WindDir As Single
+        Dim WindSpd As Single
         Dim iCbase As Integer
         Dim iCDensity As Integer
         Dim iCSize As Integer
@@ -734,7 +734,7 @@ Partial Public Class fclsMain
         Dim iFogEndBelow As Integer
         Dim iFogZ As Integer
         Dim altitudeDirection As Single
-        Dim windSpeedDelta As Single
+        Dim altitudeSpeed As Single
 
         ' Press: 1035 Temp: 18 WindHdg: 270 WindVel: 5 Cb: 8000 Frng: 60 Cden: 5 Csiz: 5 Hast: 0 Hshw: 0 ( SU )
         iPress = 1035
@@ -747,17 +747,17 @@ Partial Public Class fclsMain
         c.temperature = iTemp
         c.TemperatureColour = Colors.GetTempColor(iTemp, Alpha)
 
-        iWindHdg = 270
-        iWindVel = 5
-        c.windDirection = iWindHdg
-        c.windSpeed = iWindVel
-        c.WindSpeedColour = Colors.GetWindColor(iWindVel, Alpha)
+        WindDir = 270
+        WindSpd = 5
+        c.windDirection = WindDir
+        c.windSpeed = WindSpd
+        c.WindSpeedColour = Colors.GetWindColor(WindSpd, Alpha)
 
         ' Same wind rule as painting. The defaults go to level 0, and levels 1..9 are derived only
         ' when ground level is the selected one.
         If MinorPart >= 34 And Build > 17665 Then
-            WindHeadingNew(c.X, c.Y, iAlt) = iWindHdg
-            WindSpeedNew(c.X, c.Y, iAlt) = iWindVel
+            WindHeadingNew(c.X, c.Y, iAlt) = WindDir
+            WindSpeedNew(c.X, c.Y, iAlt) = WindSpd
             If SelectedAlt = 0 Then
                 altitudeDirection = WindHeadingNew(c.X, c.Y, iAlt) + 4
                 For i As Integer = 1 To 9
@@ -765,15 +765,15 @@ Partial Public Class fclsMain
                     WindHeadingNew(c.X, c.Y, i) = altitudeDirection
                     altitudeDirection += 4
                 Next i
-                windSpeedDelta = WindSpeedNew(c.X, c.Y, iAlt) + 2.5
+                altitudeSpeed = WindSpeedNew(c.X, c.Y, iAlt) + 2.5
                 For i As Integer = 1 To 9
-                    WindSpeedNew(c.X, c.Y, i) = windSpeedDelta
-                    windSpeedDelta += 2.5
+                    WindSpeedNew(c.X, c.Y, i) = altitudeSpeed
+                    altitudeSpeed += 2.5
                 Next i
             End If
         Else
-            WindHeading(c.X, c.Y) = iWindHdg
-            WindSpeed(c.X, c.Y) = iWindVel
+            WindHeading(c.X, c.Y) = WindDir
+            WindSpeed(c.X, c.Y) = WindSpd
         End If
 
         iCbase = 8000
