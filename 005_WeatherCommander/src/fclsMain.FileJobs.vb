@@ -14,10 +14,6 @@ Imports System.IO
 Partial Public Class fclsMain
     Inherits System.Windows.Forms.Form
 
-#Region "Form Level Variabels"
-
-#End Region
-
 #Region "Form Menu Handlers"
 
     ' MENU FILE

@@ -571,15 +571,6 @@ Partial Public Class fclsMain
 
 #End Region
 
-#Region " MenuItems"
-
-
-#Region " Version"
-
-#End Region
-
-#End Region
-
 #End Region
 
 #End Region
