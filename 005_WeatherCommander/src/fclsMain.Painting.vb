@@ -1,5 +1,4 @@
 Imports System.IO
-Imports SOLDERADial.clsDialWind
 Imports MapControl
 
 Partial Public Class fclsMain
@@ -296,7 +295,7 @@ Partial Public Class fclsMain
                 Dim iHasShower As Integer
                 Dim iFogZ As Integer
                 Dim altitudeDirection As Single
-                Dim windSpeedDelta As Single
+                Dim altitudeSpeed As Single
 
                 For Each c As Cell In e.cell
                     lblCursorValue.Text = "Cursor Value at X: " & c.X & " Y: " & c.Y
@@ -332,12 +331,12 @@ Partial Public Class fclsMain
                             Case 1
                                 Pressure(c.X, c.Y) = trbPressure.Value
                                 c.pressure = CSng(trbPressure.Value)
-                                c.PressureColour = Colors.GetPressColor(trbPressure.Value, TransP)
+                                c.PressureColour = Colors.GetPressColor(trbPressure.Value, Alpha)
 
                             Case 2
                                 Temperature(c.X, c.Y) = trbTemp.Value
                                 c.temperature = CSng(trbTemp.Value)
-                                c.TemperatureColour = Colors.GetTempColor(trbTemp.Value, TransP)
+                                c.TemperatureColour = Colors.GetTempColor(trbTemp.Value, Alpha)
 
                             Case 3
                                 ' With this check true, wind is kept per cell and per level in
@@ -365,10 +364,10 @@ Partial Public Class fclsMain
                                             WindHeadingNew(c.X, c.Y, i) = altitudeDirection
                                             altitudeDirection += 4
                                         Next i
-                                        windSpeedDelta = WindSpeedNew(c.X, c.Y, SelectedAlt) + 2.5
+                                        altitudeSpeed = WindSpeedNew(c.X, c.Y, SelectedAlt) + 2.5
                                         For i As Integer = 1 To 9
-                                            WindSpeedNew(c.X, c.Y, i) = windSpeedDelta
-                                            windSpeedDelta += 2.5
+                                            WindSpeedNew(c.X, c.Y, i) = altitudeSpeed
+                                            altitudeSpeed += 2.5
                                         Next i
                                     End If
 
@@ -379,7 +378,7 @@ Partial Public Class fclsMain
 
                                 c.windDirection = CSng(Val(lblWindHdg.Text))
                                 c.windSpeed = CSng(trbWindSpeed.Value)
-                                c.WindSpeedColour = Colors.GetWindColor(trbWindSpeed.Value, TransP)
+                                c.WindSpeedColour = Colors.GetWindColor(trbWindSpeed.Value, Alpha)
 
                             Case 4
                                 ' The trackbar counts hundreds of feet. For example, 35 is stored
@@ -387,7 +386,7 @@ Partial Public Class fclsMain
                                 iCbase = trbCumulusBase.Value * 100
                                 CumulusBase(c.X, c.Y) = iCbase
                                 c.cbase = iCbase
-                                c.CBaseColour = Colors.GetCBaseColor(iCbase, TransP)
+                                c.CBaseColour = Colors.GetCBaseColor(iCbase, Alpha)
 
                             Case 5
                                 ' The density trackbar runs 1..4 and is stored as 1, 5, 9 or 13
@@ -414,12 +413,12 @@ Partial Public Class fclsMain
 
                                 CumulusDensity(c.X, c.Y) = iCDensity
                                 c.cdensity = iCDensity
-                                c.CDensityColour = Colors.GetCDensityColor(iCDensity, TransP)
+                                c.CDensityColour = Colors.GetCDensityColor(iCDensity, Alpha)
 
                             Case 6
                                 CumulusSize(c.X, c.Y) = trbCumulusSize.Value
                                 c.csize = CSng(trbCumulusSize.Value)
-                                c.CSizeColour = Colors.GetCSizeColor(trbCumulusSize.Value, TransP)
+                                c.CSizeColour = Colors.GetCSizeColor(trbCumulusSize.Value, Alpha)
 
                             Case 7
                                 If lblHasTower.Text = "YES" Then
@@ -429,7 +428,7 @@ Partial Public Class fclsMain
                                 End If
                                 HasTowerCumulus(c.X, c.Y) = iHasTower
                                 c.hastower = iHasTower
-                                c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, TransP)
+                                c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, Alpha)
 
                             Case 8
                                 If lblHasShower.Text = "YES" Then
@@ -439,14 +438,14 @@ Partial Public Class fclsMain
                                 End If
                                 HasShowerCumulus(c.X, c.Y) = iHasShower
                                 c.hasshower = iHasShower
-                                c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, TransP)
+                                c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, Alpha)
 
                             Case 9
                                 ' The trackbar counts tenths. For example, 55 is stored as 5.5,
                                 ' shown as "5.5 km". The picker multiplies by 10 to go back.
                                 FogEndBelowLayerMapData(c.X, c.Y) = trbFogEnd.Value / 10
                                 c.fogend = trbFogEnd.Value / 10
-                                c.FogEndColour = Colors.GetFogEndColor(trbFogEnd.Value / 10, TransP)
+                                c.FogEndColour = Colors.GetFogEndColor(trbFogEnd.Value / 10, Alpha)
 
                             Case 10
                                 ' Same hundreds scale as the cloud base. For example, trackbar 12
@@ -454,7 +453,7 @@ Partial Public Class fclsMain
                                 iFogZ = trbFogZ.Value * 100
                                 FogLayerZ(c.X, c.Y) = iFogZ
                                 c.fogz = iFogZ
-                                c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+                                c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
 
                         End Select
 
@@ -725,8 +724,8 @@ Partial Public Class fclsMain
         Dim iPress As Integer
         Dim iTemp As Integer
         Dim iAlt As Integer = 0
-        Dim iWindHdg As Single
-        Dim iWindVel As Single
+        Dim WindDir As Single
+        Dim WindSpd As Single
         Dim iCbase As Integer
         Dim iCDensity As Integer
         Dim iCSize As Integer
@@ -735,30 +734,30 @@ Partial Public Class fclsMain
         Dim iFogEndBelow As Integer
         Dim iFogZ As Integer
         Dim altitudeDirection As Single
-        Dim windSpeedDelta As Single
+        Dim altitudeSpeed As Single
 
         ' Press: 1035 Temp: 18 WindHdg: 270 WindVel: 5 Cb: 8000 Frng: 60 Cden: 5 Csiz: 5 Hast: 0 Hshw: 0 ( SU )
         iPress = 1035
         Pressure(c.X, c.Y) = iPress
         c.pressure = iPress
-        c.PressureColour = Colors.GetPressColor(iPress, TransP)
+        c.PressureColour = Colors.GetPressColor(iPress, Alpha)
 
         iTemp = 18
         Temperature(c.X, c.Y) = iTemp
         c.temperature = iTemp
-        c.TemperatureColour = Colors.GetTempColor(iTemp, TransP)
+        c.TemperatureColour = Colors.GetTempColor(iTemp, Alpha)
 
-        iWindHdg = 270
-        iWindVel = 5
-        c.windDirection = iWindHdg
-        c.windSpeed = iWindVel
-        c.WindSpeedColour = Colors.GetWindColor(iWindVel, TransP)
+        WindDir = 270
+        WindSpd = 5
+        c.windDirection = WindDir
+        c.windSpeed = WindSpd
+        c.WindSpeedColour = Colors.GetWindColor(WindSpd, Alpha)
 
         ' Same wind rule as painting. The defaults go to level 0, and levels 1..9 are derived only
         ' when ground level is the selected one.
         If MinorPart >= 34 And Build > 17665 Then
-            WindHeadingNew(c.X, c.Y, iAlt) = iWindHdg
-            WindSpeedNew(c.X, c.Y, iAlt) = iWindVel
+            WindHeadingNew(c.X, c.Y, iAlt) = WindDir
+            WindSpeedNew(c.X, c.Y, iAlt) = WindSpd
             If SelectedAlt = 0 Then
                 altitudeDirection = WindHeadingNew(c.X, c.Y, iAlt) + 4
                 For i As Integer = 1 To 9
@@ -766,53 +765,53 @@ Partial Public Class fclsMain
                     WindHeadingNew(c.X, c.Y, i) = altitudeDirection
                     altitudeDirection += 4
                 Next i
-                windSpeedDelta = WindSpeedNew(c.X, c.Y, iAlt) + 2.5
+                altitudeSpeed = WindSpeedNew(c.X, c.Y, iAlt) + 2.5
                 For i As Integer = 1 To 9
-                    WindSpeedNew(c.X, c.Y, i) = windSpeedDelta
-                    windSpeedDelta += 2.5
+                    WindSpeedNew(c.X, c.Y, i) = altitudeSpeed
+                    altitudeSpeed += 2.5
                 Next i
             End If
         Else
-            WindHeading(c.X, c.Y) = iWindHdg
-            WindSpeed(c.X, c.Y) = iWindVel
+            WindHeading(c.X, c.Y) = WindDir
+            WindSpeed(c.X, c.Y) = WindSpd
         End If
 
         iCbase = 8000
         CumulusBase(c.X, c.Y) = iCbase
         c.cbase = iCbase
-        c.CBaseColour = Colors.GetCBaseColor(iCbase, TransP)
+        c.CBaseColour = Colors.GetCBaseColor(iCbase, Alpha)
 
         iCDensity = 5
         CumulusDensity(c.X, c.Y) = iCDensity
         c.cdensity = iCDensity
-        c.CDensityColour = Colors.GetCDensityColor(iCDensity, TransP)
+        c.CDensityColour = Colors.GetCDensityColor(iCDensity, Alpha)
 
         iCSize = 5
         CumulusSize(c.X, c.Y) = iCSize
         c.csize = iCSize
-        c.CSizeColour = Colors.GetCSizeColor(iCSize, TransP)
+        c.CSizeColour = Colors.GetCSizeColor(iCSize, Alpha)
 
         iHasTower = 0
         HasTowerCumulus(c.X, c.Y) = iHasTower
         c.hastower = iHasTower
-        c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, TransP)
+        c.HasTowerColour = Colors.GetHasTowerColor(iHasTower, Alpha)
 
         iHasShower = 0
         HasShowerCumulus(c.X, c.Y) = iHasShower
         c.hasshower = iHasShower
-        c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, TransP)
+        c.HasShowerColour = Colors.GetHasTowerColor(iHasShower, Alpha)
 
         ' Stored directly in kilometres, unlike painting, which divides the trackbar by 10. 60 is
         ' the top of the highest fog-end legend band.
         iFogEndBelow = 60
         FogEndBelowLayerMapData(c.X, c.Y) = iFogEndBelow
         c.fogend = iFogEndBelow
-        c.FogEndColour = Colors.GetFogEndColor(iFogEndBelow, TransP)
+        c.FogEndColour = Colors.GetFogEndColor(iFogEndBelow, Alpha)
 
         iFogZ = 0
         FogLayerZ(c.X, c.Y) = iFogZ
         c.fogz = iFogZ
-        c.FogZColour = Colors.GetFogAltColor(iFogZ, TransP)
+        c.FogZColour = Colors.GetFogAltColor(iFogZ, Alpha)
 
     End Sub
 
